@@ -1,0 +1,62 @@
+Partial Class frmMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents mnuFindpers As System.Windows.Forms.MenuItem
+    Public WithEvents mnuFried As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuKind As System.Windows.Forms.MenuItem
+    Public WithEvents mnuPass As System.Windows.Forms.MenuItem
+    Friend WithEvents TextBox3 As System.Windows.Forms.TextBox
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents mnuUpdiet As System.Windows.Forms.MenuItem
+    Friend WithEvents WebClient1 As System.Net.WebClient
+    Friend WithEvents Timer2 As System.Windows.Forms.Timer
+    Friend WithEvents mnuTotmeal As System.Windows.Forms.MenuItem
+    Public WithEvents mnuTotday As System.Windows.Forms.MenuItem
+    Public WithEvents mnuTotweek As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuWeekcomp As System.Windows.Forms.MenuItem
+    Public WithEvents mnuMeal As System.Windows.Forms.MenuItem
+    Public WithEvents mnuDay As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuGrm As System.Windows.Forms.MenuItem
+    Public WithEvents mnuGrd As System.Windows.Forms.MenuItem
+    Public WithEvents mnuGrw As System.Windows.Forms.MenuItem
+    Friend WithEvents PictureBox6 As System.Windows.Forms.PictureBox
+    Public WithEvents mnuAdfind As System.Windows.Forms.MenuItem
+    Public WithEvents mnuOrder As System.Windows.Forms.MenuItem
+    Public WithEvents mnuPie As System.Windows.Forms.MenuItem
+    Public WithEvents mnuNutfoods As System.Windows.Forms.MenuItem
+    Public WithEvents mnuReport As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuPersonadd As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuRepupd As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuAddlocal As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuEditlocal As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuFicomp As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuFace As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuFsens As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuFsatsens As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuFnmessens As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuffibsens As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuFdefaults As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuAddrda As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuRDAchoose As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuRdaday As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuRdaweek As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuRdaedit As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuRefine As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuLocglob As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuChpass As System.Windows.Forms.MenuItem
+    Public WithEvents mnuSpread As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuSpmeal As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuSpday As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuSpdiet As System.Windows.Forms.MenuItem
+    Public WithEvents mnuCusnew As System.Windows.Forms.MenuItem
+    Friend WithEvents TextBox4 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox5 As System.Windows.Forms.TextBox
+    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents mnuCus As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuCusdays As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuCusmeals As System.Windows.Forms.MenuItem
+    Public WithEvents mnuCreate As System.Windows.Forms.MenuItem
+    Public WithEvents mnuSQL As System.Windows.Forms.MenuItem
+    Public WithEvents mnuQuest As System.Windows.Forms.MenuItem
+
+End Class
