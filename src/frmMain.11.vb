@@ -10,7 +10,6 @@ Partial Friend Class frmMain
 	'these variables identify diet and meal being analyzed
 	'array to hold the names of the meals
 	'this is true if a foodlist is loaded otherwise it is a true workspace
-	Dim custom As Boolean
 
 	''' <summary>
 	''' Builds a fixed page of text and one picture; it reads no workspace data.

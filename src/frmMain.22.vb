@@ -8,7 +8,6 @@ Imports ADODB.LockTypeEnum
 Partial Friend Class frmMain
 	Inherits System.Windows.Forms.Form
 	
-	Private custom As Boolean
 	
 	Private Sub mnuSpday_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuSpday.Click
 		Dim dd As Integer

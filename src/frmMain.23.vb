@@ -244,7 +244,7 @@ Partial Friend Class frmMain
 				' Positive codes take their group from foods and all others from usa; with no
 				' match the group is OTH.
 				If rs2.Fields("code").Value > 0 Then
-					cmd.CommandText = "select group from foods where code=" & rs2.Fields("code").Value
+					cmd.CommandText = "select [group] from foods where code=" & rs2.Fields("code").Value
 					rs = cmd.Execute
 					If rs.EOF = False Then
 						rs6.Fields("groups").Value = rs.Fields("group").Value
@@ -252,7 +252,7 @@ Partial Friend Class frmMain
 						rs6.Fields("groups").Value = "OTH"
 					End If
 				Else
-					cmd.CommandText = "select group from usa where code=" & rs2.Fields("code").Value
+					cmd.CommandText = "select [group] from usa where code=" & rs2.Fields("code").Value
 					rs = cmd.Execute
 					If rs.EOF = False Then
 						rs6.Fields("groups").Value = rs.Fields("group").Value

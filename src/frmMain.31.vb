@@ -5,7 +5,6 @@ Imports Microsoft.VisualBasic.Compatibility.VB6
 Partial Friend Class frmMain
     Inherits System.Windows.Forms.Form
 
-    Dim custom As Boolean
 
     ''' <summary>
     ''' Builds the result one character at a time and turns each single quote into a backtick, so

@@ -3,7 +3,6 @@ Imports ADODB
 Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
 Partial Friend Class frmMain
     Inherits System.Windows.Forms.Form
-    Dim custom As Boolean
     Private Sub ListBox1_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ListBox1.SelectedIndexChanged
         Try
             rs3.Close()

@@ -15,7 +15,7 @@ Partial Friend Class frmMain
     ''' diet picks the person whose eaten rows mnuMacro charts; mnuCombine also uses it in a person
     ''' query and resets it to 1.
     ''' </summary>
-    Dim diet, day, meal As Integer, custom As Boolean
+    Dim diet, day, meal As Integer
     ''' <summary>
     ''' Copies person, acts, nut and eaten rows from a chosen workspace into this one, offsetting
     ''' diets by the current maximum diet and local food codes by the current maximum local code.

@@ -7,7 +7,6 @@ Partial Friend Class frmMain
 	Inherits System.Windows.Forms.Form
 
 	'dimension variables used
-	Private custom As Boolean
 
 	Private Sub putfindonscreen(ByVal ftex As Integer)
 

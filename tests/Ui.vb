@@ -1,0 +1,144 @@
+' Test helper: starts the program through its own Main on a UI thread, runs a user's steps on
+' that thread, and answers the modal dialogs (message, input and file boxes) from a timer.
+Imports System.Reflection
+Imports System.Threading
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+Friend Module Ui
+    Public F As Project1.frmMain
+    ' What the next dialogs are answered with, in order: Yes or No for a message box, the text
+    ' typed into an input box, the file name chosen in a file box. An empty queue answers OK.
+    Public ReadOnly Replies As New Queue(Of String)
+    ' The text of each message or input box that was answered.
+    Public ReadOnly Said As New List(Of String)
+    Private answering As Windows.Forms.Timer
+
+    Public Sub Start()
+        If F IsNot Nothing Then Return
+        Dim t As New Thread(Sub() Project1.frmMain.Main())
+        t.SetApartmentState(ApartmentState.STA)
+        t.IsBackground = True
+        t.Start()
+        Dim until As Date = Now.AddSeconds(60)
+        Do While F Is Nothing
+            If Now > until Then Throw New TimeoutException("the form did not open")
+            Thread.Sleep(100)
+            For Each form As Form In Application.OpenForms
+                If TypeOf form Is Project1.frmMain AndAlso form.IsHandleCreated AndAlso form.Visible Then F = form
+            Next
+        Loop
+        Run(Sub()
+                answering = New Windows.Forms.Timer With {.Interval = 100}
+                AddHandler answering.Tick, AddressOf Answer
+                answering.Start()
+            End Sub)
+        WaitFor(Function() Text("W2").Contains("Welcome"))
+    End Sub
+
+    Public Sub Run(ByVal steps As Action)
+        F.Invoke(steps)
+    End Sub
+
+    Public Function Run(Of T)(ByVal steps As Func(Of T)) As T
+        Return F.Invoke(steps)
+    End Function
+
+    ' A user's click on a menu item, a button or a control given by its field name.
+    Public Sub Click(ByVal name As String, ParamArray answers() As String)
+        For Each a In answers
+            Replies.Enqueue(a)
+        Next
+        Run(Sub()
+                Dim item As Object = Field(name)
+                If TypeOf item Is MenuItem Then item.PerformClick() Else item.PerformClick()
+            End Sub)
+    End Sub
+
+    ' Waits until the condition holds on the UI thread, letting the timers and page loads run.
+    Public Sub WaitFor(ByVal condition As Func(Of Boolean), Optional ByVal seconds As Integer = 15)
+        Dim until As Date = Now.AddSeconds(seconds)
+        Do Until Run(condition)
+            If Now > until Then Throw New TimeoutException("waited in vain; page: " & Text("W1") & " | " & Text("W2"))
+            Thread.Sleep(100)
+        Loop
+        Thread.Sleep(50)
+    End Sub
+
+    ' The page in WebBrowser1 (W1) or WebBrowser2 (W2), as the program's code reads it.
+    Public Function Page(ByVal which As String) As Object
+        Return If(which = "W1", F.WebBrowser1, F.WebBrowser2).Document.DomDocument
+    End Function
+
+    Public Function Text(ByVal which As String) As String
+        Return Run(Function()
+                       Dim b As Object = If(which = "W1", F.WebBrowser1, F.WebBrowser2)
+                       If b.Document Is Nothing Then Return ""
+                       Return CStr(b.Document.DomDocument.body.innerText)
+                   End Function)
+    End Function
+
+    Public Function Field(ByVal name As String) As Object
+        Dim t As Type = GetType(Project1.frmMain)
+        Dim fi As FieldInfo = t.GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.IgnoreCase)
+        If fi IsNot Nothing Then Return fi.GetValue(F)
+        fi = t.GetField("_" & name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.IgnoreCase)
+        If fi IsNot Nothing Then Return fi.GetValue(F)
+        Return t.GetProperty(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.IgnoreCase).GetValue(F)
+    End Function
+
+    Public Sub SetField(ByVal name As String, ByVal value As Object)
+        GetType(Project1.frmMain).GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.IgnoreCase).SetValue(F, value)
+    End Sub
+
+    ' A fresh folder for a test's files.
+    Public Function TempDir() As String
+        Dim d As String = IO.Path.Combine(IO.Path.GetTempPath(), "wdtest" & Guid.NewGuid().ToString("N").Substring(0, 8))
+        IO.Directory.CreateDirectory(d)
+        Return d
+    End Function
+
+    Private Sub Answer(ByVal sender As Object, ByVal e As EventArgs)
+        For Each form As Form In Application.OpenForms
+            If form Is F OrElse Not form.Visible OrElse Not form.Modal Then Continue For
+            Dim reply As String = If(Replies.Count > 0, Replies.Dequeue(), Nothing)
+            Dim boxes As New List(Of Control)
+            Collect(form, boxes)
+            Dim typed As TextBoxBase = Nothing, named As ComboBox = Nothing
+            Dim words As String = ""
+            For Each c In boxes
+                If TypeOf c Is TextBoxBase AndAlso typed Is Nothing AndAlso c.Visible Then typed = c
+                If TypeOf c Is ComboBox AndAlso c.Name.ToLower().Contains("filename") Then named = c
+                If TypeOf c Is Label Then words &= c.Text & " "
+            Next
+            Said.Add(words.Trim())
+            If named IsNot Nothing Then
+                named.Text = reply
+                For Each c In boxes
+                    If TypeOf c Is Button AndAlso (c.Text = "Save" OrElse c.Text = "Open" OrElse c.Text = "OK") Then CType(c, Button).PerformClick() : Exit For
+                Next
+            ElseIf typed IsNot Nothing AndAlso form.GetType().Name <> "MessageBoxForm" Then
+                If reply Is Nothing Then
+                    form.DialogResult = DialogResult.Cancel
+                Else
+                    typed.Text = reply
+                    form.DialogResult = DialogResult.OK
+                End If
+            ElseIf reply = "No" Then
+                form.DialogResult = DialogResult.No
+            ElseIf reply = "Yes" Then
+                form.DialogResult = DialogResult.Yes
+            Else
+                form.DialogResult = DialogResult.OK
+            End If
+            Exit For
+        Next
+    End Sub
+
+    Private Sub Collect(ByVal parent As Control, ByVal found As List(Of Control))
+        For Each c As Control In parent.Controls
+            found.Add(c)
+            Collect(c, found)
+        Next
+    End Sub
+End Module
