@@ -108,10 +108,12 @@ Friend Module Ui
             Dim words As String = ""
             For Each c In boxes
                 If TypeOf c Is TextBoxBase AndAlso typed Is Nothing AndAlso c.Visible Then typed = c
-                If TypeOf c Is ComboBox AndAlso c.Name.ToLower().Contains("filename") Then named = c
+                If TypeOf c Is ComboBox AndAlso form.GetType().Name = "DialogForm" AndAlso CType(c, ComboBox).DropDownStyle = ComboBoxStyle.DropDown Then named = c
                 If TypeOf c Is Label Then words &= c.Text & " "
             Next
+            If form.GetType().Name = "MessageBoxForm" Then words = CStr(form.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(form))
             Said.Add(words.Trim())
+            GC.SuppressFinalize(form)
             If named IsNot Nothing Then
                 named.Text = reply
                 For Each c In boxes
