@@ -139,14 +139,14 @@ Partial Friend Class frmMain
             cmd3.CommandText = "select * from eaten where diet=-1 order by id"
             an = "Recipe: " & recipename
         Else
-            cmd3.CommandText = "select * from eaten where diet=" & diet & " and day=" & day & " and meal=" & meal & " order by id"
+            cmd3.CommandText = "select * from eaten where diet=? and day=? and meal=? order by id"
             If custom Then an = "Day " & day & " - Meal " & meal Else an = "Day " & day & " - " & nmeal(meal)
         End If
         Try
             rs3.Close()
         Catch
         End Try
-        rs3 = cmd3.Execute()
+        rs3 = cmd3.Execute(, New Object() {diet, day, meal})
         an = "<TABLE CELLSPACING=0 WIDTH=100% ALIGN=CENTER STYLE='border:2 solid GreenYellow;font-size:14;background-color:CornSilk;padding:2'><TR ALIGN=CENTER STYLE='background-color:GreenYellow;font-size:20'><TD COLSPAN=5><U>" & an & "</U></TD></TR>"
         Do While Not rs3.EOF
             an = an & "<TR><TD>" & rs3.Fields("fname").Value & "</TD><TD ALIGN=RIGHT>" & rs3.Fields("amt").Value & " g</TD>"
@@ -166,9 +166,9 @@ Partial Friend Class frmMain
     ''' </summary>
     Private Sub getdrvs(ByVal agesex As Integer)
         Dim i As Integer
-        cmd.CommandText = "select * from drvs where agesex=" & agesex
+        cmd.CommandText = "select * from drvs where agesex=?"
         rs.Close()
-        rs = cmd.Execute()
+        rs = cmd.Execute(, New Object() {agesex})
         For i = 1 To 21
             drv(i) = rs.Fields("d" & i).Value
         Next

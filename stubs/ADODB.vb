@@ -71,9 +71,12 @@ Namespace Global.ADODB
         Public Property ActiveConnection As Connection
         Public Property CommandText As String = ""
 
-        Public Function Execute() As Recordset
+        ' Parameters fills the ? marks of CommandText in order.
+        Public Function Execute(Optional ByRef RecordsAffected As Object = Nothing, Optional ByVal Parameters As Object = Nothing) As Recordset
             If ActiveConnection Is Nothing Then Throw New InvalidOperationException(Jet.NoConnection)
-            Return ActiveConnection.Execute(CommandText)
+            Dim rs As New Recordset
+            rs.Run(CommandText, ActiveConnection, Parameters)
+            Return rs
         End Function
     End Class
 
@@ -100,11 +103,16 @@ Namespace Global.ADODB
             Run(source, activeConnection)
         End Sub
 
-        Friend Sub Run(ByVal sql As String, ByVal connection As Connection)
+        Friend Sub Run(ByVal sql As String, ByVal connection As Connection, Optional ByVal parameters As Object = Nothing)
             If connection Is Nothing OrElse connection.Db Is Nothing Then Throw New InvalidOperationException(Jet.NoConnection)
             Dim q = Jet.Translate(sql)
             Using cmd = connection.Db.CreateCommand()
                 cmd.CommandText = q.Sql
+                If parameters IsNot Nothing Then
+                    For Each v In parameters
+                        cmd.Parameters.Add(New SqliteParameter With {.Value = v})
+                    Next
+                End If
                 Using r = cmd.ExecuteReader()
                     If r.FieldCount > 0 Then
                         Dim n = r.FieldCount - If(q.Head Is Nothing, 0, 1), k = 0

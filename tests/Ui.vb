@@ -25,7 +25,7 @@ Friend Module Ui
             If Now > until Then Throw New TimeoutException("the form did not open")
             Thread.Sleep(100)
             For Each form As Form In Application.OpenForms
-                If TypeOf form Is Project1.frmMain AndAlso form.IsHandleCreated AndAlso form.Visible Then F = form
+                If TypeOf form Is Project1.frmMain AndAlso form.IsHandleCreated AndAlso form.Visible Then F = form : GC.SuppressFinalize(form)
             Next
         Loop
         Run(Sub()
