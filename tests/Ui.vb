@@ -13,6 +13,8 @@ Friend Module Ui
     ' The text of each message or input box that was answered.
     Public ReadOnly Said As New List(Of String)
     Private answering As Windows.Forms.Timer
+    ' The text of the first page the program showed.
+    Public StartPage As String
 
     Public Sub Start()
         If F IsNot Nothing Then Return
@@ -34,6 +36,7 @@ Friend Module Ui
                 answering.Start()
             End Sub)
         WaitFor(Function() Text("W2").Contains("Welcome"))
+        StartPage = Text("W2")
     End Sub
 
     Public Sub Run(ByVal steps As Action)
