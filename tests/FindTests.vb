@@ -1,0 +1,97 @@
+' Issue 7: finding foods (food groups, advanced find, by composition, fried foods, dietetic
+' products) and the reference screens of the Help menu.
+Public Class FindTests
+    Public Sub New()
+        Ui.Start()
+    End Sub
+
+    ' The options of the find list in WebBrowser2: text | background colour.
+    Private Shared Function Listed() As String
+        Return Ui.Run(Function()
+                          Dim o As Object = Ui.Page("W2").f.foodch.options
+                          Dim s As String = ""
+                          For i As Integer = 0 To o.length - 1
+                              s &= o(i).text & "|" & CStr(o(i).style.backgroundColor) & ";"
+                          Next
+                          Return s
+                      End Function)
+    End Function
+
+    ' Sets a selection on a page as the user does and waits for the timer to take it.
+    Private Shared Sub Pick(ByVal page As String, ByVal choose As Action(Of Object), ByVal after As String)
+        Ui.Run(Sub() choose(Ui.Page(page)))
+        Ui.WaitFor(Function() CStr(Ui.Field("dowhat")) = after)
+    End Sub
+
+    <Fact>
+    Public Sub FindFoodsListsTheGroupColouredAndShowsThePickedFood()
+        Ui.Click("mnuNewwsp", Ui.TempDir() & "/w")
+        Ui.WaitFor(Function() CStr(Ui.Field("dowhat")) = "list")
+        ' Finding the person sets the DRVs (men 19-50: iron 8.7 mg) that colour the list.
+        Ui.Click("mnuFindpers")
+        Ui.WaitFor(Function() CStr(Ui.Field("dowhat")) = "findperson")
+        Pick("W2", Sub(p) p.f.foodch.selectedIndex = 0, "list")
+        Ui.Run(Sub() F.ComboBox2.SelectedIndex = 13)
+        Ui.Click("Fi4")
+        Ui.WaitFor(Function() CStr(Ui.Field("dowhat")) = "find" AndAlso Ui.Text("W2").Contains("DRV"))
+        ' Fe 1.6 and 2.7 mg/100 g: 255 - Int(46.9) = 209 (D1), 255 - Int(79.1) = 176 (B0).
+        Assert.Equal("Bread, white|#D1D1FF;Bread, wholemeal|#B0B0FF;", Listed())
+        Ui.Run(Sub() Ui.Page("W2").f.foodch.selectedIndex = 1)
+        Ui.WaitFor(Function() F.TextBox1.Text = "11101")
+        Dim portion As String = Ui.Run(Function() CStr(Ui.Page("W2").getElementById("portion").innerText))
+        Assert.Contains("Portion Information for 'Bread, wholemeal'", portion)
+        Assert.Contains("1 med sl (36 g)", portion)
+        Assert.Contains("Fe2.7mg", portion)
+        Assert.Contains("sl = slice; med = medium; ", portion)
+        Dim more As String = Ui.Run(Function() CStr(Ui.Page("W2").getElementById("adn").innerText))
+        Assert.Contains("Nutritional Information for 'Bread, wholemeal'", more)
+        Assert.Contains("NMES: E2.8; ", more)
+        Assert.Contains("Cl: N0; ", more)
+        Assert.Contains("Average of sliced loaves made with wholemeal flour", more)
+        Assert.Contains("Additional nutrients in database:Malt; ", more)
+        ' US foods: names in the chosen language, portion and nutrients, no further analysis.
+        Ui.Click("en")
+        Ui.Click("us9")
+        Ui.WaitFor(Function() CStr(Ui.Field("chosenfood")) = "-1" AndAlso Listed().StartsWith("Apples, raw, with skin|"))
+        Ui.Run(Sub() Ui.Page("W2").f.foodch.selectedIndex = 0)
+        Ui.WaitFor(Function() F.TextBox1.Text = "-9003")
+        portion = Ui.Run(Function() CStr(Ui.Page("W2").getElementById("portion").innerText))
+        Assert.Contains("Portion Information for 'Apples, raw, with skin'1 med, 3 in dia (182 g)", portion)
+        Assert.Contains("VitC5mg", portion)
+        Assert.Contains("sl = slice; med = medium; dia = diameter; ", portion)
+        Assert.Equal("", Ui.Run(Function() CStr(Ui.Page("W2").getElementById("adn").innerText)))
+    End Sub
+
+    <Fact>
+    Public Sub AdvancedFindRanksTheGroupAndShowsTheClickedFood()
+        Ui.Click("mnuNewwsp", Ui.TempDir() & "/w")
+        Ui.WaitFor(Function() CStr(Ui.Field("dowhat")) = "list")
+        Ui.Click("mnuAdfind")
+        Ui.WaitFor(Function() Ui.Text("W2").Contains("Advanced find"))
+        ' NSP (5) times 1000 over energy (1): apples 1.8 * 1000 / 199 = 9.05, bananas 1100 / 403 = 2.73.
+        Ui.Run(Sub()
+                   Ui.Page("W2").getElementById("n1").selectedIndex = 5
+                   Ui.Page("W2").getElementById("n2").selectedIndex = 1
+                   Ui.Page("W2").getElementById("fac").value = "1000"
+               End Sub)
+        Ui.Click("Button2")
+        Ui.WaitFor(Function() CStr(Ui.Field("dowhat")) = "list")
+        Ui.Click("mnuOrder")
+        Ui.Click("Fi50")
+        Ui.WaitFor(Function() CStr(Ui.Field("dowhat")) = "adfind" AndAlso Ui.Text("W1").Contains("NSP*1000/En"))
+        Dim page As String = Ui.Run(Function() CStr(Ui.Page("W1").body.innerHTML))
+        Assert.Matches(" 2\.73</td>.*value=""Bananas"".* 9\.05</td>.*value=""Apples, eating, raw""", page)
+        Ui.Run(Sub() Ui.Page("W1").getElementById("chg").innerHTML = "14101")
+        Ui.WaitFor(Function() F.TextBox1.Text = "14101")
+        Dim shown As String = Ui.Run(Function() CStr(Ui.Page("W1").getElementById("14101").innerText))
+        Assert.Contains("NSP:  1.8; ", shown)
+        Assert.Contains("SFA: T0; ", shown)
+        Assert.Contains("Flesh and skin, weighed without core", shown)
+        ' No nutrient again, so the other tests find as usual.
+        Ui.Click("mnuAdfind")
+        Ui.WaitFor(Function() CStr(Ui.Field("dowhat")) = "adfindset")
+        Ui.Run(Sub() Ui.Page("W2").getElementById("n1").selectedIndex = 0)
+        Ui.Click("Button2")
+        Ui.WaitFor(Function() CInt(Ui.Field("n1")) = 0)
+    End Sub
+End Class
