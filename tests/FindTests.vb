@@ -94,4 +94,39 @@ Public Class FindTests
         Ui.Click("Button2")
         Ui.WaitFor(Function() CInt(Ui.Field("n1")) = 0)
     End Sub
+
+    <Fact>
+    Public Sub FindByCompositionStarsTheFoodsWithinTheLimits()
+        Ui.Click("mnuNewwsp", Ui.TempDir() & "/w")
+        Ui.WaitFor(Function() CStr(Ui.Field("dowhat")) = "list")
+        Ui.Click("mnuFicomp")
+        Ui.WaitFor(Function() CStr(Ui.Field("dowhat")) = "findcomp" AndAlso Ui.Text("W2").Contains("NSP"))
+        ' NSP (5) from 1.5 to 10 g and sugars (27) up to 15 g: apples (1.8, 11.8) pass, bananas
+        ' (1.1, 20.9) do not.
+        Ui.Run(Sub()
+                   Dim p As Object = Ui.Page("W2")
+                   p.getElementsByName("sel")(4).checked = True
+                   p.getElementsByName("min")(4).value = "1.5"
+                   p.getElementsByName("max")(4).value = "10"
+                   p.getElementsByName("sel")(26).checked = True
+                   p.getElementsByName("max")(26).value = "15"
+               End Sub)
+        Ui.Click("Button2")
+        Ui.WaitFor(Function() CStr(Ui.Field("dowhat")) = "list")
+        Ui.Click("Fi50")
+        Ui.WaitFor(Function() CStr(Ui.Field("dowhat")) = "find" AndAlso Ui.Text("W2").Contains("DRV"))
+        Assert.Matches("^\* Apples, eating, raw\|[^;]*;Bananas\|[^;]*;$", Listed())
+        ' Nothing selected ends the marking.
+        Ui.Click("mnuFicomp")
+        Ui.WaitFor(Function() CStr(Ui.Field("dowhat")) = "findcomp" AndAlso Ui.Text("W2").Contains("NSP"))
+        Ui.Run(Sub()
+                   Ui.Page("W2").getElementsByName("sel")(4).checked = False
+                   Ui.Page("W2").getElementsByName("sel")(26).checked = False
+               End Sub)
+        Ui.Click("Button2")
+        Ui.WaitFor(Function() CStr(Ui.Field("dowhat")) = "list")
+        Ui.Click("Fi50")
+        Ui.WaitFor(Function() CStr(Ui.Field("dowhat")) = "find" AndAlso Ui.Text("W2").Contains("DRV"))
+        Assert.StartsWith("Apples, eating, raw|", Listed())
+    End Sub
 End Class
