@@ -129,4 +129,41 @@ Public Class FindTests
         Ui.WaitFor(Function() CStr(Ui.Field("dowhat")) = "find" AndAlso Ui.Text("W2").Contains("DRV"))
         Assert.StartsWith("Apples, eating, raw|", Listed())
     End Sub
+
+    ' A value from a workspace file, through the ADODB stand-in.
+    Private Shared Function Stored(ByVal file As String, ByVal sql As String) As Object
+        Dim cn As New ADODB.Connection
+        cn.Open("Data Source=" & file)
+        Try
+            Dim rs As Object = cn.Execute(sql)
+            Return If(rs.EOF, Nothing, rs.Fields(0).Value)
+        Finally
+            cn.Close()
+        End Try
+    End Function
+
+    <Fact>
+    Public Sub FriedFoodShowsItsFattyAcidsAndIsSavedAsALocalFood()
+        Dim file As String = Ui.TempDir() & "/w.wd8"
+        Ui.Click("mnuNewwsp", file)
+        Ui.WaitFor(Function() CStr(Ui.Field("dowhat")) = "list")
+        Ui.Click("mnuFried")
+        Ui.WaitFor(Function() CStr(Ui.Field("dowhat")) = "fried" AndAlso Ui.Text("W2").Contains("Olive oil"))
+        Ui.Run(Sub() Ui.Page("W2").getElementById("fried").selectedIndex = 0)
+        Ui.Run(Sub() Ui.Page("W2").getElementById("oil").selectedIndex = 0)
+        Ui.WaitFor(Function() Ui.Text("W2").Contains("Fatty Acid Analysis"))
+        ' Chips 6.7 g fat, 3.9 g protein; raw potatoes 0.2 and 2.1: the fat taken up is
+        ' 6.7 - 0.2 * 3.9 / 2.1 = 6.329 g, shared as sunflower oil's SFA 12.0, Monos 20.5, PUFA 63.3
+        ' (of 95.8), plus the potatoes' own PUFA 0.1 * 3.9 / 2.1, all times 0.95.
+        Dim tab As String = Ui.Run(Function() CStr(Ui.Page("W2").getElementById("tab").innerHTML))
+        Assert.Contains("id=""sat"" align=""center"">0.75<", tab)
+        Assert.Contains("id=""mono"" align=""center"">1.29<", tab)
+        Assert.Contains("id=""pufa"" align=""center"">4.15<", tab)
+        Ui.Click("Button2")
+        Ui.WaitFor(Function() F.TextBox1.Text = "0001")
+        Assert.Equal("Chips, homemade, fried in sunflower oil with Sunflower oil", Stored(file, "select fname from eaten where diet=-2 and code=1"))
+        Assert.Equal(0.75, CDbl(Stored(file, "select nutr from nut where code=1 and nn='SFA'")), 3)
+        Assert.Equal(6.7, CDbl(Stored(file, "select nutr from nut where code=1 and nn='Fat'")), 3)
+        Assert.Equal(63L, CLng(Stored(file, "select count(*) from nut where code=1 and warn='R'")))
+    End Sub
 End Class
