@@ -166,4 +166,50 @@ Public Class FindTests
         Assert.Equal(6.7, CDbl(Stored(file, "select nutr from nut where code=1 and nn='Fat'")), 3)
         Assert.Equal(63L, CLng(Stored(file, "select count(*) from nut where code=1 and warn='R'")))
     End Sub
+
+    Private Shared Function Products() As String
+        Return Ui.Run(Function()
+                          Dim p As Object = Ui.Page("W2").getElementById("prod")
+                          Dim s As String = ""
+                          If p IsNot Nothing Then
+                              For i As Integer = 0 To p.length - 1
+                                  s &= p.options(i).text & ";"
+                              Next
+                          End If
+                          Return s
+                      End Function)
+    End Function
+
+    <Fact>
+    Public Sub DieteticProductsFoundByWordAndKindsShownVisitedAndSaved()
+        Dim file As String = Ui.TempDir() & "/w.wd8"
+        Ui.Click("mnuNewwsp", file)
+        Ui.WaitFor(Function() CStr(Ui.Field("dowhat")) = "list")
+        Ui.Click("mnuKind")
+        Ui.WaitFor(Function() CStr(Ui.Field("dowhat")) = "kinds" AndAlso Ui.Text("W2").Contains("This data are not guaranteed"))
+        Ui.Run(Sub() Ui.Page("W2").getElementById("word").value = "bread")
+        Ui.WaitFor(Function() Products() = "Gluten-free white bread;Low-protein bread;")
+        ' Bread and Low protein (kinds 0 and 3 in order), then the Search by type button.
+        Ui.Run(Sub()
+                   Ui.Page("W2").getElementById("kind1").selectedIndex = 0
+                   Ui.Page("W2").getElementById("kind2").selectedIndex = 3
+                   Ui.Page("W2").getElementById("hid").value = "findbykinds"
+               End Sub)
+        Ui.WaitFor(Function() Products() = "Low-protein bread;")
+        Ui.Run(Sub() Ui.Page("W2").getElementById("prod").selectedIndex = 0)
+        Ui.WaitFor(Function() Ui.Text("W2").Contains("Classified as: Low protein;P-Low protein;Bread;"))
+        Assert.Equal("0.4", Ui.Run(Function() CStr(Ui.Page("W2").getElementById("Prot").innerHTML)))
+        ' The web address (more.gif shows the url span), and Confirm comes back.
+        Ui.Run(Sub() Ui.Page("W2").getElementById("url").style.visibility = "visible")
+        Ui.WaitFor(Function() F.WebBrowser1.Visible AndAlso Ui.Text("W1").Contains("http://www.example.org/products/lp-bread"))
+        Assert.False(Ui.Run(Function() F.WebBrowser2.Visible))
+        Ui.Click("Button2")
+        Assert.True(Ui.Run(Function() F.WebBrowser2.Visible AndAlso Not F.WebBrowser1.Visible))
+        Ui.Click("Button2")
+        Ui.WaitFor(Function() F.TextBox1.Text = "0001")
+        Assert.Equal("Low-protein bread", Stored(file, "select fname from eaten where diet=-2 and code=1"))
+        Assert.Equal(0.4, CDbl(Stored(file, "select nutr from nut where code=1 and nn='Prot' and warn='P'")), 3)
+        Assert.Equal(1100.0, CDbl(Stored(file, "select nutr from nut where code=1 and nn='En' and warn='P'")), 3)
+        Assert.Equal(57L, CLng(Stored(file, "select count(*) from nut where code=1 and warn='N'")))
+    End Sub
 End Class
