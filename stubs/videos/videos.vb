@@ -1,6 +1,7 @@
 ' Stand-in for the help videos (easy.exe ... research.exe), which are not available. Help > Videos
 ' runs <program folder>\<name>.exe through Shell and waits; this program, copied under each name,
-' says which video it stands for (from its own file name) and ends when the message is closed.
+' says which video it stands for (from its own file name) and ends when the message is closed,
+' or by itself after a few seconds, as a short video would.
 Imports System.Windows.Forms
 
 Namespace Videos
@@ -24,6 +25,9 @@ Namespace Videos
             Dim text As String = "Stand-in for the video " & name & " (" & title & "). The video itself is not included."
             Console.WriteLine(text)
             Try
+                Dim ends As New Timer With {.Interval = 3000}
+                AddHandler ends.Tick, Sub() Application.OpenForms(0).Close()
+                ends.Start()
                 MessageBox.Show(text, "WinDiets video")
             Catch
                 ' No display: the printed line is all.
