@@ -212,4 +212,66 @@ Public Class FindTests
         Assert.Equal(1100.0, CDbl(Stored(file, "select nutr from nut where code=1 and nn='En' and warn='P'")), 3)
         Assert.Equal(57L, CLng(Stored(file, "select count(*) from nut where code=1 and warn='N'")))
     End Sub
+
+    <Fact>
+    Public Sub VisualisePortionsShowsThePicture()
+        Ui.Click("mnuVispor")
+        Ui.WaitFor(Function() CStr(Ui.Field("dowhat")) = "portions" AndAlso Ui.Text("W2").Contains("Eight different foods"))
+        Assert.Contains("portions.jpg", Ui.Run(Function() CStr(Ui.Page("W2").body.innerHTML)))
+        Assert.True(IO.File.Exists(IO.Path.Combine(IO.Path.GetDirectoryName(GetType(Project1.frmMain).Assembly.Location), "portions.jpg")))
+    End Sub
+
+    <Fact>
+    Public Sub NutrientsAndAbbreviationsOpensTheNotesOfTheClickedNutrientAndReturns()
+        Ui.Click("mnuNutabb")
+        Ui.WaitFor(Function() CStr(Ui.Field("dowhat")) = "abbs" AndAlso Ui.Text("W1").Contains("Non-milk extrinsic sugars"))
+        Assert.Contains("trace: present in small amounts, counted as zero", Ui.Text("W1"))
+        ' chn(14), the More button of iron.
+        Ui.Run(Sub() Ui.Page("W1").getElementById("chg").innerHTML = "14")
+        Ui.WaitFor(Function() CStr(Ui.Field("dowhat")) = "notesplus" AndAlso F.Button2.Visible AndAlso F.WebBrowser2.Url.ToString().EndsWith("index.htm?Fe"))
+        Assert.Contains("Notes about the nutrients", Ui.Text("W2"))
+        Assert.True(Ui.Run(Function() F.WebBrowser2.Visible AndAlso Not F.WebBrowser1.Visible))
+        Ui.Click("Button2")
+        Assert.True(Ui.Run(Function() F.WebBrowser1.Visible AndAlso Not F.Button2.Visible))
+        ' chn(14) again writes 014.
+        Ui.Run(Sub() Ui.Page("W1").getElementById("chg").innerHTML = "014")
+        Ui.WaitFor(Function() CStr(Ui.Field("dowhat")) = "notesplus" AndAlso F.WebBrowser2.Visible)
+        Ui.Click("Button2")
+    End Sub
+
+    <Fact>
+    Public Sub NotesQuestionsAndDietingAssistant()
+        Ui.Click("mnuNotes")
+        Ui.WaitFor(Function() F.WebBrowser2.Url.ToString().EndsWith("index.htm") AndAlso Ui.Text("W2").Contains("Notes about the nutrients"))
+        Ui.Click("mnuFAQ")
+        Ui.WaitFor(Function() Ui.Text("W2").Contains("Questions and answers"))
+        Ui.Click("mnuDassist")
+        Ui.WaitFor(Function() CStr(Ui.Field("dowhat")) = "assist" AndAlso F.WebBrowser1.Visible AndAlso Ui.Text("W1").Contains("Dieting Assistant"))
+        Ui.Run(Sub() Ui.Page("W1").getElementById("chg").innerHTML = "Bananas")
+        Ui.WaitFor(Function() F.TextBox1.Text = "14102")
+    End Sub
+
+    <Fact>
+    Public Sub HelpManualVideosAndAbout()
+        Dim said As Integer = Ui.Said.Count
+        Ui.Click("mnuHcontents")
+        Ui.Click("mnuHdyn")
+        Ui.Click("mnuHkey")
+        Assert.Equal("", String.Join("|", Ui.Said.GetRange(said, Ui.Said.Count - said)))
+        ' The manual is opened by the system (Mono here can't open a document and says so).
+        Assert.Contains("WinDiets manual", IO.File.ReadAllText(IO.Path.Combine(IO.Path.GetDirectoryName(GetType(Project1.frmMain).Assembly.Location), "windiets.doc")))
+        Ui.Click("mnuManual")
+        said = Ui.Said.Count
+        Ui.Click("mnuAbout")
+        Assert.Contains("WinDiets was written by", Ui.Said(Ui.Said.Count - 1))
+        Ui.Click("mnuVideos")
+        Ui.WaitFor(Function() CStr(Ui.Field("dowhat")) = "videos" AndAlso F.Timer1.Enabled)
+        ' The stand-in's message closes itself after a few seconds; the program waits for it.
+        Dim started As Date = Now
+        Ui.Run(Sub() Ui.Page("W2").getElementById("hid").innerHTML = "enter")
+        Ui.WaitFor(Function() CStr(Ui.Page("W2").getElementById("hid").innerHTML) = "", 30)
+        Assert.True((Now - started).TotalSeconds > 2)
+        Assert.Equal("videos", CStr(Ui.Field("dowhat")))
+        Assert.Equal(said + 1, Ui.Said.Count)
+    End Sub
 End Class
