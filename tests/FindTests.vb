@@ -274,4 +274,70 @@ Public Class FindTests
         Assert.Equal("videos", CStr(Ui.Field("dowhat")))
         Assert.Equal(said + 1, Ui.Said.Count)
     End Sub
+
+    ' Confirms the advanced find page with nutrients n1, n2 and the exchange and factor boxes.
+    Private Shared Sub SetAdvancedFind(ByVal n1 As Integer, ByVal n2 As Integer, ByVal exch As String, ByVal fac As String)
+        Ui.Click("mnuAdfind")
+        Ui.WaitFor(Function() CStr(Ui.Field("dowhat")) = "adfindset" AndAlso Ui.Text("W2").Contains("Nutrient 2"))
+        Ui.Run(Sub()
+                   Dim p As Object = Ui.Page("W2")
+                   p.getElementById("n1").selectedIndex = n1
+                   p.getElementById("n2").selectedIndex = n2
+                   p.getElementById("exch").value = exch
+                   p.getElementById("fac").value = fac
+               End Sub)
+        Ui.Click("Button2")
+        Ui.WaitFor(Function() CStr(Ui.Field("dowhat")) = "list")
+    End Sub
+
+    <Fact>
+    Public Sub AdvancedFindExchangeAmountsAndRatiosByZero()
+        Ui.Click("mnuNewwsp", Ui.TempDir() & "/w")
+        Ui.WaitFor(Function() CStr(Ui.Field("dowhat")) = "list")
+        ' A second nutrient without a factor is dropped: grams for 10 g NSP, 1000 / 1.8 and 1000 / 1.1.
+        SetAdvancedFind(5, 4, "10", "")
+        Ui.Click("Fi50")
+        Ui.WaitFor(Function() CStr(Ui.Field("dowhat")) = "adfind" AndAlso Ui.Text("W1").Contains("g NSP"))
+        Assert.Matches(" 555\.56</td>.*value=""Apples, eating, raw"".* 909\.09</td>.*value=""Bananas""", Ui.Run(Function() CStr(Ui.Page("W1").body.innerHTML)))
+        ' The page shows the settings again; with a factor, NSP over NMES (0 in both) is marked Z.
+        SetAdvancedFind(5, 4, "10", "100")
+        Ui.Click("Fi50")
+        Ui.WaitFor(Function() CStr(Ui.Field("dowhat")) = "adfind" AndAlso Ui.Text("W1").Contains("NSP*100/NMES"))
+        Assert.Matches("Z0</td>.*value=""Apples, eating, raw"".*Z0</td>.*value=""Bananas""", Ui.Run(Function() CStr(Ui.Page("W1").body.innerHTML)))
+        Ui.Click("mnuAdfind")
+        Ui.WaitFor(Function() CStr(Ui.Field("dowhat")) = "adfindset" AndAlso Ui.Text("W2").Contains("Nutrient 2"))
+        Assert.Equal("5 4 10 100", Ui.Run(Function()
+                                              Dim p As Object = Ui.Page("W2")
+                                              Return p.getElementById("n1").selectedIndex & " " & p.getElementById("n2").selectedIndex & " " & p.getElementById("exch").value & " " & p.getElementById("fac").value
+                                          End Function))
+        SetAdvancedFind(0, 0, "", "")
+    End Sub
+
+    <Fact>
+    Public Sub MistakesGiveTheirMessages()
+        Ui.Click("mnuNewwsp", Ui.TempDir() & "/w")
+        Ui.WaitFor(Function() CStr(Ui.Field("dowhat")) = "list")
+        ' No nutrient chosen in the advanced find.
+        SetAdvancedFind(0, 0, "", "")
+        Ui.Click("mnuNutfoods")
+        Assert.Equal("You must set nutrient 1 from Advanced find first.", Ui.Said(Ui.Said.Count - 1))
+        ' Confirm before a fried food or a product is chosen.
+        Ui.Click("mnuFried")
+        Ui.WaitFor(Function() CStr(Ui.Field("dowhat")) = "fried" AndAlso Ui.Text("W2").Contains("Olive oil"))
+        Ui.Click("Button2")
+        Assert.Equal("You must create a fried food first.", Ui.Said(Ui.Said.Count - 1))
+        Ui.Click("mnuKind")
+        Ui.WaitFor(Function() CStr(Ui.Field("dowhat")) = "kinds" AndAlso Ui.Text("W2").Contains("This data are not guaranteed"))
+        Ui.Click("Button2")
+        Assert.Equal("You either have not chosen a product or the product has no nutrient analyses.", Ui.Said(Ui.Said.Count - 1))
+        ' No worksheet open, as before the first workspace is opened.
+        Ui.Run(Sub()
+                   Ui.Field("cn2").Close()
+                   Ui.Field("cn3").Close()
+               End Sub)
+        Dim said As Integer = Ui.Said.Count
+        Ui.Click("mnuFicomp")
+        Ui.Click("mnuFried")
+        Assert.Equal("You must have a worksheet open.|You must have a worksheet open.", String.Join("|", Ui.Said.GetRange(said, Ui.Said.Count - said)))
+    End Sub
 End Class
