@@ -52,6 +52,7 @@ Partial Friend Class frmMain
         End If
     End Sub
     Private Sub mnuVideos_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuVideos.Click
+        Timer1.Enabled = False
         an = "<TABLE CELLSPACING=0 WIDTH=100% ALIGN=CENTER STYLE='border:2 solid GreenYellow;font-size:14;padding:2'>"
         an = an & "<TR ALIGN=center style='background-color:GreenYellow;font-size:20'><TD width=50%>All versions</TD><TD width=50%>Professional and research only</TD></TR>"
         an = an & "<tr ALIGN=center><td><br><input type=button onclick='document.getElementById(""hid"").innerHTML=""easy""' value='Simple healthy and unhealthy foods' style='width:360'><br><br>"
