@@ -17,12 +17,6 @@ Public Class FindTests
                       End Function)
     End Function
 
-    ' Sets a selection on a page as the user does and waits for the timer to take it.
-    Private Shared Sub Pick(ByVal page As String, ByVal choose As Action(Of Object), ByVal after As String)
-        Ui.Run(Sub() choose(Ui.Page(page)))
-        Ui.WaitFor(Function() CStr(Ui.Field("dowhat")) = after)
-    End Sub
-
     <Fact>
     Public Sub FindFoodsListsTheGroupColouredAndShowsThePickedFood()
         Ui.Click("mnuNewwsp", Ui.TempDir() & "/w")
@@ -30,7 +24,8 @@ Public Class FindTests
         ' Finding the person sets the DRVs (men 19-50: iron 8.7 mg) that colour the list.
         Ui.Click("mnuFindpers")
         Ui.WaitFor(Function() CStr(Ui.Field("dowhat")) = "findperson")
-        Pick("W2", Sub(p) p.f.foodch.selectedIndex = 0, "list")
+        Ui.Run(Sub() Ui.Page("W2").f.foodch.selectedIndex = 0)
+        Ui.WaitFor(Function() CStr(Ui.Field("dowhat")) = "list")
         Ui.Run(Sub() F.ComboBox2.SelectedIndex = 13)
         Ui.Click("Fi4")
         Ui.WaitFor(Function() CStr(Ui.Field("dowhat")) = "find" AndAlso Ui.Text("W2").Contains("DRV"))
@@ -66,16 +61,8 @@ Public Class FindTests
     Public Sub AdvancedFindRanksTheGroupAndShowsTheClickedFood()
         Ui.Click("mnuNewwsp", Ui.TempDir() & "/w")
         Ui.WaitFor(Function() CStr(Ui.Field("dowhat")) = "list")
-        Ui.Click("mnuAdfind")
-        Ui.WaitFor(Function() Ui.Text("W2").Contains("Advanced find"))
         ' NSP (5) times 1000 over energy (1): apples 1.8 * 1000 / 199 = 9.05, bananas 1100 / 403 = 2.73.
-        Ui.Run(Sub()
-                   Ui.Page("W2").getElementById("n1").selectedIndex = 5
-                   Ui.Page("W2").getElementById("n2").selectedIndex = 1
-                   Ui.Page("W2").getElementById("fac").value = "1000"
-               End Sub)
-        Ui.Click("Button2")
-        Ui.WaitFor(Function() CStr(Ui.Field("dowhat")) = "list")
+        SetAdvancedFind(5, 1, "", "1000")
         Ui.Click("mnuOrder")
         Ui.Click("Fi50")
         Ui.WaitFor(Function() CStr(Ui.Field("dowhat")) = "adfind" AndAlso Ui.Text("W1").Contains("NSP*1000/En"))
@@ -88,11 +75,7 @@ Public Class FindTests
         Assert.Contains("SFA: T0; ", shown)
         Assert.Contains("Flesh and skin, weighed without core", shown)
         ' No nutrient again, so the other tests find as usual.
-        Ui.Click("mnuAdfind")
-        Ui.WaitFor(Function() CStr(Ui.Field("dowhat")) = "adfindset")
-        Ui.Run(Sub() Ui.Page("W2").getElementById("n1").selectedIndex = 0)
-        Ui.Click("Button2")
-        Ui.WaitFor(Function() CInt(Ui.Field("n1")) = 0)
+        SetAdvancedFind(0, 0, "", "")
     End Sub
 
     <Fact>
@@ -264,8 +247,15 @@ Public Class FindTests
         said = Ui.Said.Count
         Ui.Click("mnuAbout")
         Assert.Contains("WinDiets was written by", Ui.Said(Ui.Said.Count - 1))
-        Ui.Click("mnuVideos")
-        Ui.WaitFor(Function() CStr(Ui.Field("dowhat")) = "videos" AndAlso F.Timer1.Enabled)
+        ' From a find list, whose Timer1 is running, to the videos page.
+        Ui.Click("Fi4")
+        Ui.WaitFor(Function() CStr(Ui.Field("dowhat")) = "find" AndAlso F.Timer1.Enabled AndAlso Ui.Text("W2").Contains("DRV"))
+        ' Timer1 doesn't read the old page for the videos' hid before the new page is there.
+        Assert.False(Ui.Run(Function()
+                                F.mnuVideos.PerformClick()
+                                Return F.Timer1.Enabled
+                            End Function))
+        Ui.WaitFor(Function() CStr(Ui.Field("dowhat")) = "videos" AndAlso F.Timer1.Enabled AndAlso Ui.Text("W2").Contains("All versions"))
         ' The stand-in's message closes itself after a few seconds; the program waits for it.
         Dim started As Date = Now
         Ui.Run(Sub() Ui.Page("W2").getElementById("hid").innerHTML = "enter")
