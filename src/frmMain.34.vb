@@ -127,6 +127,8 @@ Partial Friend Class frmMain
         rs2.Close()
         day = 1
         meal = 1
+        mnuAnal.Enabled = True
+        mnuSet.Enabled = True
     End Sub
 
     ''' <summary>
