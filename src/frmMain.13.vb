@@ -136,9 +136,10 @@ Escape3:
                     Print(2, an)
                     FileClose(2)
                     fn = SaveFileDialog1.FileName
-                    ' fn is cut back to the folder, keeping its trailing backslash.
+                    ' fn is cut back to the folder, keeping its trailing separator (a file dialog
+                    ' under Mono gives "/").
                     For a = Len(fn) To 1 Step -1
-                        If Mid(fn, a, 1) = "\" Then
+                        If Mid(fn, a, 1) = "\" Or Mid(fn, a, 1) = "/" Then
                             fn = Mid(fn, 1, a)
                             Exit For
                         End If
