@@ -218,8 +218,8 @@ Partial Friend Class frmMain
         Dim energy As Single
         ' These local day and d hide the form fields of the same name, so the form's day is not
         ' changed here.
-        Dim tot, d, g, day As Integer
-        Dim tper As Single
+        Dim d, g, day As Integer
+        Dim tot, tper As Single
         'variables from actnos
         Dim mets(8) As Single
         'variables from acts
