@@ -108,9 +108,12 @@ Public Class ActivityTests
     End Sub
 
     <Fact>
-    Public Sub AnalysisRefusesChildUnderTenAndDayWithoutActivities()
+    Public Sub ChildDiaryAndAnalysisRefusedUnderTenAndWithoutActivities()
         Dim ws = NewWorkspace()
         Sql(ws, "update person set age=9 where diet=1")
+        ' Under 19 the diary's levels are described without work examples.
+        Show("mnuAct", "playing an instrument")
+        Assert.DoesNotContain("laboratory work", Ui.Text("W2"))
         Ui.Said.Clear()
         Ui.Click("mnuActanal")
         Assert.Contains("BMR can not be calculated for ages below 10 and hence the analysis is impossible.", Ui.Said)
