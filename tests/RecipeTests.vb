@@ -7,8 +7,16 @@
 ' Water (36.65-15)/0.85 = 25.47, Thia 0.115/0.85*0.75 = 0.1015, CHO 23.1/0.85 = 27.18,
 ' Sugrs 1.35/0.85 = 1.59, SFA 11.05/0.85 = 13.0, NSP 0.75/0.85 = 0.88, Na 565/0.85 = 664.7.
 Public Class RecipeTests
+    Implements IDisposable
+
     Public Sub New()
         Ui.Start()
+    End Sub
+
+    ' Each test leaves the recipe it built, as a user does by Exit recipe, so that workspaces can
+    ' be opened again.
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Ui.Click("mnuExrecip")
     End Sub
 
     ' The first field of the first row of a query on a workspace or recipe file (Nothing if none).
@@ -33,12 +41,10 @@ Public Class RecipeTests
                End Sub)
     End Sub
 
-    ' A new workspace and recipe file in a fresh folder, after leaving any recipe; the person's
-    ' rows written into the workspace file come in by New recipe (which reopens eaten) and Exit
-    ' recipe.
+    ' A new workspace and recipe file in a fresh folder; the person's rows written into the
+    ' workspace file come in by New recipe (which reopens eaten) and Exit recipe.
     Private Shared Function Workspace(ByVal ParamArray rows() As String) As String
         Dim d = Ui.TempDir()
-        Ui.Click("mnuExrecip")
         Ui.Click("mnuNewwsp", d & "/w")
         Ui.Click("mnuNewrcpfi", d & "/r")
         For Each r In rows
