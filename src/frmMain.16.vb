@@ -5,6 +5,7 @@ Partial Friend Class frmMain
         ' Counts the matched records for each day value, so a record's day must lie between 0 and
         ' 7.
         Dim dayt(7) As Integer
+        Dim d As Single
         For a = 1 To 63
             tot(a) = 0
         Next
@@ -80,8 +81,7 @@ Partial Friend Class frmMain
                         an &= "<TR ALIGN=CENTER><TD ALIGN=LEFT>" & nn(nun(b)) & _
                         "</TD><TD ALIGN=CENTER>" & uni(nun(b)) & "</TD><TD>" & Math.Round(tot(nun(b)), dec(nun(b))) & "</TD>"
                         an &= "<TD ALIGN=LEFT>"
-                        ' d is an Integer, so it holds the total rounded to a whole number, and
-                        ' every conversion below uses that rounded value.
+                        ' Every conversion below uses the unrounded total.
                         d = tot(nun(b))
                         Select Case nn(nun(b))
                             Case "Fat", "SFA", "PUFA", "Monos"

@@ -14,7 +14,7 @@ Partial Friend Class frmMain
 		Dim thisf As Integer
 		Dim bmr, eit As Single
 		Dim nutr As nuttype
-		Dim tottime As Integer
+		Dim tottime As Single
 		Dim butt, epc As Single
 		
 		Dim act(8), nut(1, 4, 1) As Single

@@ -295,6 +295,7 @@ Partial Friend Class frmMain
     ''' each displayed nutrient against the chosen RDA set.
     ''' </summary>
     Private Sub mnuRdaday_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuRdaday.Click
+        Dim d As Single
         ' Totals are cleared first, since tot holds the last analysis.
         For a = 1 To 63
             tot(a) = 0

@@ -9,7 +9,7 @@ Partial Friend Class frmMain
     Inherits System.Windows.Forms.Form
 
     Private Sub mnuRdaweek_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuRdaweek.Click
-        Dim tmp As Single
+        Dim tmp, d As Single
         Dim daytot(7) As Integer
         For a = 1 To 63
             tot(a) = 0
