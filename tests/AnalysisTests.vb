@@ -201,6 +201,7 @@ Public Class AnalysisTests
         Assert.Equal(4, Face())
         ' Fibre sensitivity 40 %: fibre is low under 40 % of its DRV only.
         Ui.Click("mnuffibsens", "40")
+        Assert.Equal(2.4, CDbl(Ui.Run(Function() Ui.Field("cn3").Execute("select fibsens from settings").Fields(0).Value)), 3)
         Show("mnuReport")
         Assert.Equal(3, Face())
         ' Energy sensitivity 100 %: 98 % of the energy need counts as low, and no face is marked.
