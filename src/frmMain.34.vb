@@ -104,6 +104,14 @@ Partial Friend Class frmMain
         Else
             custom = rs2.Fields("custom").Value
         End If
+        ' A custom workspace sets day and meal by number (Button1), the others by the lists.
+        TextBox4.Visible = custom
+        TextBox5.Visible = custom
+        Button1.Visible = custom
+        ComboBox3.Visible = Not custom
+        ComboBox4.Visible = Not custom
+        Button3.Visible = Not custom
+        Button5.Visible = Not custom
         sens = rs2.Fields("sens").Value
         satsens = rs2.Fields("satsens").Value
         nmessens = rs2.Fields("nmessens").Value
