@@ -70,7 +70,6 @@ Partial Friend Class frmMain
         Dim found As ADODB.Recordset
         If e.KeyChar <> Chr(13) Then Exit Sub
         e.Handled = True
-        If TextBox1.Text = "" Then Exit Sub
         If Not IsNumeric(TextBox1.Text) Then
             Select Case ComboBox1.SelectedIndex
                 Case 1 : cmd.CommandText = "select * from usa order by " & lan

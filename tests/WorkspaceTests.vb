@@ -15,7 +15,7 @@ Public Class WorkspaceTests
         cn.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & file)
         Try
             Dim rs = cn.Execute(sql)
-            If rs.EOF Then Return Nothing
+            If Not sql.StartsWith("select") OrElse rs.EOF Then Return Nothing
             Return rs.Fields(0).Value
         Finally
             cn.Close()
@@ -96,7 +96,7 @@ Public Class WorkspaceTests
         NewWs()
         Ui.Run(Sub() F.ComboBox1.SelectedIndex = 0)
         Eat("bread", "")
-        Ui.WaitFor(Function() Ui.Run(Function() F.WebBrowser2.Visible AndAlso F.WebBrowser2.Document.DomDocument.f IsNot Nothing))
+        Ui.WaitFor(Function() Ui.Run(Function() F.WebBrowser2.Visible AndAlso Ui.Page("W2").getElementsByName("foodch").length = 1))
         Dim found As String = Ui.Run(Function() Ui.Page("W2").f.foodch.options(0).text & "|" & Ui.Page("W2").f.foodch.options(1).text & "|" & Ui.Page("W2").f.foodch.length)
         Assert.Equal("Bread, white|Bread, wholemeal|2", found)
     End Sub
@@ -162,11 +162,11 @@ Public Class WorkspaceTests
         Ui.Click("Button1")
         Ui.WaitFor(Function() Ui.Text("W1").StartsWith("Day 1 - Meal 1230") AndAlso Rows() = 0)
         Ui.Click("mnuCusdays")
-        Ui.WaitFor(Function() Ui.Run(Function() F.WebBrowser2.Visible AndAlso Ui.Page("W2").f IsNot Nothing AndAlso Ui.Page("W2").f.foodch.length = 1))
+        Ui.WaitFor(Function() Ui.Run(Function() F.WebBrowser2.Visible AndAlso Ui.Page("W2").getElementsByName("foodch").length = 1 AndAlso Ui.Page("W2").f.foodch.length = 1))
         Ui.Run(Sub() Ui.Page("W2").f.foodch.selectedIndex = 0)
         Ui.WaitFor(Function() Ui.Text("W1").StartsWith("Day 2 - Meal 1230") AndAlso Rows() = 1 AndAlso F.WebBrowser1.Visible)
         Ui.Click("mnuCusmeals")
-        Ui.WaitFor(Function() Ui.Run(Function() F.WebBrowser2.Visible AndAlso Ui.Page("W2").f IsNot Nothing AndAlso Ui.Page("W2").f.foodch.options(0).text = "1230"))
+        Ui.WaitFor(Function() Ui.Run(Function() F.WebBrowser2.Visible AndAlso Ui.Page("W2").getElementsByName("foodch").length = 1 AndAlso Ui.Page("W2").f.foodch.options(0).text = "1230"))
     End Sub
 
     <Fact>
@@ -196,10 +196,10 @@ Public Class WorkspaceTests
                End Sub)
         Ui.Click("Button2")
         Ui.WaitFor(Function() F.WebBrowser1.Visible AndAlso Ui.Text("W1").StartsWith("Day 1"))
-        Assert.Equal("12|34|F|60|1.65|Ann O'Hara|1 High St, Town|vegetarian", CStr(Db(w, "select agesex||'|'||age||'|'||sex||'|'||wt||'|'||ht||'|'||name||'|'||address||'|'||comments from person where diet=2")))
+        Assert.Equal("12|34|F|60.0|1.65|Ann O'Hara|1 High St, Town|vegetarian", CStr(Db(w, "select agesex||'|'||age||'|'||sex||'|'||wt||'|'||ht||'|'||name||'|'||address||'|'||comments from person where diet=2")))
         Assert.Equal(8100.0F, Ui.Field("drv")(1))
         Ui.Click("mnuFindpers")
-        Ui.WaitFor(Function() Ui.Run(Function() F.WebBrowser2.Visible AndAlso Ui.Page("W2").f IsNot Nothing AndAlso Ui.Page("W2").f.foodch.length = 2))
+        Ui.WaitFor(Function() Ui.Run(Function() F.WebBrowser2.Visible AndAlso Ui.Page("W2").getElementsByName("foodch").length = 1 AndAlso Ui.Page("W2").f.foodch.length = 2))
         Ui.Run(Sub() Ui.Page("W2").f.foodch.selectedIndex = 0)
         Ui.WaitFor(Function() F.WebBrowser1.Visible AndAlso CInt(Ui.Field("diet")) = 1)
         Assert.Equal(10600.0F, Ui.Field("drv")(1))
