@@ -22,9 +22,12 @@ Public Class WorkspaceTests
         End Try
     End Function
 
-    ' A new (or new custom) workspace in a fresh folder, its empty worksheet shown.
+    ' A new (or new custom) workspace in a fresh folder, its empty worksheet shown. Timer1 is
+    ' stopped first: left on by an earlier test's list page in WebBrowser2, it would read that
+    ' page's selection as the pick of the next list (customday, findperson) before it loads.
     Private Shared Function NewWs(Optional ByVal custom As Boolean = False) As String
         Dim d = Ui.TempDir()
+        Ui.Run(Sub() F.Timer1.Enabled = False)
         Ui.Click(If(custom, "mnuCusnew", "mnuNewwsp"), d & "/w")
         Ui.WaitFor(Function() F.Text.Contains(d) AndAlso Ui.Text("W1").StartsWith("Day 1") AndAlso Rows() = 0)
         Return d & "/w.wd8"
