@@ -225,7 +225,7 @@ Partial Friend Class frmMain
         Dim values(,) As Single
         Dim warns(,) As String
         Dim person(8) As String
-        Dim x, y, k, count, nlocal, newcode As Integer
+        Dim i, j, m, x, y, k, count, nlocal, newcode As Integer
         Dim fcode, fanum As Integer, fname As String = "", famt As Single
         Dim lname As String
         If diet = -1 Then MsgBox("You can not open a diet file while constructing a recipe.") : Exit Sub
@@ -238,15 +238,15 @@ Partial Friend Class frmMain
             LineInput(2)
             x = Val(LineInput(2))
             y = Val(LineInput(2))
-            For a = 0 To 7
-                For b = 0 To 6
+            For i = 0 To 7
+                For j = 0 To 6
                     count = Val(LineInput(2))
-                    For c = 1 To count
+                    For m = 1 To count
                         Input(2, fcode)
                         Input(2, fanum)
                         Input(2, fname)
                         Input(2, famt)
-                        foods.Add(New Object() {a, b, fcode, fanum, fname, famt})
+                        foods.Add(New Object() {i, j, fcode, fanum, fname, famt})
                         If fanum = 0 And Not locals.Contains(fcode) Then locals.Add(fcode)
                     Next
                 Next
@@ -254,9 +254,9 @@ Partial Friend Class frmMain
             nlocal = Val(LineInput(2)) + 1
             ReDim values(nlocal, 63), warns(nlocal, 63)
             For k = 1 To nlocal
-                For a = 1 To 63
-                    Input(2, warns(k, a))
-                    values(k, a) = Val(LineInput(2))
+                For i = 1 To 63
+                    Input(2, warns(k, i))
+                    values(k, i) = Val(LineInput(2))
                 Next
             Next
             For k = 1 To nlocal
@@ -281,16 +281,16 @@ Partial Friend Class frmMain
                     rs2.Fields("fname").Value = lname
                     rs2.Update()
                     cmd3.CommandText = "insert into nut (code, nn, nutr, warn) values (?, ?, ?, ?)"
-                    For a = 1 To 63
-                        cmd3.Execute(, New Object() {newcode, nn(a), values(k, a), warns(k, a)})
+                    For i = 1 To 63
+                        cmd3.Execute(, New Object() {newcode, nn(i), values(k, i), warns(k, i)})
                     Next
                 End If
                 ' The file keeps no codes for its local foods: they come in the order the diet's
                 ' foods first use them.
                 If k <= locals.Count Then newcodes(locals(k - 1)) = newcode
             Next
-            For a = 1 To 8
-                person(a) = LineInput(2)
+            For i = 1 To 8
+                person(i) = LineInput(2)
             Next
             FileClose(2)
             For Each food As Object() In foods
