@@ -133,6 +133,10 @@ Partial Friend Class frmMain
         Loop
         numtab = numtab \ 7
         rs2.Close()
+        ' The reference values of the workspace's first person.
+        rs2.Open("Select * from person order by diet", cn2, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
+        getdrvs(rs2.Fields("agesex").Value)
+        rs2.Close()
         day = 1
         meal = 1
         mnuAnal.Enabled = True
