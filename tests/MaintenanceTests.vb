@@ -45,20 +45,24 @@ Public Class MaintenanceTests
         End Using
     End Function
 
+    ' Clicks and waits for the page it loads into WebBrowser1 or 2.
+    Private Shared Sub ClickAndLoad(ByVal name As String, ByVal w1 As Boolean, ParamArray replies() As String)
+        Dim old = Ui.Run(Function() If(w1, F.WebBrowser1.Document, F.WebBrowser2.Document))
+        Ui.Click(name, replies)
+        Ui.WaitFor(Function() If(w1, F.WebBrowser1.Document, F.WebBrowser2.Document) IsNot old)
+    End Sub
+
     Private Shared Sub NewWorkspace()
-        Ui.Click("mnuNewwsp", Ui.TempDir() & "/w")
-        Ui.WaitFor(Function() CStr(Ui.Field("dowhat")) = "list" AndAlso F.WebBrowser1.Visible)
+        ClickAndLoad("mnuNewwsp", True, Ui.TempDir() & "/w")
     End Sub
 
     Private Shared Sub AddLocalFood(ByVal name As String, ByVal energy As String)
-        Ui.Click("mnuAddlocal")
-        Ui.WaitFor(Function() Ui.Text("W2").Contains("Enter food name"))
+        ClickAndLoad("mnuAddlocal", False)
         Ui.Run(Sub()
                    Ui.Page("W2").getElementById("fdname").value = name
                    Ui.Page("W2").getElementsByName("n")(0).value = energy
                End Sub)
-        Ui.Click("Button2")
-        Ui.WaitFor(Function() F.WebBrowser1.Visible)
+        ClickAndLoad("Button2", True)
     End Sub
 
     ' Serves the files (path -> bytes) over HTTP on a free loopback port; 404 for anything else.
@@ -134,13 +138,12 @@ Public Class MaintenanceTests
             Assert.StartsWith("You now have the latest version", Ui.Said.Last())
             Assert.False(IO.File.Exists(P & "/dietprodt.mdb"))
             NewWorkspace()
-            Ui.Click("mnuKind")
-            Ui.WaitFor(Function() Ui.Text("W2").Contains("This data are not guaranteed"))
+            ClickAndLoad("mnuKind", False)
             Ui.Run(Sub() Ui.Page("W2").getElementById("word").value = "oat")
             Ui.WaitFor(Function() Ui.Text("W2").Contains("Served oat bar"))
             Ui.Click("mnuDown", "Yes", Address(l) & "global.mdb")
             Assert.StartsWith("You now have the latest version", Ui.Said.Last())
-            Ui.Click("mnufdtables")
+            ClickAndLoad("mnufdtables", True)
             Ui.WaitFor(Function() Ui.Text("W1").Contains("France"))
         Finally
             l.Stop()
@@ -157,10 +160,187 @@ Public Class MaintenanceTests
             Assert.Contains("404", Ui.Said.Last())
             Assert.False(IO.File.Exists(P & "/dietprodt.mdb"))
             Assert.Equal(4L, CLng(Db(Dp, "select count(*) from prods")))
-            Ui.Click("mnuEdprods")
+            ClickAndLoad("mnuEdprods", False)
             Ui.WaitFor(Function() Ui.Text("W2").Contains("Sample Medical Foods"))
         Finally
             l.Stop()
+        End Try
+    End Sub
+    ' The edit page's script docomp (not run by the stand-in) fills the company fields and the
+    ' list of its products; picking a product lets Timer1 fill the product fields.
+    Private Shared Sub PickOnEditPage(ByVal company As String, Optional ByVal product As String = Nothing)
+        Ui.WaitFor(Function() Ui.Text("W2").Contains(company))
+        Ui.Run(Sub()
+                   Dim d = Ui.Page("W2"), comp = d.getElementById("comp")
+                   For i = 0 To comp.options.length - 1
+                       If comp.options(i).text = company Then comp.selectedIndex = i
+                   Next
+                   d.getElementById("conam").value = company
+                   If product IsNot Nothing Then d.getElementById("name").innerHTML = "<option>" & product & "</option>" : d.getElementById("name").selectedIndex = 0
+               End Sub)
+        If product IsNot Nothing Then Ui.WaitFor(Function() Ui.Page("W2").getElementById("prodname").value = product)
+    End Sub
+
+    Private Shared Sub Confirm(ByVal what As Integer)
+        Ui.Run(Sub() Ui.Page("W2").getElementsByName("what")(what).checked = True)
+        ClickAndLoad("Button2", False)
+    End Sub
+
+    <Fact>
+    Public Sub EditProductFileAddsEditsAndDeletesCompanyAndProduct()
+        NewWorkspace()
+        Dim said = Ui.Said.Count
+        Try
+            ClickAndLoad("mnuEdprods", False)
+            Ui.Run(Sub()
+                       Ui.Page("W2").getElementById("conam").value = "Trial Foods Ltd"
+                       Ui.Page("W2").getElementById("addr").value = "3 Test Lane"
+                       Ui.Page("W2").getElementById("dat").value = "2011-02-03"
+                   End Sub)
+            Confirm(0)
+            Assert.Equal(3L, CLng(Db(Dp, "select co from comps where comp='Trial Foods Ltd'")))
+            PickOnEditPage("Trial Foods Ltd")
+            Ui.Run(Sub() Ui.Page("W2").getElementById("addr").value = "4 Test Lane")
+            Confirm(1)
+            Assert.Equal("4 Test Lane", Db(Dp, "select address from comps where co=3"))
+            PickOnEditPage("Trial Foods Ltd")
+            Ui.Run(Sub()
+                       Dim d = Ui.Page("W2")
+                       d.getElementById("prodname").value = "Trial oat biscuit"
+                       d.getElementById("url").value = "http://www.example.com/oat"
+                       d.getElementsByName("n")(0).value = "1850"
+                       d.getElementsByName("n")(1).value = "9.5"
+                       d.getElementsByName("k")(0).checked = True
+                   End Sub)
+            Confirm(3)
+            ' the first input is nutrient nun(1) = 1 (En), the second nun(2) = 6 (Prot); kind 0 is Bread
+            Assert.Equal(3L, CLng(Db(Dp, "select co from prods where prod=5 and name='Trial oat biscuit'")))
+            Assert.Equal(9.5, CDbl(Db(Dp, "select amt from nuts where prod=5 and nut='Prot'")))
+            Assert.Equal("Bread", Db(Dp, "select kind from kinds where prod=5"))
+            ClickAndLoad("mnuKind", False)
+            Ui.Run(Sub() Ui.Page("W2").getElementById("word").value = "oat bis")
+            Ui.WaitFor(Function() Ui.Text("W2").Contains("Trial oat biscuit"))
+            Ui.Run(Sub() Ui.Page("W2").getElementById("prod").selectedIndex = 0)
+            Ui.WaitFor(Function() Ui.Text("W2").Contains("1850") AndAlso Ui.Text("W2").Contains("Bread;"))
+            ClickAndLoad("mnuEdprods", False)
+            PickOnEditPage("Trial Foods Ltd", "Trial oat biscuit")
+            Assert.Equal("9.5", Ui.Run(Function() Ui.Page("W2").getElementsByName("n")(1).value))
+            Ui.Run(Sub() Ui.Page("W2").getElementById("prodname").value = "Trial oat cracker")
+            Confirm(4)
+            Assert.Equal(1L, CLng(Db(Dp, "select count(*) from prods where prod=5 and name='Trial oat cracker'")))
+            PickOnEditPage("Trial Foods Ltd", "Trial oat cracker")
+            Confirm(5)
+            Assert.Equal(0L, CLng(Db(Dp, "select count(*) from prods, nuts where prods.prod=5 or nuts.prod=5")))
+            PickOnEditPage("Trial Foods Ltd")
+            Confirm(2)
+            Assert.Equal(0L, CLng(Db(Dp, "select count(*) from comps where co=3")))
+            Assert.DoesNotContain("Trial Foods Ltd", Ui.Text("W2"))
+            Assert.Equal("", String.Join("|", Ui.Said.GetRange(said, Ui.Said.Count - said)))
+        Finally
+            Db(Dp, "delete from comps where co>2")
+            Db(Dp, "delete from prods where prod>4")
+            Db(Dp, "delete from nuts where prod>4")
+            Db(Dp, "delete from kinds where prod>4")
+        End Try
+    End Sub
+    ' The job ends the program (End) once the files are written, so it runs in a second run of
+    ' this test, in its own process; this run checks what it wrote and puts it back.
+    <Fact>
+    Public Sub RedefineNutrientPutsAnExtraNutrientInAFreeSlot()
+        If Environment.GetEnvironmentVariable("WD_CHILD") = "redefine" Then
+            ClickAndLoad("mnuRefine", False)
+            Ui.Run(Sub() Ui.Page("W2").getElementById("foodch").selectedIndex = 1)
+            Ui.WaitFor(Function() CInt(Ui.Field("chosenfood")) = 1)
+            Ui.Run(Sub() Ui.Page("W2").getElementById("moveto").selectedIndex = 46)
+            Ui.Click("Button2")
+            Assert.Fail("the program did not end")
+        End If
+        Dim saved = IO.File.ReadAllBytes(P & "/windiets.wdn")
+        Try
+            Dim bin = IO.Path.GetDirectoryName(P & "/")
+            bin = IO.Path.GetDirectoryName(bin)
+            Dim start As New Diagnostics.ProcessStartInfo("mono", "xunit.console.exe Tests.dll -noshadow -noappdomain -method " & GetType(MaintenanceTests).FullName & ".RedefineNutrientPutsAnExtraNutrientInAFreeSlot") With {
+                .UseShellExecute = False, .RedirectStandardOutput = True, .WorkingDirectory = bin}
+            start.EnvironmentVariables("WD_CHILD") = "redefine"
+            Using child = Diagnostics.Process.Start(start)
+                Dim out = child.StandardOutput.ReadToEnd()
+                child.WaitForExit()
+                Assert.True(child.ExitCode = 0 AndAlso Not out.Contains("Total:"), out)
+            End Using
+            ' Lact (nutsextra 3) into slot 47, the first Empty: milk 4.7 g, Cheddar 0.1 g, salted
+            ' butter (anum 3424) 0.06 g from extra; no value for wholemeal bread.
+            Assert.Equal("g", Db(Wd, "select unit from nuts where nutname='Lact'"))
+            Assert.Equal(" 4.7", Wdn(3, 47))
+            Assert.Equal(" 0.1", Wdn(4, 47))
+            Assert.Equal(" 0.06", Wdn(3424, 47))
+            Assert.Equal("N0", Wdn(1, 47))
+        Finally
+            IO.File.WriteAllBytes(P & "/windiets.wdn", saved)
+            Db(Wd, "update nuts set nutname='Empty', unit='', dec=0 where nutname='Lact'")
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub RedefineAsksForAPlaceAndRefusesTheFirst30Nutrients()
+        NewWorkspace()
+        ClickAndLoad("mnuRefine", False)
+        Ui.Run(Sub() Ui.Page("W2").getElementById("foodch").selectedIndex = 0)
+        Ui.WaitFor(Function() CInt(Ui.Field("chosenfood")) = 0)
+        Ui.Click("Button2")
+        Assert.Equal("You need to indicate where the data are to go.", Ui.Said.Last())
+        Ui.Run(Sub() Ui.Page("W2").getElementById("moveto").selectedIndex = 5)
+        Ui.Click("Button2")
+        Assert.StartsWith("You can not replace this nutrient", Ui.Said.Last())
+        Ui.WaitFor(Function() F.WebBrowser1.Visible)
+        Assert.Equal("Prot", Db(Wd, "select nutname from nuts where unit='g' and nutname in ('Prot','Galac')"))
+    End Sub
+
+    <Fact>
+    Public Sub LocalToGlobalCopiesALocalFoodOnce()
+        NewWorkspace()
+        AddLocalFood("Trial stew", "400")
+        Dim n = CInt(Db(Wd, "select count(*) from glob")) + 1
+        Try
+            ClickAndLoad("mnuLocglob", False)
+            Ui.WaitFor(Function() Ui.Text("W2").Contains("Trial stew"))
+            Ui.Run(Sub() Ui.Page("W2").getElementById("foodch").selectedIndex = 0)
+            Ui.Click("Button2")
+            Assert.Equal("Saved as code " & (20000 + n) & ".", Ui.Said.Last())
+            Assert.Equal(CLng(10942 + n), CLng(Db(Wd, "select anum from glob where fname='Trial stew'")))
+            Assert.Equal(" 400", Wdn(10942 + n, 1))
+            Assert.Equal("N0", Wdn(10942 + n, 2))
+            Ui.Click("Button2")
+            Assert.Equal("You already have a global food with that name.", Ui.Said.Last())
+        Finally
+            Db(Wd, "delete from glob where fname='Trial stew'")
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AddFoodTableCopiesACountrysFoodsOrTheLocalFoods()
+        NewWorkspace()
+        AddLocalFood("Trial soup", "150")
+        Try
+            ClickAndLoad("mnufdtables", True)
+            Ui.WaitFor(Function() Ui.Text("W1").Contains("India"))
+            Ui.Run(Sub()
+                       Ui.Page("W1").getElementsByName("sel")(0).checked = False
+                       Ui.Page("W1").getElementsByName("sel")(1).checked = True
+                   End Sub)
+            ClickAndLoad("Button2", True)
+            ' IN Rice, raw, milled: 1443 kJ, 6.8 g protein, no saturates (global.sql)
+            Dim rice = CInt(Db(Wd, "select anum from glob where fname='IN Rice, raw, milled'"))
+            Assert.Equal(" 1443", Wdn(rice, 1))
+            Assert.Equal(" 6.8", Wdn(rice, 6))
+            Assert.Equal("N0", Wdn(rice, 3))
+            Assert.Equal(3L, CLng(Db(Wd, "select count(*) from glob where fname like 'IN %'")))
+            ClickAndLoad("mnufdtables", True)
+            Assert.DoesNotContain("India", Ui.Text("W1"))
+            ClickAndLoad("Button2", True)
+            Dim soup = CInt(Db(Wd, "select anum from glob where fname='+ Trial soup'"))
+            Assert.Equal(" 150", Wdn(soup, 1))
+        Finally
+            Db(Wd, "delete from glob where fname like 'IN %' or fname like '+ %'")
         End Try
     End Sub
 End Class
