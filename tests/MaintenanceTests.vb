@@ -166,6 +166,7 @@ Public Class MaintenanceTests
             l.Stop()
         End Try
     End Sub
+
     ' The edit page's script docomp (not run by the stand-in) fills the company fields and the
     ' list of its products; picking a product lets Timer1 fill the product fields.
     Private Shared Sub PickOnEditPage(ByVal company As String, Optional ByVal product As String = Nothing)
@@ -243,6 +244,7 @@ Public Class MaintenanceTests
             Db(Dp, "delete from kinds where prod>4")
         End Try
     End Sub
+
     ' The job ends the program (End) once the files are written, so it runs in a second run of
     ' this test, in its own process; this run checks what it wrote and puts it back.
     <Fact>
@@ -257,15 +259,13 @@ Public Class MaintenanceTests
         End If
         Dim saved = IO.File.ReadAllBytes(P & "/windiets.wdn")
         Try
-            Dim bin = IO.Path.GetDirectoryName(P & "/")
-            bin = IO.Path.GetDirectoryName(bin)
             Dim start As New Diagnostics.ProcessStartInfo("mono", "xunit.console.exe Tests.dll -noshadow -noappdomain -method " & GetType(MaintenanceTests).FullName & ".RedefineNutrientPutsAnExtraNutrientInAFreeSlot") With {
-                .UseShellExecute = False, .RedirectStandardOutput = True, .WorkingDirectory = bin}
+                .UseShellExecute = False, .RedirectStandardOutput = True, .WorkingDirectory = IO.Path.GetDirectoryName(P)}
             start.EnvironmentVariables("WD_CHILD") = "redefine"
             Using child = Diagnostics.Process.Start(start)
+                If Not child.WaitForExit(120000) Then child.Kill()
                 Dim out = child.StandardOutput.ReadToEnd()
-                child.WaitForExit()
-                Assert.True(child.ExitCode = 0 AndAlso Not out.Contains("Total:"), out)
+                Assert.True(child.HasExited AndAlso child.ExitCode = 0 AndAlso Not out.Contains("Total:"), out)
             End Using
             ' Lact (nutsextra 3) into slot 47, the first Empty: milk 4.7 g, Cheddar 0.1 g, salted
             ' butter (anum 3424) 0.06 g from extra; no value for wholemeal bread.
@@ -292,7 +292,7 @@ Public Class MaintenanceTests
         Ui.Click("Button2")
         Assert.StartsWith("You can not replace this nutrient", Ui.Said.Last())
         Ui.WaitFor(Function() F.WebBrowser1.Visible)
-        Assert.Equal("Prot", Db(Wd, "select nutname from nuts where unit='g' and nutname in ('Prot','Galac')"))
+        Assert.Equal(0L, CLng(Db(Wd, "select count(*) from nuts where nutname='Galac'")))
     End Sub
 
     <Fact>
