@@ -4,12 +4,23 @@ Imports System.Net
 Imports System.Reflection
 
 Public Class MaintenanceTests
+    Implements IDisposable
     Private Shared ReadOnly P As String = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(Project1.frmMain).Assembly.Location), "p")
     Private Shared ReadOnly Wd As String = P & "/windiets.mdb", Dp As String = P & "/dietprod.mdb"
 
     Public Sub New()
         Ui.Start()
         If Not Ui.Run(Function() F.mnuChpass.Enabled) Then TypePassword("windiets")
+    End Sub
+
+    ' Locks the Password menu again, as the program starts.
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Ui.Run(Sub()
+                   For Each m In {F.mnuChpass, F.mnuUpdiet, F.mnuEdprods, F.mnuRefine, F.mnuLocglob, F.mnuDown, F.mnufdtables}
+                       m.Enabled = False
+                   Next
+                   F.TextBox3.Text = ""
+               End Sub)
     End Sub
 
     ' Types into TextBox3 key by key, as the keyboard does (WM_CHAR), after clearing it.
