@@ -241,9 +241,9 @@ INSERT INTO dieting VALUES ('<TABLE CELLSPACING=0 WIDTH=90% ALIGN=CENTER STYLE="
 </TABLE><SPAN ID="chg" STYLE="visibility:hidden"></SPAN>');
 
 -- Password for the Password menu: the number sum(Asc(char i) * (i + 1)), i from 1, of the
--- password; 4793 is "windiets".
+-- password; 2964 is "wdiets".
 CREATE TABLE pwd (pass INTEGER);
-INSERT INTO pwd VALUES (4793);
+INSERT INTO pwd VALUES (2964);
 
 -- Page templates read by row position (13.vb), in id order. webdiets (Easy screen): rows 1-12
 -- the head, 13-25 the face pictures (replaced by full paths on the standard screen), 26-40 the

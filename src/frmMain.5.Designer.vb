@@ -2332,6 +2332,7 @@ Partial Class frmMain
 		'
 		Me.TextBox3.Font = New System.Drawing.Font("Arial", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
 		Me.TextBox3.Location = New System.Drawing.Point(592, 32)
+		Me.TextBox3.MaxLength = 6
 		Me.TextBox3.Name = "TextBox3"
 		Me.TextBox3.PasswordChar = Global.Microsoft.VisualBasic.ChrW(42)
 		Me.TextBox3.Size = New System.Drawing.Size(64, 26)

@@ -10,7 +10,7 @@ Public Class MaintenanceTests
 
     Public Sub New()
         Ui.Start()
-        If Not Ui.Run(Function() F.mnuChpass.Enabled) Then TypePassword("windiets")
+        If Not Ui.Run(Function() F.mnuChpass.Enabled) Then TypePassword("wdiets")
     End Sub
 
     ' Locks the Password menu again, as the program starts.
@@ -119,9 +119,9 @@ Public Class MaintenanceTests
     Public Sub PasswordTurnsOnMenuAndChangePasswordMakesNewOneWork()
         Try
             Ui.Run(Sub() F.mnuChpass.Enabled = False)
-            TypePassword("windiet")
+            TypePassword("wdiet")
             Assert.False(Ui.Run(Function() F.mnuChpass.Enabled))
-            TypePassword("windiets")
+            TypePassword("wdiets")
             Assert.True(Ui.Run(Function() F.mnuChpass.Enabled And F.mnuUpdiet.Enabled And F.mnuEdprods.Enabled And F.mnuRefine.Enabled And F.mnuLocglob.Enabled And F.mnuDown.Enabled And F.mnufdtables.Enabled))
             Ui.Click("mnuChpass", "secret", "secrets")
             Assert.Equal("Sorry they were not the same.", Ui.Said.Last())
@@ -129,14 +129,14 @@ Public Class MaintenanceTests
             ' s 115*2 + e 101*3 + c 99*4 + r 114*5 + e 101*6 + t 116*7
             Assert.Equal(2917L, CLng(Db(Wd, "select pass from pwd")))
             Ui.Run(Sub() F.mnuChpass.Enabled = False)
-            TypePassword("windiets")
+            TypePassword("wdiets")
             Assert.False(Ui.Run(Function() F.mnuChpass.Enabled))
             TypePassword("secret")
             Assert.True(Ui.Run(Function() F.mnuChpass.Enabled))
         Finally
-            Ui.Click("mnuChpass", "windiets", "windiets")
+            Ui.Click("mnuChpass", "wdiets", "wdiets")
         End Try
-        Assert.Equal(4793L, CLng(Db(Wd, "select pass from pwd")))
+        Assert.Equal(2964L, CLng(Db(Wd, "select pass from pwd")))
     End Sub
 
     <Fact>
