@@ -1,0 +1,81 @@
+' Issue 12: research databases, SQL queries and food frequency questionnaires.
+Public Class ResearchTests
+    Public Sub New()
+        Ui.Start()
+    End Sub
+
+    ' Reads rows of a database file afresh: each row's fields joined by "|", rows by ";".
+    Private Shared Function Rows(ByVal file As String, ByVal sql As String) As String
+        Dim cn As New ADODB.Connection, rs As ADODB.Recordset, s As String = ""
+        cn.Open("Data Source=" & file)
+        rs = cn.Execute(sql)
+        Do While Not rs.EOF
+            For i = 0 To rs.Fields.Count - 1
+                s &= If(i > 0, "|", "") & CStr(rs.Fields(i).Value)
+            Next
+            s &= ";"
+            rs.MoveNext()
+        Loop
+        cn.Close()
+        Return s
+    End Function
+
+    ' A workspace where person 1 ate 50 g wholemeal bread and 200 g milk on day 1 and person 2
+    ' 100 g bread on day 1 and 100 g milk on day 2 (rows put in the file, then Add person, which
+    ' reopens the worksheet), made into a database with the extra nutrient Lact. Windows paths
+    ' end in a backslash name, which the code reads as the file name.
+    Private Shared Function MakeDb() As String
+        Dim dir As String = Ui.TempDir()
+        Ui.Click("mnuNewwsp", dir & "/w")
+        Dim cn As New ADODB.Connection
+        cn.Open("Data Source=" & dir & "/w.wd8")
+        cn.Execute("insert into eaten (diet, day, meal, code, anum, amt, fname) values (1,1,1,11101,1,50,'Bread'), (1,1,3,12101,3,200,'Milk'), (2,1,1,11101,1,100,'Bread'), (2,2,1,12101,3,100,'Milk')")
+        cn.Close()
+        Ui.Click("mnuAddpers")
+        Ui.Click("mnuCreate")
+        Ui.WaitFor(Function() Ui.Text("W2").Contains("Create Database"))
+        Ui.Run(Sub() Ui.Page("W2").getElementById("foodch").options(1).selected = True)
+        Ui.Click("Button2", dir & "\db")
+        Ui.WaitFor(Function() Ui.Text("W1").Contains("Day 1"))
+        Return dir & "/db.mdb"
+    End Function
+
+    <Fact>
+    Public Sub CreateDatabaseHoldsTheWorkspaceFoods()
+        Dim db As String = MakeDb()
+        Assert.Equal("0|Bread|11101|0|4|922|0;1|Milk|12101|0|15|195|4.7;", Rows(db, "select numb, food, code, q, groups, En, Lact from foods order by numb"))
+        Assert.Equal("1|1|1|0|50;1|1|3|1|200;2|1|1|0|100;2|2|1|1|100;", Rows(db, "select diets, days, meals, numb, weight from diets order by diets, days"))
+        Assert.Equal("1|Person 1;2|New person;", Rows(db, "select diets, name from person"))
+        Assert.Equal("100|;", Rows(db, "select count(*), max(quest) from quests where calc=0"))
+    End Sub
+
+    ' The texts of a page's table cells, joined by "|".
+    Private Shared Function Cells(ByVal which As String) As String
+        Return Ui.Run(Function()
+                          Dim td As Object = Ui.Page(which).getElementsByTagName("td"), s As New List(Of String)
+                          For i = 0 To td.length - 1
+                              s.Add(td(i).innerText.Trim())
+                          Next
+                          Return String.Join("|", s)
+                      End Function)
+    End Function
+
+    ' Typing SQL the way sql(i) copies an example into the box.
+    Private Shared Sub TypeSql(ByVal sql As String)
+        Ui.Run(Sub() Ui.Page("W1").getElementById("sql").value = sql)
+    End Sub
+
+    <Fact>
+    Public Sub OpenDatabaseAndRunTypedSql()
+        Dim db As String = MakeDb()
+        Ui.Click("mnuOpendb", db)
+        Ui.Click("mnuSQL")
+        Ui.WaitFor(Function() Ui.Text("W1").Contains("Structured Query"))
+        TypeSql("select diets, sum(weight*En/100) as kJ from diets, foods where diets.numb=foods.numb group by diets")
+        Ui.Click("Button2")
+        Ui.WaitFor(Function() Ui.Text("W2").Contains("kJ"))
+        Assert.Equal("diets|kJ|1|851|2|1117", Cells("W2"))
+        Ui.Click("Button2")
+        Assert.True(Ui.Run(Function() F.WebBrowser1.Visible And CStr(Ui.Field("dowhat")) = "sql"))
+    End Sub
+End Class
