@@ -78,4 +78,34 @@ Public Class ResearchTests
         Ui.Click("Button2")
         Assert.True(Ui.Run(Function() F.WebBrowser1.Visible And CStr(Ui.Field("dowhat")) = "sql"))
     End Sub
+
+    <Fact>
+    Public Sub SaveAndOpenSqlFile()
+        Dim dir As String = Ui.TempDir()
+        Ui.Click("mnuSQL")
+        Ui.WaitFor(Function() Ui.Text("W1").Contains("Structured Query"))
+        TypeSql("select food from foods")
+        Ui.Click("mnuSavesql", dir & "/q")
+        Assert.Equal("select food from foods", IO.File.ReadAllText(dir & "/q.sql").Trim())
+        TypeSql("")
+        Ui.Click("mnuOpensql", dir & "/q.sql")
+        Assert.Equal("select food from foods" & vbCrLf, Ui.Run(Function() CStr(Ui.Page("W1").getElementById("sql").value)))
+    End Sub
+
+    ' With no query page or no database open, or with SQL that is wrong, Confirm says so and stays on the page.
+    <Fact>
+    Public Sub SqlWithNoDatabaseOrWrongSqlGivesItsMessage()
+        Dim db As String = MakeDb()
+        Ui.Said.Clear()
+        Ui.Click("mnuSavesql", db & ".sql")
+        Ui.Click("mnuSQL")
+        Ui.WaitFor(Function() Ui.Text("W1").Contains("Structured Query"))
+        TypeSql("select * from foods")
+        Ui.Click("Button2")
+        Ui.Click("mnuOpendb", db)
+        TypeSql("select * form foods")
+        Ui.Click("Button2")
+        Assert.Equal({"You must open a database first.", "A database needs to be opened.", "There is something wrong with the syntax of the SQL."}, Ui.Said.Where(Function(m) Not m.Contains("File name:")))
+        Assert.Equal("sql", Ui.Run(Function() CStr(Ui.Field("dowhat"))))
+    End Sub
 End Class
