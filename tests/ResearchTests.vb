@@ -108,4 +108,40 @@ Public Class ResearchTests
         Assert.Equal({"You must open a database first.", "A database needs to be opened.", "There is something wrong with the syntax of the SQL."}, Ui.Said.Where(Function(m) Not m.Contains("File name:")))
         Assert.Equal("sql", Ui.Run(Function() CStr(Ui.Field("dowhat"))))
     End Sub
+
+    ' Design questions: what qforward, qnext and qforward do (bread into question 1, milk into
+    ' question 2), the texts typed; Question type: per day for question 2; then Portions.
+    Private Shared Sub Design(ByVal db As String)
+        Ui.Click("mnuOpendb", db)
+        Ui.Click("mnuQopen")
+        Ui.WaitFor(Function() Ui.Page("W2").getElementsByTagName("select").length = 101)
+        Ui.Run(Sub()
+                   Dim sel As Object = Ui.Page("W2").getElementsByTagName("select"), inp As Object = Ui.Page("W2").getElementsByTagName("input")
+                   sel(0).innerHTML = ""
+                   sel(1).innerHTML = "<option>Bread</option>"
+                   sel(2).innerHTML = "<option>Milk</option>"
+                   Ui.Page("W2").getElementById("now").innerHTML = "2"
+                   inp(4).value = "Bread"
+                   inp(5).value = "Milk"
+               End Sub)
+        Ui.Click("Button2")
+        Ui.Click("mnuQtype")
+        Ui.WaitFor(Function() Ui.Text("W2").Contains("Type of Question"))
+        Ui.Run(Sub()
+                   Ui.Page("W2").getElementsByTagName("input")(3).checked = False
+                   Ui.Page("W2").getElementsByTagName("input")(4).checked = True
+               End Sub)
+        Ui.Click("Button2")
+        Ui.Click("mnuPortions")
+    End Sub
+
+    <Fact>
+    Public Sub DesignQuestionsTypesAndPortions()
+        Dim db As String = MakeDb()
+        Ui.Said.Clear()
+        Design(db)
+        Assert.Contains("You can now enter data from questionnaires.", Ui.Said)
+        Assert.Equal("Bread|1;Milk|2;", Rows(db, "select food, q from foods order by numb"))
+        Assert.Equal("1|Bread|0|150|75|1|922|0;2|Milk|1|300|150|1|195|4.7;3||0|0|0|1|0|0;", Rows(db, "select numbq, quest, calc, totwt, porwt, fact, En, Lact from quests where numbq<4"))
+    End Sub
 End Class
