@@ -67,15 +67,15 @@ Partial Friend Class frmMain
 					Case 0
 						c = 0
 						Do While Not rs6.EOF
-							' bors 0, 1 and 2 scale by 1, 0.67 and 1.33; any other value keeps
-							' whatever mult held before.
+							' bors 0, 1 and 2 (small, medium, large) scale by 0.7, 1 and 1.3, as the
+							' web questionnaire does; any other value keeps whatever mult held before.
 							Select Case rs6.Fields(1).Value
 								Case 0
-									mult = 1
+									mult = 0.7
 								Case 1
-									mult = 0.67
+									mult = 1
 								Case 2
-									mult = 1.33
+									mult = 1.3
 							End Select
 							Select Case rs6.Fields(0).Value
 								Case "M"
@@ -102,11 +102,11 @@ Partial Friend Class frmMain
 						Do While Not rs6.EOF
 							Select Case rs6.Fields(1).Value
 								Case 0
-									mult = 1
+									mult = 0.7
 								Case 1
-									mult = 0.67
+									mult = 1
 								Case 2
-									mult = 1.33
+									mult = 1.3
 							End Select
 							c = c + Val(rs6.Fields(0).Value) * mult * 7
 							rs6.MoveNext()
@@ -185,11 +185,11 @@ Partial Friend Class frmMain
                         Case 0
                             Select Case rs6.Fields(1).Value
                                 Case 0
-                                    mult = 1
+                                    mult = 0.7
                                 Case 1
-                                    mult = 0.67
+                                    mult = 1
                                 Case 2
-                                    mult = 1.33
+                                    mult = 1.3
                             End Select
                             Select Case rs6.Fields(0).Value
                                 Case "M"
@@ -205,11 +205,11 @@ Partial Friend Class frmMain
                         Case 1
                             Select Case rs6.Fields(1).Value
                                 Case 0
-                                    mult = 1
+                                    mult = 0.7
                                 Case 1
-                                    mult = 0.67
+                                    mult = 1
                                 Case 2
-                                    mult = 1.33
+                                    mult = 1.3
                             End Select
                             w = Val(rs6.Fields(0).Value) * mult * 7
                             w = w * rs6.Fields(5).Value
@@ -217,7 +217,7 @@ Partial Friend Class frmMain
                             w = Val(rs6.Fields(0).Value)
                     End Select
                     For b = 8 To c
-                        ' For example, freq F, bors 0 and field 5 = 100 give w = 50, so a column
+                        ' For example, freq F, bors 1 and field 5 = 100 give w = 50, so a column
                         ' value of 200 adds 50*200/700 ≈ 14.29.
                         x(b) = x(b) + w * rs6.Fields(b).Value / 700
                     Next b
