@@ -144,4 +144,78 @@ Public Class ResearchTests
         Assert.Equal("Bread|1;Milk|2;", Rows(db, "select food, q from foods order by numb"))
         Assert.Equal("1|Bread|0|150|75|1|922|0;2|Milk|1|300|150|1|195|4.7;3||0|0|0|1|0|0;", Rows(db, "select numbq, quest, calc, totwt, porwt, fact, En, Lact from quests where numbq<4"))
     End Sub
+
+    ' Checks radio i of the group named name on the questionnaire page, as a click does.
+    Private Shared Sub Tick(ByVal name As String, ByVal i As Integer)
+        Ui.Run(Sub()
+                   Dim group As Object = Ui.Page("W2").getElementsByName(name)
+                   For k = 0 To group.length - 1
+                       group(k).checked = (k = i)
+                   Next
+               End Sub)
+    End Sub
+
+    Private Shared Sub WaitForQuestionnaire(ByVal number As String)
+        Ui.WaitFor(Function() Ui.Text("W2").Contains("Enter Questionnaire Data") AndAlso CStr(Ui.Page("W2").getElementById("person").value) = number)
+    End Sub
+
+    ' Person 1: bread 3 times a week, large; milk 2 a day, small. Person 2: bread monthly (M),
+    ' medium; milk never.
+    Private Shared Sub EnterTwo()
+        Ui.Click("mnuEntquest")
+        WaitForQuestionnaire("1")
+        Tick("1", 5)
+        Tick("S1", 2)
+        Tick("2", 2)
+        Tick("S2", 0)
+        Ui.Click("Button2", "Yes")
+        WaitForQuestionnaire("2")
+        Tick("1", 1)
+        Ui.Click("Button2", "No")
+    End Sub
+
+    <Fact>
+    Public Sub EnterAndEditQuestionnaires()
+        Dim db As String = MakeDb()
+        Design(db)
+        EnterTwo()
+        Assert.Equal("1|1|3|2;1|2|2|0;1|3|N|1;2|1|M|1;2|2|N|1;2|3|N|1;", Rows(db, "select person, qn, freq, bors from people where qn<4 and person<3 order by person, qn"))
+        ' Edit: typing number 1 brings back its answers.
+        Ui.Click("mnuEntquest")
+        WaitForQuestionnaire("3")
+        Ui.Run(Sub() Ui.Page("W2").getElementById("person").value = "1")
+        Ui.Click("Button2")
+        WaitForQuestionnaire("1")
+        Assert.True(Ui.Run(Function() Ui.Page("W2").getElementsByName("1")(5).checked And Ui.Page("W2").getElementsByName("S1")(2).checked And Ui.Page("W2").getElementsByName("2")(2).checked))
+        Ui.Click("Button2", "No")
+        Assert.Equal("1|1|3|2;1|2|2|0;1|3|N|1;", Rows(db, "select person, qn, freq, bors from people where qn<4 and person=1"))
+    End Sub
+
+    <Fact>
+    Public Sub CalibrateQuestionnaires()
+        Dim db As String = MakeDb()
+        Design(db)
+        EnterTwo()
+        ' Calibrate: factor = weighed total x 2 people x 7 / (weekly uses x 3 diet-days x portion):
+        ' bread 150*2*7 / ((3*1.3 + 0.25*1) * 3 * 75) = 2.249; milk 300*2*7 / (2*7*0.7 * 3 * 150) = 0.952.
+        Ui.Said.Clear()
+        Ui.Click("mnuCalib")
+        Assert.Equal({"Calibration complete."}, Ui.Said)
+        Assert.Equal("2.249;0.952;1;", Rows(db, "select round(fact, 3) from quests where numbq<4"))
+    End Sub
+
+    ' Analyse: per person and nutrient, the sum over questions of uses a week x size x portion
+    ' x value per 100 g / 700. Person 1 energy: 3*1.3*75*922/700 + 2*7*0.7*150*195/700 = 794.76,
+    ' lactose 2*7*0.7*150*4.7/700 = 9.87; person 2 energy 0.25*75*922/700 = 24.7.
+    <Fact>
+    Public Sub AnalyseQuestionnaires()
+        Dim db As String = MakeDb()
+        Design(db)
+        EnterTwo()
+        Ui.Click("mnuAnalquest")
+        Ui.WaitFor(Function() Cells("W2").StartsWith("En|"))
+        Dim c() As String = Cells("W2").Split("|"c)
+        Assert.Equal(3 * 43, c.Length)
+        Assert.Equal({"Lact", "794.76", "9.87", "24.7"}, {c(42), c(43), c(85), c(86)})
+    End Sub
 End Class
