@@ -218,4 +218,18 @@ Public Class ResearchTests
         Assert.Equal(3 * 43, c.Length)
         Assert.Equal({"Lact", "794.76", "9.87", "24.7"}, {c(42), c(43), c(85), c(86)})
     End Sub
+
+    ' The web questionnaire: a page whose script holds each question's name, type, portion
+    ' (porwt x fact) and values per 100 g, shown in WebBrowser2.
+    <Fact>
+    Public Sub WebQuestionnaire()
+        Dim db As String = MakeDb()
+        Design(db)
+        Ui.Click("mnuWebquest", IO.Path.GetDirectoryName(db) & "/web")
+        Ui.WaitFor(Function() Ui.Text("W2").Contains("FOOD FREQUENCY QUESTIONNAIRE"))
+        Dim page As String = IO.File.ReadAllText(IO.Path.GetDirectoryName(db) & "/web.htm")
+        For Each s In {"q[0]='Bread'", "typ[0]='0'", "por[0]='75'", "nut[1][0]=922", "q[1]='Milk'", "typ[1]='1'", "por[1]='150'", "nut[1][1]=195", "nn[1]='En';", "uni[1]='kJ';", "n=100"}
+            Assert.Contains(s, page)
+        Next
+    End Sub
 End Class
