@@ -232,4 +232,22 @@ Public Class ResearchTests
             Assert.Contains(s, page)
         Next
     End Sub
+
+    ' With energy as nutrient 1 of Advanced find: bread 150 g x 922 / 100 = 1383 kJ, milk
+    ' 300 g x 195 / 100 = 585 kJ; by group (15 milk, 4 bread) and person: 390, 461 and 195, 922.
+    <Fact>
+    Public Sub FoodsInOrderAndFoodGroupAnalysis()
+        Dim db As String = MakeDb()
+        Ui.Click("mnuOpendb", db)
+        Ui.Click("mnuAdfind")
+        Ui.WaitFor(Function() Ui.Text("W2").Contains("Advanced find"))
+        Ui.Run(Sub() Ui.Page("W2").getElementById("n1").selectedIndex = 1)
+        Ui.Click("Button2")
+        Ui.Click("mnuFinord")
+        Ui.WaitFor(Function() Cells("W2").StartsWith("Food|"))
+        Assert.Equal("Food|En (kJ)|Bread|1383|Milk|585", Cells("W2"))
+        Ui.Click("mnuFGA")
+        Ui.WaitFor(Function() Cells("W2").StartsWith("15|"))
+        Assert.Equal("15|4|390|461|195|922", Cells("W2"))
+    End Sub
 End Class
