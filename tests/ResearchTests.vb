@@ -22,11 +22,11 @@ Public Class ResearchTests
 
     ' A workspace where person 1 ate 50 g wholemeal bread and 200 g milk on day 1 and person 2
     ' 100 g bread on day 1 and 100 g milk on day 2 (rows put in the file, then Add person, which
-    ' reopens the worksheet), made into a database with the extra nutrient Lact. Windows paths
-    ' end in a backslash name, which the code reads as the file name.
+    ' reopens the worksheet), made into a database with the extra nutrient Lact. The names are
+    ' typed after a backslash, where the code looks for the file name as in a Windows path.
     Private Shared Function MakeDb() As String
         Dim dir As String = Ui.TempDir()
-        Ui.Click("mnuNewwsp", dir & "/w")
+        Ui.Click("mnuNewwsp", dir & "\w")
         Dim cn As New ADODB.Connection
         cn.Open("Data Source=" & dir & "/w.wd8")
         cn.Execute("insert into eaten (diet, day, meal, code, anum, amt, fname) values (1,1,1,11101,1,50,'Bread'), (1,1,3,12101,3,200,'Milk'), (2,1,1,11101,1,100,'Bread'), (2,2,1,12101,3,100,'Milk')")
@@ -180,9 +180,13 @@ Public Class ResearchTests
         Design(db)
         EnterTwo()
         Assert.Equal("1|1|3|2;1|2|2|0;1|3|N|1;2|1|M|1;2|2|N|1;2|3|N|1;", Rows(db, "select person, qn, freq, bors from people where qn<4 and person<3 order by person, qn"))
-        ' Edit: typing number 1 brings back its answers.
+        ' Edit: a number never entered is refused; typing number 1 brings back its answers.
         Ui.Click("mnuEntquest")
         WaitForQuestionnaire("3")
+        Ui.Run(Sub() Ui.Page("W2").getElementById("person").value = "9")
+        Ui.Said.Clear()
+        Ui.Click("Button2")
+        Assert.Equal({"There is no such questionnaire."}, Ui.Said)
         Ui.Run(Sub() Ui.Page("W2").getElementById("person").value = "1")
         Ui.Click("Button2")
         WaitForQuestionnaire("1")
@@ -249,5 +253,29 @@ Public Class ResearchTests
         Ui.Click("mnuFGA")
         Ui.WaitFor(Function() Cells("W2").StartsWith("15|"))
         Assert.Equal("15|4|390|461|195|922", Cells("W2"))
+    End Sub
+
+    ' Create database from a workspace without foods or under the workspace's name, and the
+    ' research menus with no database open (Create database closes it), say what is missing.
+    <Fact>
+    Public Sub ResearchMenusSayWhatIsMissing()
+        Dim dir As String = IO.Path.GetDirectoryName(MakeDb())
+        Ui.Said.Clear()
+        For Each menu In {"mnuQopen", "mnuQtype", "mnuPortions", "mnuEntquest", "mnuCalib", "mnuAnalquest", "mnuFinord", "mnuFGA"}
+            Ui.Click(menu)
+        Next
+        Ui.Click("mnuWebquest", dir & "/web")
+        Ui.Click("mnuCreate")
+        Ui.WaitFor(Function() Ui.Text("W2").Contains("Create Database"))
+        Ui.Click("Button2", dir & "\w")
+        Ui.Click("mnuNewwsp", dir & "/empty")
+        Ui.Click("mnuCreate")
+        Ui.WaitFor(Function() Ui.Text("W2").Contains("Create Database"))
+        Ui.Click("Button2")
+        Dim opened As String = "A database needs to be opened", designed As String = opened & " and a questionnaire designed first.", entered As String = opened & ", a questionnaire designed and data entered first."
+        Assert.Equal({opened & ".", opened & ".", designed, designed, entered, entered,
+                      opened & ", a nutrient set in Advanced Find and the nutrient needs to be present in the database.",
+                      "You must set nutrient 1 from Advanced find first.", entered.TrimEnd("."c) & " or there is a file problem.",
+                      "You can not use the same name as the workspace.", "You must have a worksheet open."}, Ui.Said.Where(Function(m) Not m.Contains("File name:")))
     End Sub
 End Class
