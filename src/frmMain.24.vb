@@ -190,6 +190,8 @@ Partial Friend Class frmMain
                 Print(2, WebBrowser1.Document.DomDocument.getElementById("sql").value)
                 FileClose(2)
             Catch ex As Exception
+                ' The file opened before the failing read is closed, so later saves can use number 2.
+                FileClose(2)
                 ' An error text containing "variable" is reported as a missing database, because
                 ' the 'sql' textarea only exists once the query page has loaded.
                 If InStr(ex.Message, "variable") > 0 Then

@@ -92,12 +92,11 @@ Public Class ResearchTests
         Assert.Equal("select food from foods" & vbCrLf, Ui.Run(Function() CStr(Ui.Page("W1").getElementById("sql").value)))
     End Sub
 
-    ' With no query page or no database open, or with SQL that is wrong, Confirm says so and stays on the page.
+    ' With no database open, or with SQL that is wrong, Confirm says so and stays on the page.
     <Fact>
     Public Sub SqlWithNoDatabaseOrWrongSqlGivesItsMessage()
         Dim db As String = MakeDb()
         Ui.Said.Clear()
-        Ui.Click("mnuSavesql", db & ".sql")
         Ui.Click("mnuSQL")
         Ui.WaitFor(Function() Ui.Text("W1").Contains("Structured Query"))
         TypeSql("select * from foods")
@@ -105,7 +104,7 @@ Public Class ResearchTests
         Ui.Click("mnuOpendb", db)
         TypeSql("select * form foods")
         Ui.Click("Button2")
-        Assert.Equal({"You must open a database first.", "A database needs to be opened.", "There is something wrong with the syntax of the SQL."}, Ui.Said.Where(Function(m) Not m.Contains("File name:")))
+        Assert.Equal({"A database needs to be opened.", "There is something wrong with the syntax of the SQL."}, Ui.Said.Where(Function(m) Not m.Contains("File name:")))
         Assert.Equal("sql", Ui.Run(Function() CStr(Ui.Field("dowhat"))))
     End Sub
 
@@ -229,6 +228,10 @@ Public Class ResearchTests
     Public Sub WebQuestionnaire()
         Dim db As String = MakeDb()
         Design(db)
+        ' Save SQL file with no query page on screen says so, and leaves no file open.
+        Ui.Said.Clear()
+        Ui.Click("mnuSavesql", db & ".sql")
+        Assert.Contains("You must open a database first.", Ui.Said)
         Ui.Click("mnuWebquest", IO.Path.GetDirectoryName(db) & "/web")
         Ui.WaitFor(Function() Ui.Text("W2").Contains("FOOD FREQUENCY QUESTIONNAIRE"))
         Dim page As String = IO.File.ReadAllText(IO.Path.GetDirectoryName(db) & "/web.htm")
