@@ -69,11 +69,11 @@ Partial Friend Class frmMain
 		temp1 = ""
 		If SaveFileDialog1.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
 			
-			' A last dot that lies before the last backslash belongs to a folder name, so the name
+			' A last dot that lies before the last backslash (or slash) belongs to a folder name, so the name
 			' counts as having no extension and .mdb is appended, e.g. C:\a.b\diet becomes
 			' C:\a.b\diet.mdb; otherwise the extension is replaced.
 			pe = InStrRev(SaveFileDialog1.FileName, ".", , CompareMethod.Text)
-			If pe < InStrRev(SaveFileDialog1.FileName, "\") Then
+			If pe < Math.Max(InStrRev(SaveFileDialog1.FileName, "\"), InStrRev(SaveFileDialog1.FileName, "/")) Then
 				pe = 0
 			End If
 			
@@ -89,7 +89,7 @@ Partial Friend Class frmMain
 			' with the last four characters dropped; Option Compare Text makes the match
 			' case-insensitive.
 			For a = Len(Text) To 1 Step -1
-				If Mid(Text, a, 1) = "\" Then
+				If Mid(Text, a, 1) = "\" Or Mid(Text, a, 1) = "/" Then
 					temp2 = Mid(Text, a + 1, Len(Text) - a - 4)
 					Exit For
 				End If
@@ -97,7 +97,7 @@ Partial Friend Class frmMain
 			
 			
 			For a = Len(SaveFileDialog1.FileName) To 1 Step -1
-				If Mid(SaveFileDialog1.FileName, a, 1) = "\" Then
+				If Mid(SaveFileDialog1.FileName, a, 1) = "\" Or Mid(SaveFileDialog1.FileName, a, 1) = "/" Then
 					temp1 = Mid(SaveFileDialog1.FileName, a + 1, Len(SaveFileDialog1.FileName) - a - 4)
 					Exit For
 				End If

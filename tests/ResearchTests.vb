@@ -22,11 +22,10 @@ Public Class ResearchTests
 
     ' A workspace where person 1 ate 50 g wholemeal bread and 200 g milk on day 1 and person 2
     ' 100 g bread on day 1 and 100 g milk on day 2 (rows put in the file, then Add person, which
-    ' reopens the worksheet), made into a database with the extra nutrient Lact. The names are
-    ' typed after a backslash, where the code looks for the file name as in a Windows path.
+    ' reopens the worksheet), made into a database with the extra nutrient Lact.
     Private Shared Function MakeDb() As String
         Dim dir As String = Ui.TempDir()
-        Ui.Click("mnuNewwsp", dir & "\w")
+        Ui.Click("mnuNewwsp", dir & "/w")
         Dim cn As New ADODB.Connection
         cn.Open("Data Source=" & dir & "/w.wd8")
         cn.Execute("insert into eaten (diet, day, meal, code, anum, amt, fname) values (1,1,1,11101,1,50,'Bread'), (1,1,3,12101,3,200,'Milk'), (2,1,1,11101,1,100,'Bread'), (2,2,1,12101,3,100,'Milk')")
@@ -35,7 +34,7 @@ Public Class ResearchTests
         Ui.Click("mnuCreate")
         Ui.WaitFor(Function() Ui.Text("W2").Contains("Create Database"))
         Ui.Run(Sub() Ui.Page("W2").getElementById("foodch").options(1).selected = True)
-        Ui.Click("Button2", dir & "\db")
+        Ui.Click("Button2", dir & "/db")
         Ui.WaitFor(Function() Ui.Text("W1").Contains("Day 1"))
         Return dir & "/db.mdb"
     End Function
@@ -270,7 +269,7 @@ Public Class ResearchTests
         Ui.Click("mnuWebquest", dir & "/web")
         Ui.Click("mnuCreate")
         Ui.WaitFor(Function() Ui.Text("W2").Contains("Create Database"))
-        Ui.Click("Button2", dir & "\w")
+        Ui.Click("Button2", dir & "/w")
         Ui.Click("mnuNewwsp", dir & "/empty")
         Ui.Click("mnuCreate")
         Ui.WaitFor(Function() Ui.Text("W2").Contains("Create Database"))
