@@ -4,19 +4,6 @@ Public Class ActivityTests
         Ui.Start()
     End Sub
 
-    ' Runs SQL on a workspace file through its own connection; a select gives its first value.
-    Private Shared Function Sql(ByVal ws As String, ByVal text As String) As Object
-        Dim c As New ADODB.Connection
-        c.Open("Data Source=" & ws & ".wd8")
-        Try
-            Dim rs = c.Execute(text)
-            If text.StartsWith("select") Then Return rs.Fields(0).Value
-            Return Nothing
-        Finally
-            c.Close()
-        End Try
-    End Function
-
     ' A new (custom) workspace, shown at its worksheet.
     Private Shared Function NewWorkspace(Optional ByVal custom As Boolean = False) As String
         Dim ws As String = Ui.TempDir() & "/a"
@@ -50,9 +37,9 @@ Public Class ActivityTests
     Public Sub DiarySavedByConfirmAndShownBack()
         Dim ws = NewWorkspace()
         Diary(192, 8)
-        Assert.Equal(288L, CLng(Sql(ws, "select count(*) from acts where diet=1 and day=1")))
-        Assert.Equal(96L * 8 + 192, CLng(Sql(ws, "select sum(level) from acts where diet=1 and day=1")))
-        Assert.Equal(8L, CLng(Sql(ws, "select level from acts where mins=192")))
+        Assert.Equal(288L, CLng(Db(ws & ".wd8", "select count(*) from acts where diet=1 and day=1")))
+        Assert.Equal(96L * 8 + 192, CLng(Db(ws & ".wd8", "select sum(level) from acts where diet=1 and day=1")))
+        Assert.Equal(8L, CLng(Db(ws & ".wd8", "select level from acts where mins=192")))
         Show("mnuAct", "Activity Diary Day 1")
         Assert.Equal("1", Ui.Run(Function() CStr(Ui.Page("W2").getElementsByTagName("SPAN")(191).innerHTML)))
         Assert.Equal("8", Ui.Run(Function() CStr(Ui.Page("W2").getElementsByTagName("SPAN")(192).innerHTML)))
@@ -66,8 +53,8 @@ Public Class ActivityTests
         Ui.Run(Sub() Ui.Page("W2").getElementById("5").style.height = "24px")
         Ui.Click("Button2")
         Ui.WaitFor(Function() Ui.F.WebBrowser1.Visible)
-        Assert.Equal(96L, CLng(Sql(ws, "select count(*) from acts where diet=1 and day=1")))
-        Assert.Equal(95L * 10 + 24, CLng(Sql(ws, "select sum(level) from acts where diet=1 and day=1")))
+        Assert.Equal(96L, CLng(Db(ws & ".wd8", "select count(*) from acts where diet=1 and day=1")))
+        Assert.Equal(95L * 10 + 24, CLng(Db(ws & ".wd8", "select sum(level) from acts where diet=1 and day=1")))
         Show("mnuAct", "Select Activities for Day 1")
         Assert.Equal(24.0, Ui.Run(Function() Val(Ui.Page("W2").getElementById("5").style.height)))
         Assert.Equal(10.0, Ui.Run(Function() Val(Ui.Page("W2").getElementById("6").style.height)))
@@ -84,14 +71,14 @@ Public Class ActivityTests
         Ui.Click("mnuAddpers")
         Ui.Click("mnuActopen", file & ".act")
         Assert.Contains("Number of days activity diary entered = 1", Ui.Said)
-        Assert.Equal(288L, CLng(Sql(ws, "select count(*) from acts a, acts b where a.diet=1 and b.diet=2 and b.day=1 and a.mins=b.mins and a.level=b.level")))
-        Assert.Equal(88L * 5 + 200, CLng(Sql(ws, "select sum(level) from acts where diet=2")))
+        Assert.Equal(288L, CLng(Db(ws & ".wd8", "select count(*) from acts a, acts b where a.diet=1 and b.diet=2 and b.day=1 and a.mins=b.mins and a.level=b.level")))
+        Assert.Equal(88L * 5 + 200, CLng(Db(ws & ".wd8", "select sum(level) from acts where diet=2")))
     End Sub
 
     <Fact>
     Public Sub AnalysisGivesEnergyByLevelBmrPalAndRequirement()
         Dim ws = NewWorkspace()
-        Sql(ws, "update person set age=40, sex='F', wt=60 where diet=1")
+        Db(ws & ".wd8", "update person set age=40, sex='F', wt=60 where diet=1")
         Diary(144, 4)
         Show("mnuActanal", "Energy requirement")
         Dim t As String = Ui.Text("W2")
@@ -110,14 +97,14 @@ Public Class ActivityTests
     <Fact>
     Public Sub ChildDiaryAndAnalysisRefusedUnderTenAndWithoutActivities()
         Dim ws = NewWorkspace()
-        Sql(ws, "update person set age=9 where diet=1")
+        Db(ws & ".wd8", "update person set age=9 where diet=1")
         ' Under 19 the diary's levels are described without work examples.
         Show("mnuAct", "playing an instrument")
         Assert.DoesNotContain("laboratory work", Ui.Text("W2"))
         Ui.Said.Clear()
         Ui.Click("mnuActanal")
         Assert.Contains("BMR can not be calculated for ages below 10 and hence the analysis is impossible.", Ui.Said)
-        Sql(ws, "update person set age=40 where diet=1")
+        Db(ws & ".wd8", "update person set age=40 where diet=1")
         Ui.Click("mnuActanal")
         Assert.Contains("There are no activities.", Ui.Said)
     End Sub
@@ -126,7 +113,7 @@ Public Class ActivityTests
     Public Sub CustomAnalysisGivesHourlyRequirementIntakeAndBalance()
         Dim ws = NewWorkspace(True)
         ' 50 g of wholemeal bread (922 kJ per 100 g) at 01:30, in the hour to 2.
-        Sql(ws, "insert into eaten (diet, day, meal, code, anum, amt, fname) values (1, 1, 130, 11101, 1, 50, 'Bread')")
+        Db(ws & ".wd8", "insert into eaten (diet, day, meal, code, anum, amt, fname) values (1, 1, 130, 11101, 1, 50, 'Bread')")
         Show("mnuAct", "Select Activities for Day 1")
         Ui.Run(Sub() Ui.Page("W2").getElementById("5").style.height = "24px")
         Ui.Click("Button2")

@@ -33,21 +33,6 @@ Public Class AnalysisTests
         Workspace("1 1 11101 100", "1 1 12101 200", "1 3 12201 40", "2 1 14102 150")
     End Sub
 
-    ' Person 1 chosen with Find a person, which loads the DRVs of the group (men 19-50 years).
-    Private Shared Sub FindPerson()
-        Show("mnuFindpers")
-        Ui.Run(Sub() Ui.Page("W2").getElementById("foodch").selectedIndex = 0)
-        Ui.WaitFor(Function() CStr(Ui.Field("dowhat")) = "list")
-    End Sub
-
-    ' Clicks and waits for the page the click loads into W2; returns its text.
-    Private Shared Function Show(ByVal name As String, ParamArray answers() As String) As String
-        Dim old As Object = Ui.Run(Function() Ui.F.WebBrowser2.Document)
-        Ui.Click(name, answers)
-        Ui.WaitFor(Function() Ui.F.WebBrowser2.Document IsNot old)
-        Return Ui.Text("W2")
-    End Function
-
     Private Shared Function Html() As String
         Return Ui.Run(Function() CStr(Ui.Page("W2").body.innerHTML))
     End Function

@@ -26,21 +26,6 @@ Public Class EasyQuizTests
         c.Close()
     End Sub
 
-    ' Clicks a menu item and waits for the new page in WebBrowser2.
-    Private Shared Sub Show(ByVal menu As String, ByVal ParamArray replies() As String)
-        Dim old As Object = Ui.Run(Function() F.WebBrowser2.Document)
-        Ui.Click(menu, replies)
-        Ui.WaitFor(Function() F.WebBrowser2.Document IsNot old)
-    End Sub
-
-    ' Find a person: choosing person 1 loads the DRVs of the person's group.
-    Private Shared Sub FindPerson()
-        Show("mnuFindpers")
-        Ui.WaitFor(Function() F.Timer1.Enabled)
-        Ui.Run(Sub() Ui.Page("W2").f.foodch.selectedIndex = 0)
-        Ui.WaitFor(Function() CStr(Ui.Field("dowhat")) = "list")
-    End Sub
-
     Private Shared Function Num(ByVal page As String, ByVal name As String) As Double
         Dim m = Regex.Match(page, Regex.Escape(name) & "=([-0-9.E+]+);")
         Assert.True(m.Success, name & " not in page")

@@ -34,18 +34,6 @@ Public Class MaintenanceTests
                End Sub)
     End Sub
 
-    ' Runs SQL on a database file through a fresh connection; gives the first value of a select.
-    Private Shared Function Db(ByVal file As String, ByVal sql As String) As Object
-        Dim cn As New ADODB.Connection
-        cn.Open("Data Source=" & file)
-        Try
-            Dim rs = cn.Execute(sql)
-            Return If(sql.StartsWith("select") AndAlso Not rs.EOF, rs.Fields(0).Value, Nothing)
-        Finally
-            cn.Close()
-        End Try
-    End Function
-
     ' Record (anum-1)*63 + nutrient of windiets.wdn as its warn character and value.
     Private Shared Function Wdn(ByVal anum As Integer, ByVal nutrient As Integer) As String
         Using s As New IO.FileStream(P & "/windiets.wdn", IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite)

@@ -19,19 +19,6 @@ Public Class RecipeTests
         Ui.Click("mnuExrecip")
     End Sub
 
-    ' The first field of the first row of a query on a workspace or recipe file (Nothing if none).
-    Private Shared Function Db(ByVal file As String, ByVal sql As String) As Object
-        Dim cn As New ADODB.Connection
-        cn.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & file)
-        Try
-            Dim rs = cn.Execute(sql)
-            If Not sql.StartsWith("select") OrElse rs.EOF Then Return Nothing
-            Return rs.Fields(0).Value
-        Finally
-            cn.Close()
-        End Try
-    End Function
-
     ' Blanks both pages, so that a wait sees only the page that the next step loads.
     Private Shared Sub Clear()
         Ui.Run(Sub()

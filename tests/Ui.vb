@@ -94,6 +94,34 @@ Friend Module Ui
         GetType(Project1.frmMain).GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.IgnoreCase).SetValue(F, value)
     End Sub
 
+    ' Runs SQL on a database file through its own connection; a select gives its first value.
+    Public Function Db(ByVal file As String, ByVal sql As String) As Object
+        Dim cn As New ADODB.Connection
+        cn.Open("Data Source=" & file)
+        Try
+            Dim rs = cn.Execute(sql)
+            Return If(sql.StartsWith("select") AndAlso Not rs.EOF, rs.Fields(0).Value, Nothing)
+        Finally
+            cn.Close()
+        End Try
+    End Function
+
+    ' Clicks and waits for the page the click loads into WebBrowser2; gives its text.
+    Public Function Show(ByVal name As String, ParamArray answers() As String) As String
+        Dim old As Object = Run(Function() F.WebBrowser2.Document)
+        Click(name, answers)
+        WaitFor(Function() F.WebBrowser2.Document IsNot old)
+        Return Text("W2")
+    End Function
+
+    ' Find a person: choosing the first person loads the DRVs of the person's group.
+    Public Sub FindPerson()
+        Show("mnuFindpers")
+        WaitFor(Function() F.Timer1.Enabled)
+        Run(Sub() Page("W2").f.foodch.selectedIndex = 0)
+        WaitFor(Function() CStr(Field("dowhat")) = "list")
+    End Sub
+
     ' A fresh folder for a test's files.
     Public Function TempDir() As String
         Dim d As String = IO.Path.Combine(IO.Path.GetTempPath(), "wdtest" & Guid.NewGuid().ToString("N").Substring(0, 8))

@@ -9,19 +9,6 @@ Public Class WorkspaceTests
         Ui.Start()
     End Sub
 
-    ' The first field of the first row of a query on a workspace file (Nothing if none).
-    Private Shared Function Db(ByVal file As String, ByVal sql As String) As Object
-        Dim cn As New ADODB.Connection
-        cn.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & file)
-        Try
-            Dim rs = cn.Execute(sql)
-            If Not sql.StartsWith("select") OrElse rs.EOF Then Return Nothing
-            Return rs.Fields(0).Value
-        Finally
-            cn.Close()
-        End Try
-    End Function
-
     ' A new (or new custom) workspace in a fresh folder, its empty worksheet shown. Timer1 is
     ' stopped first: left on by an earlier test's list page in WebBrowser2, it would read that
     ' page's selection as the pick of the next list (customday, findperson) before it loads.
