@@ -241,16 +241,141 @@ INSERT INTO dieting VALUES ('<TABLE CELLSPACING=0 WIDTH=90% ALIGN=CENTER STYLE="
 </TABLE><SPAN ID="chg" STYLE="visibility:hidden"></SPAN>');
 
 -- Password for the Password menu: the number sum(Asc(char i) * (i + 1)), i from 1, of the
--- password; 4793 is "windiets".
+-- password; 2964 is "wdiets".
 CREATE TABLE pwd (pass INTEGER);
-INSERT INTO pwd VALUES (4793);
+INSERT INTO pwd VALUES (2964);
 
--- Page templates read by row position (13.vb): webdiets (Easy screen) needs at least 1932
--- rows, quiz 1346. Placeholder empty lines of the right count until their text is written.
-CREATE TABLE webdiets (line TEXT);
-INSERT INTO webdiets SELECT '' FROM (WITH RECURSIVE k(i) AS (SELECT 1 UNION ALL SELECT i + 1 FROM k WHERE i < 1932) SELECT i FROM k);
-CREATE TABLE quiz (line TEXT);
-INSERT INTO quiz SELECT '' FROM (WITH RECURSIVE k(i) AS (SELECT 1 UNION ALL SELECT i + 1 FROM k WHERE i < 1346) SELECT i FROM k);
+-- Page templates read by row position (13.vb), in id order. webdiets (Easy screen): rows 1-12
+-- the head, 13-25 the face pictures (replaced by full paths on the standard screen), 26-40 the
+-- rest of the head, 41-1888 the foods of the standard screen (replaced by the day's foods when
+-- saved), 1889-1931 the person groups, 1932 the face sensitivities (replaced by the workspace's),
+-- then the page script and body. quiz: rows 1-27 the head, 28-1237 the foods of the standard quiz
+-- and its start of quiz() (replaced by the meal's foods when saved), 1238-1346 the rest of
+-- quiz() and the body. Rows without text are empty lines.
+CREATE TABLE webdiets (id INTEGER PRIMARY KEY, line TEXT);
+INSERT INTO webdiets VALUES
+ (1, '<HTML><HEAD><TITLE>Easy screen</TITLE>'),
+ (2, '<META HTTP-EQUIV="Content-Type" CONTENT="text/html; charset=windows-1252">'),
+ (3, '<SCRIPT TYPE="text/javascript">'),
+ (4, '// Easy screen. d[i] is a food, en[i] its energy (kJ), fa[i] fat, sf[i] saturates, sg[i] sugars (NMES) and df[i] fibre (NSP) in g per 100 g, por[i] its portion (g);'),
+ (5, '// meal[m][k] = i makes food i the k-th food of meal m (0 the foods of the standard screen, 1 to 6 the meals of the day).'),
+ (6, 'd=new Array();en=new Array();fa=new Array();sf=new Array();sg=new Array();df=new Array();por=new Array();'),
+ (7, 'meal=new Array();for(m=0;m<7;m++)meal[m]=new Array();'),
+ (8, 'mname=new Array("Foods","Breakfast","Mid-morning","Lunch","Mid-afternoon","Evening meal","Late evening");'),
+ (9, 'grp=new Array();ear=new Array();defgrp=8;'),
+ (10, '// face[0] to face[5]: no fault up to five faults; face[6]: too little energy to judge.'),
+ (11, 'face=new Array();'),
+ (12, 'face[0]=new Image();'),
+ (13, 'face[0].src="face-1.gif";'),
+ (14, 'face[1]=new Image();'),
+ (15, 'face[1].src="face-2.gif";'),
+ (16, 'face[2]=new Image();'),
+ (17, 'face[2].src="face-3.gif";'),
+ (18, 'face[3]=new Image();'),
+ (19, 'face[3].src="face-4.gif";'),
+ (20, 'face[4]=new Image();'),
+ (21, 'face[4].src="face-5.gif";'),
+ (22, 'face[5]=new Image();'),
+ (23, 'face[5].src="face-6.gif";'),
+ (24, 'face[6]=new Image();'),
+ (25, 'face[6].src="face-0.gif";'),
+ (41, 'd[0]="Bread, wholemeal";en[0]=922;fa[0]=2.5;sf[0]=0.5;sg[0]=2.8;df[0]=5;por[0]=36;meal[0][0]=0;'),
+ (42, 'd[1]="Bread, white";en[1]=931;fa[1]=1.6;sf[1]=0.4;sg[1]=2.6;df[1]=1.5;por[1]=36;meal[0][1]=1;'),
+ (43, 'd[2]="Milk, semi-skimmed, pasteurised";en[2]=195;fa[2]=1.7;sf[2]=1.1;sg[2]=0;df[2]=0;por[2]=200;meal[0][2]=2;'),
+ (44, 'd[3]="Cheese, Cheddar";en[3]=1708;fa[3]=34.4;sf[3]=21.7;sg[3]=0;df[3]=0;por[3]=40;meal[0][3]=3;'),
+ (45, 'd[4]="Eggs, chicken, whole, raw";en[4]=612;fa[4]=10.8;sf[4]=3.1;sg[4]=0;df[4]=0;por[4]=50;meal[0][4]=4;'),
+ (46, 'd[5]="Potatoes, old, raw";en[5]=318;fa[5]=0.2;sf[5]=0;sg[5]=0;df[5]=1.3;por[5]=175;meal[0][5]=5;'),
+ (47, 'd[6]="Chips, homemade, fried in sunflower oil";en[6]=796;fa[6]=6.7;sf[6]=0.8;sg[6]=0;df[6]=2.2;por[6]=165;meal[0][6]=6;'),
+ (48, 'd[7]="Carrots, old, raw";en[7]=146;fa[7]=0.3;sf[7]=0.1;sg[7]=0;df[7]=2.4;por[7]=60;meal[0][7]=7;'),
+ (49, 'd[8]="Apples, eating, raw";en[8]=199;fa[8]=0.1;sf[8]=0;sg[8]=0;df[8]=1.8;por[8]=100;meal[0][8]=8;'),
+ (50, 'd[9]="Bananas";en[9]=403;fa[9]=0.3;sf[9]=0.1;sg[9]=0;df[9]=1.1;por[9]=100;meal[0][9]=9;'),
+ (51, 'd[10]="Sunflower oil";en[10]=3696;fa[10]=99.9;sf[10]=12;sg[10]=0;df[10]=0;por[10]=11;meal[0][10]=10;'),
+ (52, 'd[11]="Olive oil";en[11]=3696;fa[11]=99.9;sf[11]=14.3;sg[11]=0;df[11]=0;por[11]=11;meal[0][11]=11;'),
+ (1889, '// The person chosen sets the energy need (EAR, kJ a day) and with it the fibre need (18 g a day at the EAR).'),
+ (1890, 'grp[0]="Boys 1-3 years";ear[0]=5150;'),
+ (1891, 'grp[1]="Girls 1-3 years";ear[1]=4860;'),
+ (1892, 'grp[2]="Boys 4-6 years";ear[2]=7160;'),
+ (1893, 'grp[3]="Girls 4-6 years";ear[3]=6460;'),
+ (1894, 'grp[4]="Boys 7-10 years";ear[4]=8240;'),
+ (1895, 'grp[5]="Girls 7-10 years";ear[5]=7280;'),
+ (1896, 'grp[6]="Males 11-14 years";ear[6]=9270;'),
+ (1897, 'grp[7]="Males 15-18 years";ear[7]=11510;'),
+ (1898, 'grp[8]="Males 19-50 years";ear[8]=10600;'),
+ (1899, 'grp[9]="Males 51-59 years";ear[9]=10600;'),
+ (1900, 'grp[10]="Females 11-14 years";ear[10]=7920;'),
+ (1901, 'grp[11]="Females 15-18 years";ear[11]=8830;'),
+ (1902, 'grp[12]="Females 19-50 years";ear[12]=8100;'),
+ (1903, 'grp[13]="Females 51-59 years";ear[13]=8000;'),
+ (1932, 'sens=10;satsens=1;nmessens=1;fibsens=1;'),
+ (1933, '// Faults: energy more than sens % over the need; fat over 33 % of the energy; saturates over 10+satsens %, sugars over 10+nmessens % of the energy'),
+ (1934, '// (37 kJ a g of fat, 16 kJ a g of sugars); fibre under 18-fibsens g a day at the need. Energy more than sens % under the need is too little to judge.'),
+ (1935, 'function g(i){return document.getElementById(i)}'),
+ (1936, 'function r1(x){return Math.round(x*10)/10}'),
+ (1937, 'function build(){var s="<TABLE>",m,k,i,o=g("grp");for(i=0;i<grp.length;i++)o.options[i]=new Option(grp[i]);o.selectedIndex=defgrp;'),
+ (1938, 'for(m=0;m<7;m++)if(meal[m].length>0){s+="<TR><TH COLSPAN=3 ALIGN=LEFT>"+mname[m]+"</TH></TR>";for(k=0;k<meal[m].length;k++){i=meal[m][k];'),
+ (1939, 's+="<TR><TD><INPUT TYPE=checkbox ID=c"+i+(m>0?" CHECKED":"")+" ONCLICK=calc()></TD><TD>"+d[i]+"</TD><TD><INPUT TYPE=text SIZE=4 ID=p"+i+" VALUE="+por[i]+" ONKEYUP=calc() ONCHANGE=calc()> g</TD></TR>"}}'),
+ (1940, 'g("foods").innerHTML=s+"</TABLE>";calc()}'),
+ (1941, 'function calc(){var E=0,F=0,S=0,G=0,N=0,i,w,c,need=ear[g("grp").selectedIndex],k=0,say="";'),
+ (1942, 'for(i=0;i<d.length;i++){c=g("c"+i);if(c&&c.checked){w=parseFloat(g("p"+i).value);if(isNaN(w))w=0;E+=en[i]*w/100;F+=fa[i]*w/100;S+=sf[i]*w/100;G+=sg[i]*w/100;N+=df[i]*w/100}}'),
+ (1943, 'if(E<need*(100-sens)/100){k=6;say="Too little energy to judge."}else{'),
+ (1944, 'if(E>need*(100+sens)/100){k++;say+="Too much energy. "}'),
+ (1945, 'if(F*37>E*0.33){k++;say+="Too much fat. "}'),
+ (1946, 'if(S*37>E*(10+satsens)/100){k++;say+="Too much saturated fat. "}'),
+ (1947, 'if(G*16>E*(10+nmessens)/100){k++;say+="Too much sugar. "}'),
+ (1948, 'if(N<(18-fibsens)*E/need){k++;say+="Too little fibre. "}'),
+ (1949, 'if(k==0)say="Well balanced."}'),
+ (1950, 'g("face").src=face[k].src;g("say").innerHTML=say;'),
+ (1951, 'g("tot").innerHTML="Energy "+Math.round(E)+" kJ ("+Math.round(E*100/need)+"% of the need), fat "+r1(F)+" g, saturates "+r1(S)+" g, sugars "+r1(G)+" g, fibre "+r1(N)+" g"}'),
+ (1952, '</SCRIPT></HEAD>'),
+ (1953, '<BODY ONLOAD="build()" STYLE="font-family:Arial;font-size:14px;background-color:CornSilk">'),
+ (1954, '<H2>Easy screen</H2>'),
+ (1955, '<P>Tick the foods eaten and change their portions (g): the face shows how healthy they are for the person chosen, by their energy, fat, saturates, sugars and fibre.</P>'),
+ (1956, '<P>Person: <SELECT ID="grp" ONCHANGE="calc()"></SELECT></P>'),
+ (1957, '<DIV ID="foods"></DIV>'),
+ (1958, '<P><IMG ID="face" ALT="face" ALIGN=LEFT> <SPAN ID="tot"></SPAN><BR><SPAN ID="say"></SPAN></P>'),
+ (1959, '</BODY></HTML>');
+INSERT INTO webdiets SELECT i, '' FROM (WITH RECURSIVE k(i) AS (SELECT 1 UNION ALL SELECT i + 1 FROM k WHERE i < 1959) SELECT i FROM k) WHERE i NOT IN (SELECT id FROM webdiets);
+CREATE TABLE quiz (id INTEGER PRIMARY KEY, line TEXT);
+INSERT INTO quiz VALUES
+ (1, '<HTML><HEAD><TITLE>Food quiz</TITLE>'),
+ (2, '<META HTTP-EQUIV="Content-Type" CONTENT="text/html; charset=windows-1252">'),
+ (3, '<SCRIPT TYPE="text/javascript">'),
+ (4, '// Food quiz. food[i] is a food and nut[q][i] its nutrient q (0 energy to 13 iron) in 100 g as a percentage of the daily reference value (DRV).'),
+ (5, '// quiz() picks ten different foods into ch[0] to ch[9]; ask() asks which of them is richest in a nutrient; answer(k) marks food k and keeps the score.'),
+ (6, 'food=new Array();nut=new Array();for(q=0;q<14;q++)nut[q]=new Array();ch=new Array();q=0;done=0;'),
+ (7, 'nname=new Array("energy","fat","saturated fat","sugars (NMES)","fibre (NSP)","protein","thiamin","riboflavin","niacin","folate","vitamin C","vitamin A","calcium","iron");'),
+ (8, 'function g(i){return document.getElementById(i)}'),
+ (9, 'function ask(){var s="",i;q=Math.floor(Math.random()*14);done=0;'),
+ (10, 'for(i=0;i<10;i++)s+="<INPUT TYPE=button STYLE=\"width:320px\" VALUE=\""+food[ch[i]]+"\" ONCLICK=\"answer("+i+")\"><BR>";'),
+ (11, 'g("q").innerHTML="Which of these foods is richest in "+nname[q]+" (per 100 g)?";g("ans").innerHTML=s;g("res").innerHTML=""}'),
+ (12, 'function answer(k){var i,b=0,s;if(done)return;done=1;tot++;for(i=1;i<10;i++)if(nut[q][ch[i]]>nut[q][ch[b]])b=i;'),
+ (13, 'if(nut[q][ch[k]]>=nut[q][ch[b]]){cor++;s="Right! "}else s="Wrong: the richest is "+food[ch[b]]+". ";'),
+ (14, 's+="100 g of "+food[ch[k]]+" gives "+Math.round(nut[q][ch[k]])+"% of the DRV of "+nname[q]+"; "+food[ch[b]]+" "+Math.round(nut[q][ch[b]])+"%.";'),
+ (15, 'g("res").innerHTML=s;g("score").innerHTML="Score: "+cor+" out of "+tot;g("nbut").style.visibility="visible"}'),
+ (28, '// The foods of the standard quiz, against the DRVs of men aged 19-50.'),
+ (29, 'food[0]="Bread, wholemeal";nut[0][0]=8.7;nut[1][0]=2.65;nut[2][0]=1.75;nut[3][0]=4.22;nut[4][0]=27.78;nut[5][0]=16.94;nut[6][0]=25;nut[7][0]=6.92;nut[8][0]=34.71;nut[9][0]=20;nut[10][0]=0;nut[11][0]=0;nut[12][0]=7.71;nut[13][0]=31.03;'),
+ (30, 'food[1]="Bread, white";nut[0][1]=8.78;nut[1][1]=1.69;nut[2][1]=1.4;nut[3][1]=3.92;nut[4][1]=8.33;nut[5][1]=14.23;nut[6][1]=20;nut[7][1]=4.62;nut[8][1]=19.41;nut[9][1]=14.5;nut[10][1]=0;nut[11][1]=0;nut[12][1]=25.29;nut[13][1]=18.39;'),
+ (31, 'food[2]="Milk, semi-skimmed, pasteurised";nut[0][2]=1.84;nut[1][2]=1.8;nut[2][2]=3.85;nut[3][2]=0;nut[4][2]=0;nut[5][2]=6.13;nut[6][2]=3;nut[7][2]=18.46;nut[8][2]=5.29;nut[9][2]=4.5;nut[10][2]=2.5;nut[11][2]=3;nut[12][2]=17.14;nut[13][2]=0.23;'),
+ (32, 'food[3]="Cheese, Cheddar";nut[0][3]=16.11;nut[1][3]=36.4;nut[2][3]=75.87;nut[3][3]=0;nut[4][3]=0;nut[5][3]=45.95;nut[6][3]=3;nut[7][3]=30.77;nut[8][3]=35.88;nut[9][3]=16.5;nut[10][3]=0;nut[11][3]=51.86;nut[12][3]=102.86;nut[13][3]=3.45;'),
+ (33, 'food[4]="Eggs, chicken, whole, raw";nut[0][4]=5.77;nut[1][4]=11.43;nut[2][4]=10.84;nut[3][4]=0;nut[4][4]=0;nut[5][4]=22.52;nut[6][4]=9;nut[7][4]=36.15;nut[8][4]=22.35;nut[9][4]=25;nut[10][4]=0;nut[11][4]=27.14;nut[12][4]=8.14;nut[13][4]=21.84;'),
+ (34, 'food[5]="Potatoes, old, raw";nut[0][5]=3;nut[1][5]=0.21;nut[2][5]=0;nut[3][5]=0;nut[4][5]=7.22;nut[5][5]=3.78;nut[6][5]=21;nut[7][5]=1.54;nut[8][5]=5.88;nut[9][5]=17.5;nut[10][5]=27.5;nut[11][5]=0;nut[12][5]=0.71;nut[13][5]=4.6;'),
+ (35, 'food[6]="Chips, homemade, fried in sunflower oil";nut[0][6]=7.51;nut[1][6]=7.09;nut[2][6]=2.8;nut[3][6]=0;nut[4][6]=12.22;nut[5][6]=7.03;nut[6][6]=24;nut[7][6]=1.54;nut[8][6]=9.41;nut[9][6]=14.5;nut[10][6]=22.5;nut[11][6]=0;nut[12][6]=1.57;nut[13][6]=9.2;'),
+ (36, 'food[7]="Carrots, old, raw";nut[0][7]=1.38;nut[1][7]=0.32;nut[2][7]=0.35;nut[3][7]=0;nut[4][7]=13.33;nut[5][7]=1.08;nut[6][7]=10;nut[7][7]=0;nut[8][7]=1.76;nut[9][7]=6;nut[10][7]=15;nut[11][7]=193.29;nut[12][7]=3.57;nut[13][7]=3.45;'),
+ (37, 'food[8]="Apples, eating, raw";nut[0][8]=1.88;nut[1][8]=0.11;nut[2][8]=0;nut[3][8]=0;nut[4][8]=10;nut[5][8]=0.72;nut[6][8]=3;nut[7][8]=1.54;nut[8][8]=0.59;nut[9][8]=0.5;nut[10][8]=15;nut[11][8]=0.43;nut[12][8]=0.57;nut[13][8]=1.15;'),
+ (38, 'food[9]="Bananas";nut[0][9]=3.8;nut[1][9]=0.32;nut[2][9]=0.35;nut[3][9]=0;nut[4][9]=6.11;nut[5][9]=2.16;nut[6][9]=4;nut[7][9]=4.62;nut[8][9]=5.29;nut[9][9]=7;nut[10][9]=27.5;nut[11][9]=0.43;nut[12][9]=0.86;nut[13][9]=3.45;'),
+ (39, 'food[10]="Sunflower oil";nut[0][10]=34.87;nut[1][10]=105.71;nut[2][10]=41.96;nut[3][10]=0;nut[4][10]=0;nut[5][10]=0;nut[6][10]=0;nut[7][10]=0;nut[8][10]=0;nut[9][10]=0;nut[10][10]=0;nut[11][10]=0;nut[12][10]=0;nut[13][10]=0;'),
+ (40, 'food[11]="Olive oil";nut[0][11]=34.87;nut[1][11]=105.71;nut[2][11]=50;nut[3][11]=0;nut[4][11]=0;nut[5][11]=0;nut[6][11]=0;nut[7][11]=0;nut[8][11]=0;nut[9][11]=0;nut[10][11]=0;nut[11][11]=0;nut[12][11]=0;nut[13][11]=0;'),
+ (1237, 'cor=0;tot=0;function start(){quiz();}function quiz(){document.getElementById(''nbut'').style.visibility=''hidden'';for(nf=0;nf<10;nf++){num=Math.random();num=num*12;num=parseInt(num);'),
+ (1238, 'ch[nf]=num;for(k=0;k<nf;k++)if(ch[k]==num){nf--;break;}}'),
+ (1239, 'ask();}'),
+ (1240, '</SCRIPT></HEAD>'),
+ (1241, '<BODY ONLOAD="start()" STYLE="font-family:Arial;font-size:14px;background-color:CornSilk">'),
+ (1242, '<H2>Food quiz</H2>'),
+ (1243, '<P>Which of ten foods is richest in the nutrient asked? Click it, then press Next question.</P>'),
+ (1244, '<P ID="q"></P><DIV ID="ans"></DIV><P ID="res"></P><P ID="score">Score: 0 out of 0</P>'),
+ (1245, '<INPUT TYPE=button ID="nbut" VALUE="Next question" ONCLICK="quiz()">'),
+ (1246, '</BODY></HTML>');
+INSERT INTO quiz SELECT i, '' FROM (WITH RECURSIVE k(i) AS (SELECT 1 UNION ALL SELECT i + 1 FROM k WHERE i < 1346) SELECT i FROM k) WHERE i NOT IN (SELECT id FROM quiz);
 
 -- UK Dietary Reference Values (DoH 1991) for getdrvs(agesex): agesex is the group's list
 -- position, d<n> the DRV of nutrient n (1-21) per day, 0 = none. d1 energy EAR (kJ); d2 fat,
