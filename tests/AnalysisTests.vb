@@ -279,7 +279,7 @@ Public Class AnalysisTests
             Ui.Click("mnuAnalcus")
             Assert.Equal("You can not analyse days when constructing a recipe.", Ui.Said.Last())
         Finally
-            Ui.SetField("diet", 1)
+            Ui.Click("mnuExrecip")
         End Try
     End Sub
 End Class

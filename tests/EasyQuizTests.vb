@@ -121,13 +121,7 @@ Public Class EasyQuizTests
             Ui.Click("mnuEasy")
             Assert.Equal("You can not do this while in recipe section.", Ui.Said.Last())
         Finally
-            ' Leave the recipe section as Use recipe does.
-            Ui.Run(Sub()
-                       Ui.SetField("diet", 1)
-                       For Each c In {"ComboBox3", "ComboBox4", "Button3", "Button5", "mnuDay", "mnuWeek", "mnuActanal"}
-                           Ui.Field(c).Enabled = True
-                       Next
-                   End Sub)
+            Ui.Click("mnuExrecip")
         End Try
         Assert.Empty(IO.Directory.GetFiles(dir, "*.htm"))
     End Sub

@@ -90,10 +90,6 @@ Friend Module Ui
         Return t.GetProperty(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.IgnoreCase).GetValue(F)
     End Function
 
-    Public Sub SetField(ByVal name As String, ByVal value As Object)
-        GetType(Project1.frmMain).GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.IgnoreCase).SetValue(F, value)
-    End Sub
-
     ' Runs SQL on a database file through its own connection; a select gives its first value.
     Public Function Db(ByVal file As String, ByVal sql As String) As Object
         Dim cn As New ADODB.Connection
@@ -116,8 +112,9 @@ Friend Module Ui
 
     ' Find a person: choosing the first person loads the DRVs of the person's group.
     Public Sub FindPerson()
-        Show("mnuFindpers")
-        WaitFor(Function() F.Timer1.Enabled)
+        Dim old As Object = Run(Function() F.WebBrowser2.Document)
+        Click("mnuFindpers")
+        WaitFor(Function() F.WebBrowser2.Document IsNot old AndAlso Page("W2").getElementById("foodch") IsNot Nothing AndAlso F.Timer1.Enabled)
         Run(Sub() Page("W2").f.foodch.selectedIndex = 0)
         WaitFor(Function() CStr(Field("dowhat")) = "list")
     End Sub

@@ -112,7 +112,7 @@ Public Class WorkspaceTests
         Assert.Null(Db(w, "select id from eaten where id=" & cheese))
         Ui.Click("mnuAddpers")
         Ui.WaitFor(Function() Rows() = 0)
-        Ui.Run(Sub() Ui.SetField("diet", 1))
+        Ui.FindPerson()
         Ui.Click("mnuFlist")
         Ui.WaitFor(Function() Rows() = 1 AndAlso Ui.Text("W1").Contains("Toast"))
     End Sub
@@ -271,7 +271,7 @@ Public Class WorkspaceTests
     Public Sub RecipeBeingBuiltAndNoWorkspaceGiveTheirMessages()
         NewWs()
         Ui.Said.Clear()
-        Ui.Run(Sub() Ui.SetField("diet", -1))
+        Ui.Click("mnuNewrec")
         Try
             Ui.Click("mnuNewwsp")
             Ui.Click("mnuOpwsp")
@@ -279,7 +279,7 @@ Public Class WorkspaceTests
             Ui.Click("mnuOpendiet")
             Ui.Click("mnuAddpers")
         Finally
-            Ui.Run(Sub() Ui.SetField("diet", 1))
+            Ui.Click("mnuExrecip")
         End Try
         Assert.Equal({"You can not open a workspace when constructing a recipe.",
                       "You can not open a workspace when constructing a recipe.",
