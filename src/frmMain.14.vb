@@ -67,6 +67,8 @@ Partial Friend Class frmMain
 			MsgBox("You can not find a person when constructing a recipe.")
 			Exit Sub
 		End If
+		' Stopped until the list is loaded, so a tick can't read the page before it.
+		Timer1.Enabled = False
 		cmd3.CommandText = "select * from person order by diet"
 		Try
 			rs3.Close()

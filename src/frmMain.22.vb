@@ -220,6 +220,8 @@ Partial Friend Class frmMain
 			MsgBox("This is not available while constructing a recipe.")
 			Return
 		End If
+		' Stopped until the list is loaded, so a tick can't read the page before it.
+		Timer1.Enabled = False
 		Try
 			an = "<form name='f'><select name='foodch' size=30 style='height:470;width:100;font-size:16;background-color:CornSilk'>"
 			
@@ -258,6 +260,8 @@ Partial Friend Class frmMain
             MsgBox("This is not available while constructing a recipe.")
             Return
         End If
+		' Stopped until the list is loaded, so a tick can't read the page before it.
+		Timer1.Enabled = False
 		Try
 			an = "<form name='f'><select name='foodch' size=30 style='height:470;width:100;font-size:16;background-color:CornSilk'>"
 			
