@@ -19,31 +19,7 @@ Partial Friend Class frmMain
         OpenFileDialog1.Title = "Open Workspace"
         If OpenFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
             diet = 1
-            Try
-                cn2.Close()
-            Catch
-            End Try
-            Try
-                cn3.Close()
-            Catch
-            End Try
-            Try
-                cn3.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & OpenFileDialog1.FileName & ";Persist Security Info=False"
-                cn3.Open()
-                cmd3.ActiveConnection = cn3
-                cn2.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & OpenFileDialog1.FileName
-                cn2.Open()
-                dosettings(1)
-                Me.Text = Me.Tag & " - " & OpenFileDialog1.FileName
-                rs2.Open("Select * From eaten", cn2, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
-                If custom = False Then
-                    ComboBox3.SelectedIndex = day - 1
-                    ComboBox4.SelectedIndex = meal - 1
-                End If
-                doinfo()
-            Catch ex As Exception
-                MsgBox(ex.Message)
-            End Try
+            openworkspace(OpenFileDialog1.FileName, 1)
         End If
     End Sub
 

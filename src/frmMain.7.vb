@@ -324,7 +324,6 @@ nextone:        rs.MoveNext()
 		SaveFileDialog1.Filter = "WinDiets workspace files (*.wd8)|*.wd8"
 		SaveFileDialog1.Title = "New Workspace"
 		If SaveFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
-			Dim fullname As String
 			Dim II As Integer
 			diet = 1
 			' Everything from the first dot in the name onward is replaced by .wd8, so mydiet.txt
@@ -341,38 +340,45 @@ nextone:        rs.MoveNext()
 			Catch ex As Exception
 				MsgBox(ex.Message)
 			End Try
-			' Each Close is wrapped so that an error from a connection that is not open is
-			' ignored.
-			Try
+			openworkspace(SaveFileDialog1.FileName, 0)
+		End If
+	End Sub
+
+	''' <summary>
+	''' Opens the workspace file fullname twice, cn3 for cmd3 and cn2 for the eaten recordset, reads
+	''' its settings (x = 0 for a new workspace, 1 for an opened one) and shows the worksheet.
+	''' </summary>
+	Private Sub openworkspace(ByVal fullname As String, ByVal x As Integer)
+		' Each Close is wrapped so that an error from a connection that is not open is
+		' ignored.
+		Try
                 cn2.Close()
-			Catch
-			End Try
-			Try
+		Catch
+		End Try
+		Try
                 cn3.Close()
-			Catch
-			End Try
-			Try
-                cn3.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & SaveFileDialog1.FileName & ";Persist Security Info=False"
+		Catch
+		End Try
+		Try
+                cn3.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & fullname & ";Persist Security Info=False"
                 cn3.Open()
                 cmd3.ActiveConnection = cn3
-				'now connect
-                cn2.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & SaveFileDialog1.FileName
+			'now connect
+                cn2.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & fullname
                 cn2.Open()
-                fullname = SaveFileDialog1.FileName
-                dosettings(0)
-				'change the title bar
-				Me.Text = Me.Tag & " - " & fullname
-				'open the files
+                dosettings(x)
+			'change the title bar
+			Me.Text = Me.Tag & " - " & fullname
+			'open the files
                 rs2.Open("Select * From eaten", cn2, ADODB.CursorTypeEnum.adOpenDynamic, ADODB.LockTypeEnum.adLockOptimistic)
-				If custom = False Then
-					' day and meal count from 1, while the combo box indexes count from 0.
-					ComboBox3.SelectedIndex = day - 1
-					ComboBox4.SelectedIndex = meal - 1
-				End If
-				doinfo()
-			Catch ex As Exception
-				MsgBox(ex.Message)
-			End Try
-		End If
+			If custom = False Then
+				' day and meal count from 1, while the combo box indexes count from 0.
+				ComboBox3.SelectedIndex = day - 1
+				ComboBox4.SelectedIndex = meal - 1
+			End If
+			doinfo()
+		Catch ex As Exception
+			MsgBox(ex.Message)
+		End Try
 	End Sub
 End Class
