@@ -108,6 +108,7 @@ Partial Friend Class frmMain
 
         Dim f As System.Exception
 
+        Timer1.Enabled = False
         Try
             rs4.Close()
         Catch

@@ -41,8 +41,9 @@ Partial Friend Class frmMain
         rs3 = cmd3.Execute
         Try
             ' max() over no rows yields Null, which makes this assignment throw; the catch then
-            ' sets j to 0.
+            ' sets j to 0. US food codes (0 or below) are no local foods either.
             j = rs3.Fields(0).Value
+            If j < 0 Then j = 0
         Catch
             j = 0 'no local foods yet
         End Try

@@ -141,6 +141,11 @@ Partial Friend Class frmMain
         meal = 1
         mnuAnal.Enabled = True
         mnuSet.Enabled = True
+        For Each item As MenuItem In New MenuItem() {mnuCombine, mnuAddpers, mnuFindpers, mnuEditPerson, mnuDel, mnuNewrcpfi, mnuSelrcpfi, mnuAddlocal, mnuEditlocal, mnuAddrda, mnuRdaedit, mnuOpendiet, mnuSavediet, mnuActopen, mnuActsave, mnuAct, mnuSavint, mnuSpread, mnuCreate}
+            item.Enabled = True
+        Next
+        ' Diet and activity files hold days 1-7 and meals 1-6, which a custom workspace does not keep.
+        mnuStandard.Visible = Not custom
     End Sub
 
     ''' <summary>
@@ -149,6 +154,8 @@ Partial Friend Class frmMain
     ''' Timer2 reads.
     ''' </summary>
     Private Sub doinfo()
+        ' With no workspace open there is no worksheet to show.
+        If cn3.State = ObjectStateEnum.adStateClosed Then Exit Sub
         If diet = -1 Then
             cmd3.CommandText = "select * from eaten where diet=-1 order by id"
             an = "Recipe: " & recipename
@@ -172,6 +179,8 @@ Partial Friend Class frmMain
         an = an & "</TABLE><span id='chg' style='visibility:hidden'></span>"
         partword = ""
         dowhat = "list"
+        ' Timer2 would read the old page's command; WebBrowser1_DocumentCompleted turns it on again.
+        Timer2.Enabled = False
         WebBrowser1.Navigate(GetPath() & "\blank.htm")
     End Sub
 

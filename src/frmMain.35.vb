@@ -27,6 +27,7 @@ Partial Friend Class frmMain
     ''' List meal: shows the worksheet of the current diet, day and meal.
     ''' </summary>
     Private Sub mnuFlist_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuFlist.Click
+        If cn3.State = ObjectStateEnum.adStateClosed Then MsgBox("You must have a worksheet open.") : Exit Sub
         Try
             doinfo()
         Catch
@@ -52,6 +53,7 @@ Partial Friend Class frmMain
                 Case 3 : cmd.CommandText = "select * from glob order by fname"
                 Case Else : cmd.CommandText = "select * from foods order by fname"
             End Select
+            Timer1.Enabled = False
             putfindonscreen(0)
             Exit Sub
         End If
@@ -191,12 +193,11 @@ Partial Friend Class frmMain
 
     ''' <summary>
     ''' Reads a diet file (.di8) as Save diet file writes it into the current person: the day and
-    ''' meal, the foods of each day and meal, the local foods (kept under their name, added when the
+    ''' meal, the foods of each day and meal, the local foods (found by their name, added when the
     ''' workspace lacks them) and the person's data.
     ''' </summary>
     Private Sub mnuOpendiet_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuOpendiet.Click
         Dim foods As New List(Of Object())
-        Dim locals As New List(Of Integer)
         Dim newcodes As New Dictionary(Of Integer, Integer)
         Dim values(,) As Single
         Dim warns(,) As String
@@ -223,7 +224,6 @@ Partial Friend Class frmMain
                         Input(2, fname)
                         Input(2, famt)
                         foods.Add(New Object() {i, j, fcode, fanum, fname, famt})
-                        If fanum = 0 And Not locals.Contains(fcode) Then locals.Add(fcode)
                     Next
                 Next
             Next
@@ -261,9 +261,11 @@ Partial Friend Class frmMain
                         cmd3.Execute(, New Object() {newcode, nn(i), values(k, i), warns(k, i)})
                     Next
                 End If
-                ' The file keeps no codes for its local foods: they come in the order the diet's
-                ' foods first use them.
-                If k <= locals.Count Then newcodes(locals(k - 1)) = newcode
+                ' The file keeps no codes for its local foods: each goes with the diet's local
+                ' foods that carry the name written for it (at most 52 characters).
+                For Each food As Object() In foods
+                    If food(3) = 0 And RTrim(Mid(food(4), 1, 52)) = lname Then newcodes(food(2)) = newcode
+                Next
             Next
             For i = 1 To 8
                 person(i) = LineInput(2)

@@ -20,26 +20,43 @@ Namespace Global.ADODB
         adAffectCurrent = 1
     End Enum
 
+    Public Enum ObjectStateEnum
+        adStateClosed = 0
+        adStateOpen = 1
+    End Enum
+
     Public Class Connection
         Public Property ConnectionString As String = ""
         Public Property Provider As String = ""
         Friend Db As SqliteConnection
         Private ReadOnly recordsets As New List(Of WeakReference)
 
-        ' Opens the file named by Data Source=, given here or in ConnectionString. A missing file is
-        ' an error, as in Jet.
+        Public ReadOnly Property State As ObjectStateEnum
+            Get
+                Return If(Db Is Nothing, ObjectStateEnum.adStateClosed, ObjectStateEnum.adStateOpen)
+            End Get
+        End Property
+
+        ' Opens the file named by Data Source=, given here or in ConnectionString. A missing file, or
+        ' one that is not a database, is an error that leaves the connection closed, as in Jet.
         Public Sub Open(Optional ByVal source As String = Nothing)
             If Db IsNot Nothing Then Throw New InvalidOperationException(Jet.IsOpen)
             If source IsNot Nothing Then ConnectionString = source
             Dim path = Jet.DataSource(ConnectionString)
             If Not IO.File.Exists(path) Then Throw New IO.FileNotFoundException("Could not find file '" & path & "'.", path)
             Jet.RegisterFunctions()
-            Db = New SqliteConnection("Data Source=" & path)
-            Db.Open()
-            Using cmd = Db.CreateCommand()
-                cmd.CommandText = "PRAGMA synchronous = OFF"
-                cmd.ExecuteNonQuery()
-            End Using
+            Dim opened As New SqliteConnection("Data Source=" & path)
+            Try
+                opened.Open()
+                Using cmd = opened.CreateCommand()
+                    cmd.CommandText = "PRAGMA synchronous = OFF"
+                    cmd.ExecuteNonQuery()
+                End Using
+            Catch
+                opened.Dispose()
+                Throw
+            End Try
+            Db = opened
         End Sub
 
         ' Closes the recordsets opened on this connection too, dropping their unsaved edits.

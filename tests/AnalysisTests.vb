@@ -117,6 +117,10 @@ Public Class AnalysisTests
         t = Show("mnuRdaweek")
         Assert.Contains("Analysis of 2 days", t)
         Assert.Contains("Protg14.12556", t)
+        ' A new workspace has no RDA chosen.
+        Workspace()
+        Ui.Click("mnuRdaday")
+        Assert.Equal("Please set the RDA first from the Settings menu.", Ui.Said.Last())
     End Sub
 
     <Fact>
@@ -269,11 +273,10 @@ Public Class AnalysisTests
             Ui.Click(item)
             Assert.Equal("There are no foods.", Ui.Said.Last())
         Next
-        Ui.Click("mnuRdaday")
-        Assert.Equal("Please set the RDA first from the Settings menu.", Ui.Said.Last())
         Ui.Click("mnuReport")
         Assert.Equal("There is no dietary data to analyse or there was a file problem.", Ui.Said.Last())
         Workspace("1 1 11101 100")
+        Ui.Click("mnuNewrcpfi", Ui.TempDir() & "/r")
         Ui.Click("mnuNewrec")
         Try
             Ui.Click("mnuAnalcus")

@@ -116,6 +116,7 @@ Public Class EasyQuizTests
         Ui.Click("mnuCrQuiz")
         Assert.Equal("You can only create a quiz based on DRVs for over 7-year-olds.", Ui.Said.Last())
 
+        Ui.Click("mnuNewrcpfi", dir & "/r")
         Ui.Click("mnuNewrec")
         Try
             Ui.Click("mnuEasy")

@@ -153,12 +153,15 @@ Public Class MaintenanceTests
 
     <Fact>
     Public Sub FailedDownloadSaysSoAndKeepsProductFile()
-        Dim l = Serve(New Dictionary(Of String, Byte()))
+        Dim l = Serve(New Dictionary(Of String, Byte()) From {{"/page.mdb", System.Text.Encoding.ASCII.GetBytes("<html>Not here</html>")}})
         Try
-            Ui.Click("mnuUpdiet", "Yes", Address(l) & "missing.mdb")
-            Assert.Contains("404", Ui.Said.Last())
-            Assert.False(IO.File.Exists(P & "/dietprodt.mdb"))
-            Assert.Equal(4L, CLng(Db(Dp, "select count(*) from prods")))
+            ' Nothing served, then a file that is not a database.
+            For Each failed In {"missing.mdb|404", "page.mdb|not a database"}
+                Ui.Click("mnuUpdiet", "Yes", Address(l) & failed.Split("|"c)(0))
+                Assert.Contains(failed.Split("|"c)(1), Ui.Said.Last())
+                Assert.False(IO.File.Exists(P & "/dietprodt.mdb"))
+                Assert.Equal(4L, CLng(Db(Dp, "select count(*) from prods")))
+            Next
             ClickAndLoad("mnuEdprods", False)
             Ui.WaitFor(Function() Ui.Text("W2").Contains("Sample Medical Foods"))
         Finally
@@ -252,7 +255,7 @@ Public Class MaintenanceTests
             ClickAndLoad("mnuRefine", False)
             Ui.Run(Sub() Ui.Page("W2").getElementById("foodch").selectedIndex = 1)
             Ui.WaitFor(Function() CInt(Ui.Field("chosenfood")) = 1)
-            Ui.Run(Sub() Ui.Page("W2").getElementById("moveto").selectedIndex = 46)
+            Ui.Run(Sub() Ui.Page("W2").getElementById("moveto").selectedIndex = 52)
             Ui.Click("Button2")
             Assert.Fail("the program did not end")
         End If
@@ -266,22 +269,24 @@ Public Class MaintenanceTests
                 Dim out = child.StandardOutput.ReadToEnd()
                 Assert.True(child.HasExited AndAlso child.ExitCode = 0 AndAlso Not out.Contains("Total:"), out)
             End Using
-            ' Lact (nutsextra 3) into slot 47, the first Empty: milk 4.7 g, Cheddar 0.1 g, salted
-            ' butter (anum 3424) 0.06 g from extra; no value for wholemeal bread.
-            Assert.Equal("g", Db(Wd, "select unit from nuts where nutname='Lact'"))
-            Assert.Equal(" 4.7", Wdn(3, 47))
-            Assert.Equal(" 0.1", Wdn(4, 47))
-            Assert.Equal(" 0.06", Wdn(3424, 47))
-            Assert.Equal("N0", Wdn(1, 47))
+            ' Lact (nutsextra 3) into the free slot 53, whose nuts row takes its name: milk 4.7 g,
+            ' Cheddar 0.1 g, salted butter (anum 3424) 0.06 g from extra; no value for wholemeal bread.
+            Assert.Equal("53|g", Db(Wd, "select rowid || '|' || unit from nuts where nutname='Lact'"))
+            Assert.Equal(" 4.7", Wdn(3, 53))
+            Assert.Equal(" 0.1", Wdn(4, 53))
+            Assert.Equal(" 0.06", Wdn(3424, 53))
+            Assert.Equal("N0", Wdn(1, 53))
         Finally
             IO.File.WriteAllBytes(P & "/windiets.wdn", saved)
-            Db(Wd, "update nuts set nutname='Empty', unit='', dec=0 where nutname='Lact'")
+            Db(Wd, "update nuts set nutname='Emp53', unit='', dec=0 where nutname='Lact'")
         End Try
     End Sub
 
     <Fact>
     Public Sub RedefineAsksForAPlaceAndRefusesTheFirst30Nutrients()
+        ' With no workspace open the refusal shows no worksheet (and the program goes on).
         NewWorkspace()
+        Ui.CloseWorkspace()
         ClickAndLoad("mnuRefine", False)
         Ui.Run(Sub() Ui.Page("W2").getElementById("foodch").selectedIndex = 0)
         Ui.WaitFor(Function() CInt(Ui.Field("chosenfood")) = 0)
@@ -290,7 +295,6 @@ Public Class MaintenanceTests
         Ui.Run(Sub() Ui.Page("W2").getElementById("moveto").selectedIndex = 5)
         Ui.Click("Button2")
         Assert.StartsWith("You can not replace this nutrient", Ui.Said.Last())
-        Ui.WaitFor(Function() F.WebBrowser1.Visible)
         Assert.Equal(0L, CLng(Db(Wd, "select count(*) from nuts where nutname='Galac'")))
     End Sub
 

@@ -108,7 +108,10 @@ Public Class RecipeTests
     Public Sub FindRecipeLoadsItForEditing()
         Dim d = Workspace()
         Clear()
-        Ui.Click("mnuFindrec")
+        ' From a find list, whose Timer1 runs: Timer1 waits for the recipe list.
+        Ui.Click("Fi4")
+        Ui.WaitFor(Function() F.Timer1.Enabled AndAlso Ui.Text("W2").Contains("DRV"))
+        Assert.False(Ui.ClickAndRead("mnuFindrec", Function() F.Timer1.Enabled))
         Ui.WaitFor(Function() Ui.Text("W2").Contains("Cheese on toast"))
         Ui.Run(Sub() Ui.Page("W2").getElementById("foodch").selectedIndex = 0)
         Ui.WaitFor(Function() Ui.Text("W1").StartsWith("Recipe: Cheese on toast"))

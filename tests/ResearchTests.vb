@@ -136,9 +136,11 @@ Public Class ResearchTests
     <Fact>
     Public Sub DesignQuestionsTypesAndPortions()
         Dim db As String = MakeDb()
+        ' Only the research database open: Confirm shows no worksheet.
+        Ui.CloseWorkspace()
         Ui.Said.Clear()
         Design(db)
-        Assert.Contains("You can now enter data from questionnaires.", Ui.Said)
+        Assert.Equal({"You can now enter data from questionnaires."}, Ui.Said.Where(Function(m) Not m.Contains("File name:")))
         Assert.Equal("Bread|1;Milk|2;", Rows(db, "select food, q from foods order by numb"))
         Assert.Equal("1|Bread|0|150|75|1|922|0;2|Milk|1|300|150|1|195|4.7;3||0|0|0|1|0|0;", Rows(db, "select numbq, quest, calc, totwt, porwt, fact, En, Lact from quests where numbq<4"))
     End Sub
@@ -175,8 +177,11 @@ Public Class ResearchTests
     <Fact>
     Public Sub EnterAndEditQuestionnaires()
         Dim db As String = MakeDb()
+        Ui.CloseWorkspace()
         Design(db)
+        Ui.Said.Clear()
         EnterTwo()
+        Assert.Equal({"Do you want to enter another questionnaire?", "Do you want to enter another questionnaire?"}, Ui.Said)
         Assert.Equal("1|1|3|2;1|2|2|0;1|3|N|1;2|1|M|1;2|2|N|1;2|3|N|1;", Rows(db, "select person, qn, freq, bors from people where qn<4 and person<3 order by person, qn"))
         ' Edit: a number never entered is refused; typing number 1 brings back its answers.
         Ui.Click("mnuEntquest")

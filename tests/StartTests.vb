@@ -14,6 +14,8 @@ Public Class StartTests
 
     <Fact>
     Public Sub LanguageMenuChangesUsFoodNames()
+        ' The Settings menu opens with a workspace.
+        Ui.Click("mnuNewwsp", Ui.TempDir() & "/w")
         Ui.Click("fr")
         Ui.Click("us1")
         Ui.WaitFor(Function() Ui.Text("W2").Contains("Beurre salé"))

@@ -49,14 +49,25 @@ Friend Module Ui
 
     ' A user's click on a menu item, a button or a control given by its field name.
     Public Sub Click(ByVal name As String, ParamArray answers() As String)
+        ClickAndRead(name, Function() True, answers)
+    End Sub
+
+    ' Clicks as a user can: the item, each menu above it, or the control, enabled and shown. Gives
+    ' what read finds at once after the click, before any page of the click has loaded.
+    Public Function ClickAndRead(Of T)(ByVal name As String, ByVal read As Func(Of T), ParamArray answers() As String) As T
         For Each a In answers
             Replies.Enqueue(a)
         Next
-        Run(Sub()
-                Dim item As Object = Field(name)
-                If TypeOf item Is MenuItem Then item.PerformClick() Else item.PerformClick()
-            End Sub)
-    End Sub
+        Return Run(Function()
+                       Dim item As Object = Field(name), up As Object = item
+                       Do While TypeOf up Is MenuItem OrElse TypeOf up Is Control
+                           If Not up.Enabled OrElse Not up.Visible Then Throw New InvalidOperationException(name & " can't be clicked: " & up.Text & " is disabled or hidden")
+                           up = If(TypeOf up Is MenuItem, up.Parent, Nothing)
+                       Loop
+                       item.PerformClick()
+                       Return read()
+                   End Function)
+    End Function
 
     ' Waits until the condition holds on the UI thread, letting the timers and page loads run.
     Public Sub WaitFor(ByVal condition As Func(Of Boolean), Optional ByVal seconds As Integer = 15)
@@ -117,6 +128,14 @@ Friend Module Ui
         WaitFor(Function() F.WebBrowser2.Document IsNot old AndAlso Page("W2").getElementById("foodch") IsNot Nothing AndAlso F.Timer1.Enabled)
         Run(Sub() Page("W2").f.foodch.selectedIndex = 0)
         WaitFor(Function() CStr(Field("dowhat")) = "list")
+    End Sub
+
+    ' No workspace open, as when the program starts (no menu closes one).
+    Public Sub CloseWorkspace()
+        Run(Sub()
+                Field("cn2").Close()
+                Field("cn3").Close()
+            End Sub)
     End Sub
 
     ' A fresh folder for a test's files.

@@ -26,14 +26,16 @@ Public Class WorkspaceTests
     End Function
 
     ' The user types a code (or search word) and a weight and presses Enter in the weight box.
-    Private Shared Sub Eat(ByVal code As String, ByVal weight As String, Optional ByVal ounces As Boolean = False)
-        Ui.Run(Sub()
-                   F.TextBox1.Text = code
-                   F.TextBox2.Text = weight
-                   F.CheckBox1.Checked = ounces
-                   GetType(Control).GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(F.TextBox2, New Object() {New KeyPressEventArgs(ChrW(13))})
-               End Sub)
-    End Sub
+    ' Gives whether Timer1 runs at once after the key, before any page of it has loaded.
+    Private Shared Function Eat(ByVal code As String, ByVal weight As String, Optional ByVal ounces As Boolean = False) As Boolean
+        Return Ui.Run(Function()
+                          F.TextBox1.Text = code
+                          F.TextBox2.Text = weight
+                          F.CheckBox1.Checked = ounces
+                          GetType(Control).GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(F.TextBox2, New Object() {New KeyPressEventArgs(ChrW(13))})
+                          Return F.Timer1.Enabled
+                      End Function)
+    End Function
 
     Private Shared Sub Chg(ByVal command As String)
         Ui.Run(Sub() Ui.Page("W1").getElementById("chg").innerHTML = command)
@@ -47,10 +49,11 @@ Public Class WorkspaceTests
         Assert.Equal("63", CStr(Db(w, "select count(*) from ficomp")))
         Assert.Equal(False, Db(w, "select custom from settings"))
         Assert.StartsWith("Day 1 - Breakfast", Ui.Text("W1"))
+        Assert.True(Ui.Run(Function() F.mnuStandard.Visible))
         Dim c = NewWs(True)
         Assert.Equal(True, Db(c, "select custom from settings"))
         Assert.StartsWith("Day 1 - Meal 1", Ui.Text("W1"))
-        Assert.True(Ui.Run(Function() F.Button1.Visible AndAlso F.TextBox4.Visible AndAlso Not F.ComboBox3.Visible))
+        Assert.True(Ui.Run(Function() F.Button1.Visible AndAlso F.TextBox4.Visible AndAlso Not F.ComboBox3.Visible AndAlso Not F.mnuStandard.Visible))
     End Sub
 
     <Fact>
@@ -89,6 +92,12 @@ Public Class WorkspaceTests
         Ui.WaitFor(Function() Ui.Run(Function() F.WebBrowser2.Visible AndAlso Ui.Page("W2").getElementsByName("foodch").length = 1))
         Dim found As String = Ui.Run(Function() Ui.Page("W2").f.foodch.options(0).text & "|" & Ui.Page("W2").f.foodch.options(1).text & "|" & Ui.Page("W2").f.foodch.length)
         Assert.Equal("Bread, white|Bread, wholemeal|2", found)
+        ' A food picked from the list, then a new word: Timer1 waits for the new list.
+        Ui.Run(Sub() Ui.Page("W2").f.foodch.selectedIndex = 1)
+        Ui.WaitFor(Function() Ui.Text("W2").Contains("Nutritional Information for 'Bread, wholemeal'"))
+        Assert.False(Eat("cheddar", ""))
+        Ui.WaitFor(Function() Ui.Run(Function() Ui.Page("W2").getElementsByName("foodch").length = 1 AndAlso Ui.Page("W2").f.foodch.length = 1))
+        Assert.Equal("Cheese, Cheddar", Ui.Run(Function() CStr(Ui.Page("W2").f.foodch.options(0).text)))
     End Sub
 
     <Fact>
@@ -210,8 +219,14 @@ Public Class WorkspaceTests
         Ui.Replies.Enqueue("#")
         Chg("w" & Db(w, "select id from eaten"))
         Ui.WaitFor(Function() F.ListBox1.Items.Count = first + 1)
-        Ui.Run(Sub() F.ComboBox4.SelectedIndex = 2)
+        ' Timer2 waits for the new worksheet: the old one's span still holds the command.
+        Dim said = Ui.Said.Count
+        Assert.False(Ui.Run(Function()
+                                F.ComboBox4.SelectedIndex = 2
+                                Return F.Timer2.Enabled
+                            End Function))
         Ui.WaitFor(Function() Ui.Text("W1").StartsWith("Day 1 - Lunch") AndAlso Rows() = 0)
+        Assert.Equal(said, Ui.Said.Count)
         Ui.Run(Sub() F.ListBox1.SelectedIndex = first)
         Ui.WaitFor(Function() Rows() = 1)
         Assert.Equal("Bread, wholemeal", Db(w, "select fname from eaten where day=1 and meal=3 and amt=44 and anum=1"))
@@ -226,7 +241,7 @@ Public Class WorkspaceTests
         Db(b, "insert into eaten (diet,day,meal,code,anum,amt,fname) values (1,1,1,1,0,70,'Cake')")
         Dim c = NewWs(True)
         Dim a = NewWs()
-        Eat("11102", "20")
+        Eat("-9003", "20")
         Ui.WaitFor(Function() Rows() = 1)
         Ui.Said.Clear()
         Ui.Click("mnuCombine", c)
@@ -245,8 +260,11 @@ Public Class WorkspaceTests
         Db(w, "insert into eaten (diet,day,meal,code,anum,amt,fname) values (-2,0,0,1,0,0,'My cake')")
         Db(w, "insert into nut (code,nn,nutr,warn) values (1,'En',1500,''), (1,'Prot',8.5,'')")
         Db(w, "insert into eaten (diet,day,meal,code,anum,amt,fname) values (1,1,1,11102,2,50,'Bread, white'), (1,2,3,1,0,80,'My cake'), (1,2,3,12201,4,40,'Cheese, Cheddar')")
+        ' A local food entered later but eaten in an earlier meal.
+        Db(w, "insert into eaten (diet,day,meal,code,anum,amt,fname) values (-2,0,0,2,0,0,'Lentil stew'), (1,1,1,2,0,30,'Lentil stew')")
+        Db(w, "insert into nut (code,nn,nutr,warn) values (2,'En',500,'')")
         Ui.Click("mnuOpwsp", w)
-        Ui.WaitFor(Function() F.Text.EndsWith(w) AndAlso Rows() = 1)
+        Ui.WaitFor(Function() F.Text.EndsWith(w) AndAlso Rows() = 2)
         Ui.Run(Sub() F.ComboBox3.SelectedIndex = 1)
         Ui.Run(Sub() F.ComboBox4.SelectedIndex = 2)
         Ui.WaitFor(Function() Ui.Text("W1").StartsWith("Day 2 - Lunch") AndAlso Rows() = 2)
@@ -256,20 +274,24 @@ Public Class WorkspaceTests
         Dim v = NewWs()
         Ui.Click("mnuOpendiet", file & ".di8")
         Ui.WaitFor(Function() Ui.Text("W1").StartsWith("Day 2 - Lunch") AndAlso Rows() = 2)
-        Assert.Equal("3", CStr(Db(v, "select count(*) from eaten where diet=1")))
+        Assert.Equal("4", CStr(Db(v, "select count(*) from eaten where diet=1")))
         Assert.Equal("1", CStr(Db(v, "select count(*) from eaten where diet=1 and day=1 and meal=1 and code=11102 and amt=50")))
         Dim code = Db(v, "select code from eaten where diet=-2 and fname='My cake'")
         Assert.Equal("1", CStr(Db(v, "select count(*) from eaten where diet=1 and day=2 and meal=3 and anum=0 and amt=80 and code=" & code)))
         Assert.Equal("63", CStr(Db(v, "select count(*) from nut where code=" & code)))
         Assert.Equal(1500.0, CDbl(Db(v, "select nutr from nut where nn='En' and code=" & code)))
         Assert.Equal(8.5, CDbl(Db(v, "select nutr from nut where nn='Prot' and code=" & code)))
+        code = Db(v, "select code from eaten where diet=-2 and fname='Lentil stew'")
+        Assert.Equal("1", CStr(Db(v, "select count(*) from eaten where diet=1 and day=1 and meal=1 and amt=30 and code=" & code)))
+        Assert.Equal(500.0, CDbl(Db(v, "select nutr from nut where nn='En' and code=" & code)))
         Assert.Equal("12|41|F|62.5|1.6|Dot|2 Low Rd, Town|none", CStr(Db(v, "select agesex||'|'||age||'|'||sex||'|'||wt||'|'||ht||'|'||name||'|'||address||'|'||comments from person where diet=1")))
         Assert.Equal(8100.0F, Ui.Field("drv")(1))
     End Sub
 
     <Fact>
     Public Sub RecipeBeingBuiltAndNoWorkspaceGiveTheirMessages()
-        NewWs()
+        Dim w = NewWs()
+        Ui.Click("mnuNewrcpfi", IO.Path.GetDirectoryName(w) & "/r")
         Ui.Said.Clear()
         Ui.Click("mnuNewrec")
         Try
@@ -286,10 +308,7 @@ Public Class WorkspaceTests
                       "You can not edit a person when constructing a recipe.",
                       "You can not open a diet file while constructing a recipe.",
                       "You can not add a person when constructing a recipe."}, Ui.Said.ToArray())
-        Ui.Run(Sub()
-                   Ui.Field("cn2").Close()
-                   Ui.Field("cn3").Close()
-               End Sub)
+        Ui.CloseWorkspace()
         Ui.Said.Clear()
         Ui.Click("mnuFlist")
         Ui.Click("mnuEditPerson")
