@@ -251,10 +251,7 @@ Public Class FindTests
         Ui.Click("Fi4")
         Ui.WaitFor(Function() CStr(Ui.Field("dowhat")) = "find" AndAlso F.Timer1.Enabled AndAlso Ui.Text("W2").Contains("DRV"))
         ' Timer1 doesn't read the old page for the videos' hid before the new page is there.
-        Assert.False(Ui.Run(Function()
-                                F.mnuVideos.PerformClick()
-                                Return F.Timer1.Enabled
-                            End Function))
+        Assert.False(Ui.ClickAndRead("mnuVideos", Function() F.Timer1.Enabled))
         Ui.WaitFor(Function() CStr(Ui.Field("dowhat")) = "videos" AndAlso F.Timer1.Enabled AndAlso Ui.Text("W2").Contains("All versions"))
         ' The stand-in's message closes itself after a few seconds; the program waits for it.
         Dim started As Date = Now
