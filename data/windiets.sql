@@ -5,8 +5,7 @@
 
 -- The 63 nutrients, in nutrient-number order (row n = nutrient n = slot n of each wdn food).
 -- Units are at most 2 characters and names at most 5 (the Redefine page's limits); names are
--- also column names in research databases. 47-63 are free slots named Emp47-Emp63: Redefine
--- nutrient finds the row of the slot chosen by its name.
+-- also column names in research databases. 47-63 are free slots named "Empty".
 CREATE TABLE nuts (nutname TEXT COLLATE NOCASE, unit TEXT COLLATE NOCASE, dec INTEGER);
 INSERT INTO nuts VALUES
  ('En','kJ',0), ('Fat','g',1), ('SFA','g',1), ('NMES','g',1), ('NSP','g',1), ('Prot','g',1),
@@ -18,7 +17,7 @@ INSERT INTO nuts VALUES
  ('Chol','mg',0), ('Retin','ug',0), ('Carot','ug',0), ('Pant','mg',2), ('Biot','ug',1),
  ('Trans','g',1), ('AOAC','g',1), ('Tryp','mg',1), ('Gluc','g',1), ('Fruct','g',1),
  ('Sucr','g',1);
-INSERT INTO nuts SELECT 'Emp' || i, '', 0 FROM (WITH RECURSIVE k(i) AS (SELECT 47 UNION ALL SELECT i + 1 FROM k WHERE i < 63) SELECT i FROM k);
+INSERT INTO nuts SELECT 'Empty', '', 0 FROM (WITH RECURSIVE k(i) AS (SELECT 47 UNION ALL SELECT i + 1 FROM k WHERE i < 63) SELECT i FROM k);
 
 -- One short note per nutrient 1-46 (Help, Nutrients and abbreviations), in nutrient order.
 CREATE TABLE notes (Field1 TEXT COLLATE NOCASE);

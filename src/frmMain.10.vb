@@ -1054,10 +1054,13 @@ Partial Friend Class frmMain
                         cn6.Open()
 
 
-                        ' The nuts row named like the target takes the name and unit of the entry
-                        ' chosen in foodch, with dec fixed at 2. This happens before the data file
-                        ' is touched.
+                        ' The nuts row of the target slot (past the rows of the same name before
+                        ' it) takes the name and unit of the entry chosen in foodch, with dec fixed
+                        ' at 2. This happens before the data file is touched.
                         rs6.Open("Select * from nuts where nutname='" & Replace(WebBrowser2.Document.DomDocument.getElementById("moveto").options(WebBrowser2.Document.DomDocument.getElementById("moveto").selectedIndex).text, "'", "''") & "'", cn6, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
+                        For a = 1 To b - 1
+                            If nn(a) = nn(b) Then rs6.MoveNext()
+                        Next
                         cmd.CommandText = "select * from nutsextra where nn='" & Replace(WebBrowser2.Document.DomDocument.getElementById("foodch").options(WebBrowser2.Document.DomDocument.getElementById("foodch").selectedIndex).text, "'", "''") & "'"
                         rs.Close()
                         rs = cmd.Execute
@@ -1148,9 +1151,12 @@ Partial Friend Class frmMain
                     End If
                     cn6.Open()
 
-                    ' The nuts row currently named nn(n1) takes the page's name, unit and dec
-                    ' before the data file is rewritten.
+                    ' The nuts row of slot n1 (past the rows named nn(n1) before it) takes the
+                    ' page's name, unit and dec before the data file is rewritten.
                     rs6.Open("Select * from nuts where nutname='" + Replace(nn(n1), "'", "''") + "'", cn6, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
+                    For a = 1 To n1 - 1
+                        If nn(a) = nn(n1) Then rs6.MoveNext()
+                    Next
                     rs6.Fields("nutname").Value = WebBrowser2.Document.DomDocument.getElementById("nn").value
                     rs6.Fields("unit").Value = WebBrowser2.Document.DomDocument.getElementById("uni").value
                     rs6.Fields("dec").Value = WebBrowser2.Document.DomDocument.getElementById("dec").value

@@ -42,6 +42,7 @@ Public Class FindTests
         Assert.Contains("Nutritional Information for 'Bread, wholemeal'", more)
         Assert.Contains("NMES: E2.8; ", more)
         Assert.Contains("Cl: N0; ", more)
+        Assert.DoesNotContain("Emp", more)
         Assert.Contains("Average of sliced loaves made with wholemeal flour", more)
         Assert.Contains("Additional nutrients in database:Malt; ", more)
         ' US foods: names in the chosen language, portion and nutrients, no further analysis.

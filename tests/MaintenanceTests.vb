@@ -269,16 +269,18 @@ Public Class MaintenanceTests
                 Dim out = child.StandardOutput.ReadToEnd()
                 Assert.True(child.HasExited AndAlso child.ExitCode = 0 AndAlso Not out.Contains("Total:"), out)
             End Using
-            ' Lact (nutsextra 3) into the free slot 53, whose nuts row takes its name: milk 4.7 g,
-            ' Cheddar 0.1 g, salted butter (anum 3424) 0.06 g from extra; no value for wholemeal bread.
+            ' Lact (nutsextra 3) into the free slot 53 (the 7th "Empty"), whose nuts row takes its
+            ' name: milk 4.7 g, Cheddar 0.1 g, salted butter (anum 3424) 0.06 g from extra; no value
+            ' for wholemeal bread.
             Assert.Equal("53|g", Db(Wd, "select rowid || '|' || unit from nuts where nutname='Lact'"))
+            Assert.Equal("Empty|Empty", Db(Wd, "select group_concat(nutname, '|') from nuts where rowid in (47, 52)"))
             Assert.Equal(" 4.7", Wdn(3, 53))
             Assert.Equal(" 0.1", Wdn(4, 53))
             Assert.Equal(" 0.06", Wdn(3424, 53))
             Assert.Equal("N0", Wdn(1, 53))
         Finally
             IO.File.WriteAllBytes(P & "/windiets.wdn", saved)
-            Db(Wd, "update nuts set nutname='Emp53', unit='', dec=0 where nutname='Lact'")
+            Db(Wd, "update nuts set nutname='Empty', unit='', dec=0 where nutname='Lact'")
         End Try
     End Sub
 
