@@ -6,7 +6,8 @@
 ' structure in frmMain.33.vb): warn, a 1-character fixed string (1 ANSI byte), then nutr, a
 ' Single (4 bytes, little-endian). Record (anum - 1) * 63 + nutrient holds nutrient 1 to 63 of
 ' food anum, and VB record numbers start at 1, so the record sits at byte ((anum - 1) * 63 +
-' nutrient - 1) * 5. Every food number from 1 up to the highest one in the table gets its 63
+' nutrient - 1) * 5. Every food number from 1 to 10942 (the UK and US foods, which Redefine
+' nutrient reads all of), or up to the highest one in the table if that is more, gets its 63
 ' records; any record the table does not give is written as warn "N" (no data) with value 0.
 '
 ' composition.txt holds one value a line: anum, nutrient number, value per 100 g and, optionally,
@@ -19,6 +20,7 @@ Imports System.IO
 
 Module MakeWdn
     Const NutrientsPerFood As Integer = 63
+    Const LastUsFood As Integer = 10942
 
     Function Main(ByVal args As String()) As Integer
         If args.Length <> 2 Then
@@ -27,7 +29,7 @@ Module MakeWdn
         End If
         Dim values As New Dictionary(Of Long, Single)
         Dim warns As New Dictionary(Of Long, Char)
-        Dim lastFood As Integer = 0
+        Dim lastFood As Integer = LastUsFood
         Dim lineNo As Integer = 0
         For Each rawLine As String In File.ReadAllLines(args(0))
             lineNo += 1

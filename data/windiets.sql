@@ -64,6 +64,9 @@ INSERT INTO foods VALUES
  (14102, 10, 'Bananas', '1 sml (80 g); 1 med (100 g); 1 lge (130 g)', 'Flesh only', 50),
  (17101, 11, 'Sunflower oil', '1 tsp (5 g); 1 tbsp (11 g)', 'Refined', 83),
  (17102, 12, 'Olive oil', '1 tsp (5 g); 1 tbsp (11 g)', 'Refined and virgin', 83);
+-- Redefine nutrient's per-food page names every food number 1-3423, so each number no sample
+-- food uses has a row with no code, no group and empty texts, which no lookup or search lists.
+INSERT INTO foods (anum, fname, portion, more) SELECT i, '', '', '' FROM (WITH RECURSIVE k(i) AS (SELECT 1 UNION ALL SELECT i + 1 FROM k WHERE i < 3423) SELECT i FROM k) WHERE i NOT IN (SELECT anum FROM foods);
 
 -- Fi menu groups: group = n of menu item Fi<n> (there is no Fi69), gnam = its text.
 CREATE TABLE typfoods ("group" INTEGER, gnam TEXT COLLATE NOCASE);
@@ -114,6 +117,10 @@ INSERT INTO usa VALUES
  (-11090, 3426, 'Broccoli, raw', '1 cup chopped (91 g); 1 spear (31 g)', 11, 'Broccoli, raw',
   'Broccoli, rå', 'Parsakaali, raaka', 'Brocoli cru', 'Brokkoli, roh', 'Broccoli crudi', 'Brokoliai, žali',
   'Brokoli mentah', 'Brokuł surowy', 'Brócolos crus', 'Brócoli crudo');
+-- Likewise every food number 3424-10942 has a row, for the same page.
+INSERT INTO usa (anum, fname, portion, english, danish, finnish, french, german, italian, lithuanian,
+ malaysian, polish, portugese, spanish) SELECT i, '', '', '', '', '', '', '', '', '', '', '', '', ''
+ FROM (WITH RECURSIVE k(i) AS (SELECT 3424 UNION ALL SELECT i + 1 FROM k WHERE i < 10942) SELECT i FROM k) WHERE i NOT IN (SELECT anum FROM usa);
 
 -- us menu groups: group = n of menu item us<n>, gnam = its text.
 CREATE TABLE typusfood ("group" INTEGER, gnam TEXT COLLATE NOCASE);

@@ -151,6 +151,8 @@ Partial Friend Class frmMain
         End If
         Me.Cursor = Cursors.Default
         dowhat = "redefine"
+        ' Stopped until the page is loaded, so a tick can't read the old page into an.
+        Timer1.Enabled = False
         WebBrowser2.Navigate(GetPath() & "\blank.htm")
     End Sub
 

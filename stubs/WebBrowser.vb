@@ -207,6 +207,9 @@ Namespace Global.System.Windows.Forms
             Friend ReadOnly Owner As WebBrowser
             Friend Doc As IHtmlDocument
             Private _written As StringBuilder
+            ' The first element of each id and name, in document order; built when first asked
+            ' for and dropped when the page changes (a page with 10942 boxes is read box by box).
+            Private _named As Dictionary(Of String, IElement)
 
             Friend Sub New(ByVal owner As WebBrowser, ByVal html As String)
                 Me.Owner = owner
@@ -216,6 +219,7 @@ Namespace Global.System.Windows.Forms
             ' A drop-down list with no option marked selected shows its first option, as in IE.
             Private Sub Load(ByVal html As String)
                 Doc = New HtmlParser().ParseDocument(html)
+                Forget()
                 SelectFirst(Doc.DocumentElement)
             End Sub
 
@@ -244,8 +248,22 @@ Namespace Global.System.Windows.Forms
             End Function
 
             ' As in IE, an element whose name matches counts as well as one whose id matches.
+            Friend Sub Forget()
+                _named = Nothing
+            End Sub
+
             Public Function getElementById(ByVal id As Object) As IeElement
-                Return Wrap(Find(Doc.DocumentElement, CStr(id)))
+                If _named Is Nothing Then
+                    _named = New Dictionary(Of String, IElement)(StringComparer.OrdinalIgnoreCase)
+                    For Each el As IElement In Doc.DocumentElement.QuerySelectorAll("*")
+                        For Each key As String In {el.Id, el.GetAttribute("name")}
+                            If key IsNot Nothing AndAlso Not _named.ContainsKey(key) Then _named(key) = el
+                        Next
+                    Next
+                End If
+                Dim found As IElement = Nothing
+                _named.TryGetValue(If(CStr(id), ""), found)
+                Return Wrap(found)
             End Function
 
             Public Function All(ByVal name As Object) As IeElement
@@ -479,6 +497,7 @@ Namespace Global.System.Windows.Forms
                 End Get
                 Set(ByVal v As Object)
                     _el.InnerHtml = If(v Is Nothing, "", CStr(v))
+                    _doc.Forget()
                     IeDocument.SelectFirst(_el)
                     Changed()
                 End Set

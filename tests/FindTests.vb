@@ -264,7 +264,7 @@ Public Class FindTests
     End Sub
 
     ' Confirms the advanced find page with nutrients n1, n2 and the exchange and factor boxes.
-    Private Shared Sub SetAdvancedFind(ByVal n1 As Integer, ByVal n2 As Integer, ByVal exch As String, ByVal fac As String)
+    Friend Shared Sub SetAdvancedFind(ByVal n1 As Integer, ByVal n2 As Integer, ByVal exch As String, ByVal fac As String)
         Ui.Click("mnuAdfind")
         Ui.WaitFor(Function() CStr(Ui.Field("dowhat")) = "adfindset" AndAlso Ui.Text("W2").Contains("Nutrient 2"))
         Ui.Run(Sub()

@@ -247,11 +247,30 @@ Public Class MaintenanceTests
         End Try
     End Sub
 
-    ' The job ends the program (End) once the files are written, so it runs in a second run of
-    ' this test, in its own process; this run checks what it wrote and puts it back.
+    ' Redefine nutrient ends the program (End) once the files are written, so the job runs in a
+    ' second run of the test, in its own process with WD_CHILD set; this run checks what it wrote
+    ' and puts the nutrient file and the spare slots back.
+    Private Shared Sub RunInChild(ByVal test As String, ByVal check As Action)
+        Dim saved = IO.File.ReadAllBytes(P & "/windiets.wdn")
+        Try
+            Dim start As New Diagnostics.ProcessStartInfo("mono", "xunit.console.exe Tests.dll -noshadow -noappdomain -method " & GetType(MaintenanceTests).FullName & "." & test) With {
+                .UseShellExecute = False, .RedirectStandardOutput = True, .WorkingDirectory = IO.Path.GetDirectoryName(P)}
+            start.EnvironmentVariables("WD_CHILD") = test
+            Using child = Diagnostics.Process.Start(start)
+                If Not child.WaitForExit(180000) Then child.Kill()
+                Dim out = child.StandardOutput.ReadToEnd()
+                Assert.True(child.HasExited AndAlso child.ExitCode = 0 AndAlso Not out.Contains("Total:"), out)
+            End Using
+            check()
+        Finally
+            IO.File.WriteAllBytes(P & "/windiets.wdn", saved)
+            Db(Wd, "update nuts set nutname='Empty', unit='', dec=0 where rowid>=47")
+        End Try
+    End Sub
+
     <Fact>
     Public Sub RedefineNutrientPutsAnExtraNutrientInAFreeSlot()
-        If Environment.GetEnvironmentVariable("WD_CHILD") = "redefine" Then
+        If Environment.GetEnvironmentVariable("WD_CHILD") = "RedefineNutrientPutsAnExtraNutrientInAFreeSlot" Then
             ClickAndLoad("mnuRefine", False)
             Ui.Run(Sub() Ui.Page("W2").getElementById("foodch").selectedIndex = 1)
             Ui.WaitFor(Function() CInt(Ui.Field("chosenfood")) = 1)
@@ -259,29 +278,51 @@ Public Class MaintenanceTests
             Ui.Click("Button2")
             Assert.Fail("the program did not end")
         End If
-        Dim saved = IO.File.ReadAllBytes(P & "/windiets.wdn")
-        Try
-            Dim start As New Diagnostics.ProcessStartInfo("mono", "xunit.console.exe Tests.dll -noshadow -noappdomain -method " & GetType(MaintenanceTests).FullName & ".RedefineNutrientPutsAnExtraNutrientInAFreeSlot") With {
-                .UseShellExecute = False, .RedirectStandardOutput = True, .WorkingDirectory = IO.Path.GetDirectoryName(P)}
-            start.EnvironmentVariables("WD_CHILD") = "redefine"
-            Using child = Diagnostics.Process.Start(start)
-                If Not child.WaitForExit(120000) Then child.Kill()
-                Dim out = child.StandardOutput.ReadToEnd()
-                Assert.True(child.HasExited AndAlso child.ExitCode = 0 AndAlso Not out.Contains("Total:"), out)
-            End Using
-            ' Lact (nutsextra 3) into the free slot 53 (the 7th "Empty"), whose nuts row takes its
-            ' name: milk 4.7 g, Cheddar 0.1 g, salted butter (anum 3424) 0.06 g from extra; no value
-            ' for wholemeal bread.
-            Assert.Equal("53|g", Db(Wd, "select rowid || '|' || unit from nuts where nutname='Lact'"))
-            Assert.Equal("Empty|Empty", Db(Wd, "select group_concat(nutname, '|') from nuts where rowid in (47, 52)"))
-            Assert.Equal(" 4.7", Wdn(3, 53))
-            Assert.Equal(" 0.1", Wdn(4, 53))
-            Assert.Equal(" 0.06", Wdn(3424, 53))
-            Assert.Equal("N0", Wdn(1, 53))
-        Finally
-            IO.File.WriteAllBytes(P & "/windiets.wdn", saved)
-            Db(Wd, "update nuts set nutname='Empty', unit='', dec=0 where nutname='Lact'")
-        End Try
+        RunInChild("RedefineNutrientPutsAnExtraNutrientInAFreeSlot",
+            Sub()
+                ' Lact (nutsextra 3) into the free slot 53 (the 7th "Empty"), whose nuts row takes its
+                ' name: milk 4.7 g, Cheddar 0.1 g, salted butter (anum 3424) 0.06 g from extra; no value
+                ' for wholemeal bread.
+                Assert.Equal("53|g", Db(Wd, "select rowid || '|' || unit from nuts where nutname='Lact'"))
+                Assert.Equal("Empty|Empty", Db(Wd, "select group_concat(nutname, '|') from nuts where rowid in (47, 52)"))
+                Assert.Equal(" 4.7", Wdn(3, 53))
+                Assert.Equal(" 0.1", Wdn(4, 53))
+                Assert.Equal(" 0.06", Wdn(3424, 53))
+                Assert.Equal("N0", Wdn(1, 53))
+            End Sub)
+    End Sub
+
+    ' With an Advanced find nutrient set, the page lists every UK and US food with a box for its
+    ' value in that slot; Confirm renames the slot and flags the changed values C.
+    <Fact>
+    Public Sub RedefineNutrientRenamesTheAdvancedFindSlotAndTakesEachFoodsValue()
+        If Environment.GetEnvironmentVariable("WD_CHILD") = "RedefineNutrientRenamesTheAdvancedFindSlotAndTakesEachFoodsValue" Then
+            NewWorkspace()
+            FindTests.SetAdvancedFind(55, 0, "", "")
+            Dim old = Ui.Run(Function() F.WebBrowser2.Document)
+            Ui.Click("mnuRefine")
+            Ui.WaitFor(Function() F.WebBrowser2.Document IsNot old AndAlso Ui.Page("W2").getElementById("10942") IsNot Nothing, 120)
+            Assert.Contains("Bread, wholemeal", Ui.Text("W2"))
+            Assert.Contains("Butter, salted", Ui.Text("W2"))
+            Ui.Run(Sub()
+                       Dim p As Object = Ui.Page("W2")
+                       p.getElementById("nn").value = "Fib"
+                       p.getElementById("uni").value = "g"
+                       p.getElementById("dec").value = "1"
+                       p.getElementById("3").value = "7.5"
+                       p.getElementById("3424").value = "2"
+                   End Sub)
+            Ui.Click("Button2")
+            Assert.Fail("the program did not end")
+        End If
+        RunInChild("RedefineNutrientRenamesTheAdvancedFindSlotAndTakesEachFoodsValue",
+            Sub()
+                Assert.Equal("Fib|g|1", Db(Wd, "select nutname || '|' || unit || '|' || dec from nuts where rowid=55"))
+                Assert.Equal("Empty", Db(Wd, "select nutname from nuts where rowid=47"))
+                Assert.Equal("C7.5", Wdn(3, 55))
+                Assert.Equal("C2", Wdn(3424, 55))
+                Assert.Equal("N0", Wdn(1, 55))
+            End Sub)
     End Sub
 
     <Fact>
@@ -298,6 +339,16 @@ Public Class MaintenanceTests
         Ui.Click("Button2")
         Assert.StartsWith("You can not replace this nutrient", Ui.Said.Last())
         Assert.Equal(0L, CLng(Db(Wd, "select count(*) from nuts where nutname='Galac'")))
+        ' Opened again, the page has both lists to choose from, even when it loads more slowly than
+        ' a Timer1 tick (100 ms), as a real browser's does.
+        Dim old = Ui.Run(Function() F.WebBrowser2.Document)
+        Ui.ClickAndRead("mnuRefine", Function()
+                                         Threading.Thread.Sleep(200)
+                                         Return True
+                                     End Function)
+        Ui.WaitFor(Function() F.WebBrowser2.Document IsNot old)
+        Assert.NotNull(Ui.Run(Function() Ui.Page("W2").getElementById("foodch")))
+        Assert.NotNull(Ui.Run(Function() Ui.Page("W2").getElementById("moveto")))
     End Sub
 
     <Fact>
