@@ -247,11 +247,11 @@ Namespace Global.System.Windows.Forms
                        String.Equals(el.GetAttribute("name"), name, StringComparison.OrdinalIgnoreCase)
             End Function
 
-            ' As in IE, an element whose name matches counts as well as one whose id matches.
             Friend Sub Forget()
                 _named = Nothing
             End Sub
 
+            ' As in IE, an element whose name matches counts as well as one whose id matches.
             Public Function getElementById(ByVal id As Object) As IeElement
                 If _named Is Nothing Then
                     _named = New Dictionary(Of String, IElement)(StringComparer.OrdinalIgnoreCase)
