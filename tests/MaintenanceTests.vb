@@ -299,9 +299,8 @@ Public Class MaintenanceTests
         If Environment.GetEnvironmentVariable("WD_CHILD") = "RedefineNutrientRenamesTheAdvancedFindSlotAndTakesEachFoodsValue" Then
             NewWorkspace()
             FindTests.SetAdvancedFind(55, 0, "", "")
-            Dim old = Ui.Run(Function() F.WebBrowser2.Document)
-            Ui.Click("mnuRefine")
-            Ui.WaitFor(Function() F.WebBrowser2.Document IsNot old AndAlso Ui.Page("W2").getElementById("10942") IsNot Nothing, 120)
+            ClickAndLoad("mnuRefine", False)
+            Assert.NotNull(Ui.Run(Function() Ui.Page("W2").getElementById("10942")))
             Assert.Contains("Bread, wholemeal", Ui.Text("W2"))
             Assert.Contains("Butter, salted", Ui.Text("W2"))
             Ui.Run(Sub()
