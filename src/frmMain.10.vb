@@ -1444,9 +1444,9 @@ Partial Friend Class frmMain
                             End Try
                             Try
 
+                                rs2.MoveFirst()
                                 FileClose(1)
                                 FileOpen(1, usethisfile + "\windiets.wdn", OpenMode.Random, OpenAccess.Write, OpenShare.Shared, 5)
-                                rs2.MoveFirst()
                                 Do While Not rs2.EOF
                                     ' Each local food (diet -2) becomes a global entry whose name
                                     ' gets a "+ " prefix. It takes the next anum, code and record

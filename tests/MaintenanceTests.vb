@@ -398,4 +398,22 @@ Public Class MaintenanceTests
             Db(Wd, "delete from glob where fname like 'IN %' or fname like '+ %'")
         End Try
     End Sub
+
+    <Fact>
+    Public Sub AddFoodTableWithNoWorkspaceLeavesTheNutrientFileReadable()
+        NewWorkspace()
+        Ui.CloseWorkspace()
+        ClickAndLoad("mnufdtables", True)
+        Ui.Click("Button2")
+        Assert.Equal("You must have a worksheet open.", Ui.Said.Last())
+        ' The breads' iron (nutrient 14, 1.6 and 2.7 mg) comes from the nutrient file.
+        NewWorkspace()
+        FindTests.SetAdvancedFind(14, 0, "", "")
+        Try
+            Ui.Click("Fi4")
+            Ui.WaitFor(Function() CStr(Ui.Field("dowhat")) = "adfind" AndAlso Ui.Text("W1").Contains("Fe (mg) 1.6 2.7"))
+        Finally
+            FindTests.SetAdvancedFind(0, 0, "", "")
+        End Try
+    End Sub
 End Class
