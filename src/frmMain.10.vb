@@ -1143,6 +1143,11 @@ Partial Friend Class frmMain
                         MsgBox("You can not replace nutrient before " + nn(31) + " in the list, but you can adjust its nutrient content. If this is what you intend then click this button again.")
                         Exit Sub
                     End If
+                    ' cn6 may still be open from a research database or an earlier screen.
+                    Try
+                        cn6.Close()
+                    Catch
+                    End Try
                     If Support.GetPath = usethisfile Then
                         cn6.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + Support.GetPath() + "\p\windiets.mdb"
 
@@ -1274,8 +1279,8 @@ Partial Friend Class frmMain
                     MsgBox(ex.Message)
                 End Try
 
-            ' Reads the answers to 100 questions from the page, taking one quests row per question
-            ' in recordset order. They are saved only when the page's person box matches
+            ' Reads the answers to up to 100 questions from the page, taking one quests row per
+            ' question in recordset order. They are saved only when the page's person box matches
             ' chosenfood.
             Case "questdata"
                 Dim an3(100) As String
@@ -1289,10 +1294,13 @@ Partial Friend Class frmMain
                 End Try
                 rs6.Open("select * from quests", cn6, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
                 For a = 1 To 100
+                    If rs6.EOF Then Exit For
                     ' Str puts a leading space before a positive number, which Mid removes: 7
                     ' gives " 7" and then "7", the name of question 7's radio group.
                     st = Str(a)
                     st = Mid(st, 2, Len(st) - 1)
+                    ' A reviewed questionnaire with fewer answer rows shows fewer questions.
+                    If WebBrowser2.Document.DomDocument.getElementsByName(st).length = 0 Then Exit For
                     ' The sixth column of the quests row sets how the answer is read. Type 0 reads
                     ' ten radios mapped to N, M, F and 1 to 7. Type 1 reads seven radios mapped to
                     ' N and 1 to 6. Type 2 takes the value of the element whose id is st. When
@@ -1383,7 +1391,7 @@ Partial Friend Class frmMain
                     rs6.Open("select * from people where person=" + CStr(chosenfood), cn6, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
                     ' bit is True when the person has no rows yet, and then 100 rows are added.
                     ' Otherwise the existing rows are overwritten in recordset order, one per
-                    ' question number.
+                    ' question number, and any missing past the last row are added.
                     If rs6.EOF Then
                         bit = True
                         rs6.Close()
@@ -1391,7 +1399,7 @@ Partial Friend Class frmMain
 
                     End If
                     For a = 1 To 100
-                        If bit Then rs6.AddNew()
+                        If bit Or rs6.EOF Then rs6.AddNew()
                         rs6.Fields("person").Value = chosenfood
                         rs6.Fields("qn").Value = a
                         rs6.Fields("freq").Value = an3(a)
@@ -1522,7 +1530,11 @@ Partial Friend Class frmMain
 
                                 Loop
 
-                            Catch
+                            Catch ex As Exception
+                                ' No food is added when the search fails; a still held the
+                                ' outer index here.
+                                a = 0
+                                MsgBox(ex.Message)
                             End Try
                             Try
                                 cn6.Close()
@@ -1592,9 +1604,13 @@ Partial Friend Class frmMain
                             FileClose(1)
                             FileOpen(1, usethisfile + "\windiets.wdn", OpenMode.Random, OpenAccess.Read, OpenShare.Shared, 5)
 
-                            ' Reconnects cn5 and cmd5 to dietprod.mdb. An error here is ignored.
+                            ' Reconnects cn5 and cmd5 to dietprod.mdb, even when global.mdb
+                            ' could not be opened. An error here is ignored.
                             Try
                                 cn5.Close()
+                            Catch
+                            End Try
+                            Try
                                 cn5.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + usethisfile + "\dietprod.mdb;Persist Security Info=False"
                                 cn5.Open()
                                 cmd5.ActiveConnection = cn5

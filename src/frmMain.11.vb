@@ -60,11 +60,10 @@ Partial Friend Class frmMain
                         If it1.warn = "N" Then
                             an = an & "<td style='width:14;background-color:#FF0000'></td>"
                         ElseIf drv(b) > 0 Then
-                            ' per maps the DRV onto a 0–124 scale. With 50% of the DRV, per = 62
-                            ' and rec = 193, so the cell colour is #C1C1FF. At 100%, rec = 131,
-                            ' giving #8383FF. From about 206% of the DRV, rec reaches 0 and the
-                            ' cell is pure blue.
-                            per = (it1.nutr * 124) / drv(b)
+                            ' per maps the DRV onto a 0–255 scale, as the key does. With 50% of
+                            ' the DRV, per = 127.5 and rec = 128, so the cell colour is #8080FF.
+                            ' From 100% of the DRV, rec reaches 0 and the cell is pure blue.
+                            per = (it1.nutr * 255) / drv(b)
                             rec = 255 - Int(per)
                             If rec < 0 Then rec = 0
                             hexs = Hex(rec)

@@ -19,19 +19,25 @@ Partial Friend Class frmMain
             SaveFileDialog1.Filter = "HTML files (*.htm)|*.htm"
             SaveFileDialog1.Title = "Save Analysis as HTML"
             If SaveFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
-                ' InStr finds the first dot, and everything from it onward is replaced: for
-                ' "C:\my.data\diet" x is 6, so the name becomes "C:\my.htm". A name with no dot
-                ' simply gets ".htm" added.
-                Dim x As Integer = InStr(SaveFileDialog1.FileName, ".", CompareMethod.Text)
+                ' InStr finds the first dot after the last folder separator, and everything
+                ' from it onward is replaced: "C:\my.data\diet.txt" becomes "C:\my.data\diet.htm".
+                ' A name with no dot simply gets ".htm" added.
+                Dim x As Integer = InStr(InStrRev(Replace(SaveFileDialog1.FileName, "/", "\"), "\") + 1, SaveFileDialog1.FileName, ".", CompareMethod.Text)
                 If x = 0 Then
                     SaveFileDialog1.FileName = SaveFileDialog1.FileName + ".htm"
                 Else
                     SaveFileDialog1.FileName = Mid(SaveFileDialog1.FileName, 1, x - 1) + ".htm"
                 End If
-                ' Output mode replaces any existing file with the same name.
-                FileOpen(2, SaveFileDialog1.FileName, OpenMode.Output, OpenAccess.Write, OpenShare.LockWrite)
-                Print(2, "<HTML><HEAD><TITLE>WinDiets Analysis</TITLE></HEAD><BODY>" & WebBrowser2.Document.DomDocument.body.innerHTML & "</BODY></HTML>")
-                FileClose(2)
+                ' Output mode replaces any existing file with the same name. A failed write still
+                ' releases file number 2.
+                Try
+                    FileOpen(2, SaveFileDialog1.FileName, OpenMode.Output, OpenAccess.Write, OpenShare.LockWrite)
+                    Print(2, "<HTML><HEAD><TITLE>WinDiets Analysis</TITLE></HEAD><BODY>" & WebBrowser2.Document.DomDocument.body.innerHTML & "</BODY></HTML>")
+                    FileClose(2)
+                Catch f
+                    FileClose(2)
+                    MsgBox(f.Message)
+                End Try
             End If
         End If
 
@@ -65,9 +71,9 @@ Partial Friend Class frmMain
     End Sub
 
     ''' <summary>
-    ''' Asks for a recipe file name and forces the .wr8 extension. When the dialog's CheckFileExists
-    ''' property is False, it copies the recipes.rce template from the program folder to that name.
-    ''' Finally it closes cn4, so the previously attached file is released.
+    ''' Asks for a recipe file name and forces the .wr8 extension. When no file of that name exists,
+    ''' it copies the recipes.rce template from the program folder to that name; an existing file is
+    ''' kept. Finally it closes cn4, so the previously attached file is released.
     ''' </summary>
     Private Sub newrecipe()
 
@@ -78,13 +84,13 @@ Partial Friend Class frmMain
         SaveFileDialog1.Title = "Open Recipe File"
         If SaveFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
             ' Uses the same first-dot rule as mnuSave_Click.
-            Dim x As Integer = InStr(SaveFileDialog1.FileName, ".", CompareMethod.Text)
+            Dim x As Integer = InStr(InStrRev(Replace(SaveFileDialog1.FileName, "/", "\"), "\") + 1, SaveFileDialog1.FileName, ".", CompareMethod.Text)
             If x = 0 Then
                 SaveFileDialog1.FileName = SaveFileDialog1.FileName + ".wr8"
             Else
                 SaveFileDialog1.FileName = Mid(SaveFileDialog1.FileName, 1, x - 1) + ".wr8"
             End If
-            If SaveFileDialog1.CheckFileExists = False Then
+            If Not IO.File.Exists(SaveFileDialog1.FileName) Then
                 Try
                     ' Copy errors are shown to the user and do not stop the method.
                     FileCopy(GetPath() + "\recipes.rce", SaveFileDialog1.FileName)
@@ -203,12 +209,16 @@ Partial Friend Class frmMain
             Catch
                 a = ""
             Finally
-                rs4.Close()
+                ' rs4 is not open when the query failed.
+                Try
+                    rs4.Close()
+                Catch
+                End Try
             End Try
             ' Builds the cooking page: name box, instructions area, a cookspan placeholder and a
             ' list of every cooking type in the watloss table.
             an = "<form name='f'><TABLE CELLSPACING=0 WIDTH=87% ALIGN=CENTER STYLE='border:2 solid GreenYellow;font-size:16;background-color:CornSilk;padding:2'><TR ALIGN=CENTER STYLE='background-color:GreenYellow;font-size:20'><TD COLSPAN=2><U>Cooking</U></TD></TR>"
-            an = an + "<TR><TD ALIGN=CENTER colspan=2>Recipe Name: <input type=text ID='recipename' maxlength=255 size=54 value='" + recipename + "'></TD></TR>"
+            an = an + "<TR><TD ALIGN=CENTER colspan=2>Recipe Name: <input type=text ID='recipename' maxlength=255 size=54 value='" + Replace(recipename, "'", "&#39;") + "'></TD></TR>"
             an = an + "<TR><TD ALIGN=CENTER colspan=2><TEXTAREA ID='instr' COLS=80 ROWS=5 WRAP=VIRTUAL>" + a + "</TEXTAREA></TD></TR>"
             an = an + "<TR ALIGN=LEFT><TD VALIGN=MIDDLE>Type instructions for cooking above and select the nearest cooking method on the right. Major cooking losses appear; you can alter them if you wish then click the 'Confirm' button.<BR><SPAN ID='cookspan'></SPAN>"
             an = an + "</TD><TD ALIGN=CENTER>"

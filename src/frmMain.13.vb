@@ -37,7 +37,7 @@ Partial Friend Class frmMain
             ' (6) lies before the backslash (10), so ".htm" is appended; a name with no dot gives
             ' 0 and is appended too.
             b = InStrRev(SaveFileDialog1.FileName, ".")
-            If b <= InStrRev(SaveFileDialog1.FileName, "\") Then SaveFileDialog1.FileName = SaveFileDialog1.FileName & ".htm" _
+            If b <= InStrRev(Replace(SaveFileDialog1.FileName, "/", "\"), "\") Then SaveFileDialog1.FileName = SaveFileDialog1.FileName & ".htm" _
             Else SaveFileDialog1.FileName = Mid(SaveFileDialog1.FileName, 1, b - 1) & ".htm"
             FileOpen(2, SaveFileDialog1.FileName, OpenMode.Output, OpenAccess.Write, OpenShare.LockWrite)
             ' innerHTML is read from the live DOM, so changes that page scripts made after loading
@@ -89,7 +89,7 @@ Escape3:
                 ' Rows with anum of 0 or less are skipped. n counts only the kept foods, so the
                 ' script arrays stay dense from 0.
                 If rs3.Fields("anum").Value > 0 Then
-                    an = an & "d[" & n & "]='" & rs3.Fields("fname").Value & "';" & Chr(13) & Chr(10)
+                    an = an & "d[" & n & "]='" & Replace(rs3.Fields("fname").Value & "", "'", "\'") & "';" & Chr(13) & Chr(10)
                     ' Columns 1 to 5 of nutan for the food fill five parallel arrays, all indexed
                     ' by n.
                     an = an & "en[" & n & "]=" & nutan(rs3.Fields("anum").Value, 1).nutr & ";" & Chr(13) & Chr(10)
@@ -129,7 +129,7 @@ Escape3:
             SaveFileDialog1.Title = "Easy Screen File"
             If SaveFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
                 n1 = InStrRev(SaveFileDialog1.FileName, ".")
-                If n1 <= InStrRev(SaveFileDialog1.FileName, "\") Then SaveFileDialog1.FileName = SaveFileDialog1.FileName & ".htm" _
+                If n1 <= InStrRev(Replace(SaveFileDialog1.FileName, "/", "\"), "\") Then SaveFileDialog1.FileName = SaveFileDialog1.FileName & ".htm" _
                 Else SaveFileDialog1.FileName = Mid(SaveFileDialog1.FileName, 1, n1 - 1) & ".htm"
                 Try
                     FileOpen(2, SaveFileDialog1.FileName, OpenMode.Output, OpenAccess.Write, OpenShare.Shared)
@@ -263,7 +263,7 @@ Escape3:
             n = 0
             Do While Not rs3.EOF
                 If rs3.Fields("anum").Value > 0 Then
-                    an = an & "food[" & n & "]='" & RTrim(rs3.Fields("fname").Value) & "';" & Chr(13) & Chr(10)
+                    an = an & "food[" & n & "]='" & Replace(RTrim(rs3.Fields("fname").Value), "'", "\'") & "';" & Chr(13) & Chr(10)
                     For a = 1 To 14
                         ' Each value is nutr*100/drv(a). For example, nutr 15 against a drv of 50
                         ' gives 30 in nut[a-1][n].
@@ -298,7 +298,7 @@ Escape3:
             SaveFileDialog1.Title = "Quiz File"
             If SaveFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
                 i = InStrRev(SaveFileDialog1.FileName, ".")
-                If i <= InStrRev(SaveFileDialog1.FileName, "\") Then SaveFileDialog1.FileName = SaveFileDialog1.FileName & ".htm" _
+                If i <= InStrRev(Replace(SaveFileDialog1.FileName, "/", "\"), "\") Then SaveFileDialog1.FileName = SaveFileDialog1.FileName & ".htm" _
                 Else SaveFileDialog1.FileName = Mid(SaveFileDialog1.FileName, 1, i - 1) & ".htm"
                 Try
                     FileOpen(2, SaveFileDialog1.FileName, OpenMode.Output, OpenAccess.Write, OpenShare.Shared)
@@ -307,11 +307,10 @@ Escape3:
                 Catch ex As Exception
                     MsgBox(ex.Message)
                 End Try
+                ' As for the easy screen, the saved page is shown only when the dialog was accepted.
+                dowhat = "quiz"
+                WebBrowser2.Navigate(SaveFileDialog1.FileName)
             End If
-            ' These lines run whether or not the dialog was accepted. On cancel, FileName is still
-            ' the empty string set above.
-            dowhat = "quiz"
-            WebBrowser2.Navigate(SaveFileDialog1.FileName)
         Catch
             MsgBox("Problem accessing workspace.")
             Exit Sub

@@ -59,7 +59,8 @@ Partial Friend Class frmMain
 			ComboBox3.SelectedIndex = 0
 			ComboBox4.SelectedIndex = 0
 			doinfo()
-		Catch
+		Catch ex As Exception
+			MsgBox(ex.Message)
 		End Try
 	End Sub
 	Private Sub mnuFindpers_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuFindpers.Click

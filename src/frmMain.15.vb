@@ -241,7 +241,7 @@ Partial Class frmMain
             ' If the last dot comes before the last backslash, it belongs to a folder name. For
             ' example, "C:\my.dir\week" becomes "C:\my.dir\week.di8", while "C:\d\plan.txt"
             ' becomes "C:\d\plan.di8".
-            If dotpos < InStrRev(SaveFileDialog1.FileName, "\") Then dotpos = 0
+            If dotpos < InStrRev(Replace(SaveFileDialog1.FileName, "/", "\"), "\") Then dotpos = 0
             If dotpos = 0 Then
                 SaveFileDialog1.FileName = SaveFileDialog1.FileName & ".di8"
             Else
@@ -357,8 +357,10 @@ Partial Class frmMain
 
                 FileClose(2)
             Catch ex As Exception
-                ' The limit checks run only after a failure. They name the likely cause before
-                ' falling back to the exception's own message.
+                ' The file is released first, so a later save can use number 2 again. The limit
+                ' checks run only after a failure. They name the likely cause before falling back
+                ' to the exception's own message.
+                FileClose(2)
                 If nlocal > 35 Then MsgBox("You have too many local foods (>35) used in this diet to be able to write a diet file.") : Exit Sub
                 For a = 1 To 7
                     For b = 1 To 6

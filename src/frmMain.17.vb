@@ -175,7 +175,11 @@ Partial Friend Class frmMain
                 MsgBox(e.Message)
             End Try
             an = an & "</TABLE>"
-            rs2.Close()
+            ' rs2 is already closed when the grouped query failed to open.
+            Try
+                rs2.Close()
+            Catch
+            End Try
             ' rs2 is reopened on the full eaten table, the state the other handlers expect
             ' when they call MoveFirst.
             rs2.Open("Select * From eaten", cn2, 2, 3)
@@ -233,7 +237,7 @@ Partial Friend Class frmMain
                                 tot(b) += (nutan(rs2.Fields("anum").Value, b).nutr * rs2.Fields("amt").Value) / 100
                             Next
                             ' dayc has bounds 0 to 7, so a stored day above 7 raises an error.
-                            ' The empty Catch swallows it, and no chart is shown.
+                            ' The Catch shows it, and no chart is shown.
                             dayc(rs2.Fields("day").Value) += 1
                         End If
                         rs2.MoveNext()
@@ -252,9 +256,9 @@ Partial Friend Class frmMain
                         rs2.MoveNext()
                     End While
                     mtitle = "Day " & day
-                ' The whole-diet case sets no title of its own. It gets "n days" below only
-                ' when n exceeds 1, so a diet with foods on a single day keeps an empty title.
+                ' The whole-diet case is titled "1 day", and "n days" below when n exceeds 1.
                 Case 2
+                    mtitle = "1 day"
                     While rs2.EOF = False
                         If rs2.Fields("diet").Value = diet Then
                             For b = 1 To 63
@@ -315,7 +319,8 @@ Partial Friend Class frmMain
             an &= "Ri = riboflavin; Ni = Nicotinic acid equivalents; Fo = Folacin; C = Vitamin C; A = Vitamin A; Ca = Calcium; Fe = Iron.</span></p>"
             dowhat = "analysis"
             WebBrowser2.Navigate(GetPath & "\blank.htm")
-        Catch
+        Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -345,14 +350,14 @@ Partial Friend Class frmMain
         OpenFileDialog1.Title = "Open Activity File"
         Try
             If OpenFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
+                ' File number 2 is opened before anything is deleted, so a file that can't be
+                ' opened leaves the diary as it was. It stays open for the whole read loop.
+                FileOpen(2, OpenFileDialog1.FileName, OpenMode.Input, OpenAccess.Read)
                 rs2.Close()
                 ' All existing acts rows for this diet are deleted first, so importing again
                 ' replaces the data rather than appending to it.
                 cn2.Execute("delete * From acts where diet=" & diet)
                 rs2.Open("Select * From acts", cn2, 2, 3)
-                ' File number 2 stays open for the whole read loop and is closed only after
-                ' EOF.
-                FileOpen(2, OpenFileDialog1.FileName, OpenMode.Input, OpenAccess.Read)
                 a = 1
                 b = 0
                 While EOF(2) = False
@@ -387,7 +392,18 @@ Partial Friend Class frmMain
             ' and 2 complete, and the 24 slots of day 3 are stored but not counted, so the
             ' message shows 2.
             MsgBox("Number of days activity diary entered = " & a - 1)
-        Catch
+        Catch ex As Exception
+            ' The file is released and rs2 goes back to eaten, as the other handlers expect.
+            FileClose(2)
+            Try
+                rs2.Close()
+            Catch
+            End Try
+            Try
+                rs2.Open("Select * from eaten", cn2, 2, 3)
+            Catch
+            End Try
+            MsgBox(ex.Message)
         End Try
 
     End Sub

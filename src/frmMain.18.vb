@@ -21,7 +21,7 @@ Partial Friend Class frmMain
 			' example, "C:\a.b\week" gets ".act" appended, while "C:\x\week.txt" becomes
 			' "C:\x\week.act".
 			i = InStrRev(SaveFileDialog1.FileName, ".")
-			If i < InStrRev(SaveFileDialog1.FileName, "\") Then i = 0
+			If i < InStrRev(Replace(SaveFileDialog1.FileName, "/", "\"), "\") Then i = 0
 			If i = 0 Then
 				SaveFileDialog1.FileName = SaveFileDialog1.FileName & ".act"
 			Else
@@ -53,7 +53,9 @@ Partial Friend Class frmMain
 								Next c
 								PrintLine(2, res)
 							Next a
-						Catch
+						Catch When rs3.EOF
+							' Only the end of the rows ends the file; any other error reaches the
+							' message below.
 							GoTo dun
 						End Try
 					Next b
@@ -62,6 +64,7 @@ dun:
 				FileClose(2)
 				MsgBox("Activity file has been saved successfully.")
 			Catch ex As Exception
+				FileClose(2)
 				MsgBox(ex.Message)
 			End Try
 		End If

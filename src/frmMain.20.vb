@@ -193,7 +193,8 @@ Partial Friend Class frmMain
             Select Case sender.text
                 Case "energy"
                     ' The prompt shows the stored value converted back to a percentage. Val reads
-                    ' non-numeric text as 0, which makes sens 100.
+                    ' non-numeric text as 0, which makes sens 100; the other prompts read theirs
+                    ' the same way.
                     temp2 = InputBox("Please enter the sensitivity on a scale 0 to 100% for energy.", "Energy Sensitivity", 100 - sens)
                     ' Cancel returns an empty string, so the value is kept. All four values are
                     ' still written back below.
@@ -203,19 +204,18 @@ Partial Friend Class frmMain
                 Case "saturates"
                     temp2 = InputBox("Please enter the sensitivity on a scale 0 to 100% for saturated fatty acids.", "Saturates Sensitivity", (4 - satsens) * 25)
                     If temp2 <> "" Then
-                        ' 100 gives 0, 75 gives 1 and 0 gives 4. CDbl throws on non-numeric text,
-                        ' which jumps to the Catch with rs2 still closed.
-                        satsens = 4 - CDbl(temp2) / 25
+                        ' 100 gives 0, 75 gives 1 and 0 gives 4.
+                        satsens = 4 - Val(temp2) / 25
                     End If
                 Case "sugars"
                     temp2 = InputBox("Please enter the sensitivity on a scale 0 to 100% for non-milk extrinsic sugars.", "Non-Milk Extrinsic Sugars Sensitivity", (4 - nmessens) * 25)
                     If temp2 <> "" Then
-                        nmessens = 4 - CDbl(temp2) / 25
+                        nmessens = 4 - Val(temp2) / 25
                     End If
                 Case "fibre"
                     temp2 = InputBox("Please enter the sensitivity on a scale 0 to 100% for dietary fibre.", "Fibre Sensitivity", (4 - fibsens) * 25)
                     If temp2 <> "" Then
-                        fibsens = 4 - CDbl(temp2) / 25
+                        fibsens = 4 - Val(temp2) / 25
                     End If
                 Case "defaults"
                     sens = 10
@@ -334,7 +334,7 @@ Partial Friend Class frmMain
                 ' Only nutrients with a positive RDA get a row, which also avoids dividing by
                 ' zero. %RDA is truncated: 45 against an RDA of 60 gives 75.
                 If rs3.Fields("amt").Value > 0 Then
-                    an &= "<TR ALIGN=CENTER><TD ALIGN=LEFT>" & nn(a) & "</td><td>" & uni(a) & "</td><td>" & d & "</td><td>" & rs3.Fields("amt").Value & "</td><td>" & Int(d * 100 / rs3.Fields("amt").Value)
+                    an &= "<TR ALIGN=CENTER><TD ALIGN=LEFT>" & nn(a) & "</td><td>" & uni(a) & "</td><td>" & d & "</td><td>" & rs3.Fields("amt").Value & "</td><td>" & Int(d * 100 / rs3.Fields("amt").Value) & "</td></tr>"
                 End If
                 rs3.moveNext()
             Next

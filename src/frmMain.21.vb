@@ -38,8 +38,9 @@ Partial Friend Class frmMain
                 n += 1
             End If
         Next a
+        ' With no eaten rows n is 0 and the totals stay 0.
         For a = 1 To 63
-            tot(a) = tot(a) / n
+            If n > 0 Then tot(a) = tot(a) / n
         Next a
 
         an = "<TABLE ALIGN=left width=50% CELLSPACING=0 STYLE='border:2 solid GreenYellow;font-size:14;background-color:CornSilk'><TR STYLE='background-color:GreenYellow;font-size:16'><td align=center colspan=6><b>Analysis of " & n & " days</b></td></tr>"
@@ -55,7 +56,7 @@ Partial Friend Class frmMain
                 rs3 = cmd3.Execute()
                 d = Math.Round(tot(a), dec(a))
                 If rs3.Fields("amt").Value > 0 Then
-                    an = an & "<TR ALIGN=CENTER><TD ALIGN=LEFT>" & nn(a) & "</td><td>" & uni(a) & "</td><td>" & d & "</td><td>" & rs3.Fields("amt").Value & "</td><td>" & Int((d * 100) / rs3.Fields("amt").Value)
+                    an = an & "<TR ALIGN=CENTER><TD ALIGN=LEFT>" & nn(a) & "</td><td>" & uni(a) & "</td><td>" & d & "</td><td>" & rs3.Fields("amt").Value & "</td><td>" & Int((d * 100) / rs3.Fields("amt").Value) & "</td></tr>"
                 End If
 
                 rs3.MoveNext()

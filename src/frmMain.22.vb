@@ -148,7 +148,9 @@ Partial Friend Class frmMain
                     End While
                 Next dd
 
-                ' Only one row per person is written here, unlike the per-day report.
+                ' Only one row per person is written here, unlike the per-day report. A person
+                ' with no eaten rows gets totals of 0.
+                If divider = 0 Then divider = 1
                 an = an & "<TR><TD>" & blah & "</TD>"
                 For b = 1 To numtab * 7
                     an = an & "<TD>" & Math.Round((tot(nun(b)) / divider), dec(nun(b))) & "</TD>"

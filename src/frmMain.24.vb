@@ -76,7 +76,7 @@ Partial Friend Class frmMain
         an = an & "Nutrients added to it depend on the Setup-Analysis Tables in the Settings menu and are shown on the left. You can add any of the nutrients on the right by using the Ctl key while you click on them. Then use the 'Confirm' button.</td></tr>"
         ' Lays out the chosen nutrients seven per table row, one row per group of slots.
         For c = 1 To numtab
-            an = an & "</tr>"
+            an = an & "<tr>"
             For b = 1 + (c - 1) * 7 To c * 7
                 an = an & "<td>" & nn(nun(b)) & "</td>"
             Next
@@ -150,10 +150,10 @@ Partial Friend Class frmMain
             For a = 1 To 100
                 If a = 1 Then
                     an = an & "<input type=text maxlength=54 style='position:absolute;left:410;width:300;top:0' value='" & _
-                    rs6.Fields("quest").Value & "'>"
+                    Replace(rs6.Fields("quest").Value & "", "'", "&#39;") & "'>"
                 Else
                     an = an & "<input type=text maxlength=54 style='position:absolute;left:410;width:300;top:0;visibility:hidden' value='" & _
-                    rs6.Fields("quest").Value & "'>"
+                    Replace(rs6.Fields("quest").Value & "", "'", "&#39;") & "'>"
                 End If
                 rs6.movenext()
             Next
@@ -179,7 +179,7 @@ Partial Friend Class frmMain
             ' extension. "C:\my.data\query" has its dot at 6 and backslash at 11, so .sql is
             ' appended. "C:\q.txt" becomes "C:\q.sql".
             f = InStrRev(SaveFileDialog1.FileName, ".")
-            If f < InStrRev(SaveFileDialog1.FileName, "\") Then f = 0
+            If f < InStrRev(Replace(SaveFileDialog1.FileName, "/", "\"), "\") Then f = 0
             If f = 0 Then
                 SaveFileDialog1.FileName = SaveFileDialog1.FileName & ".sql"
             Else

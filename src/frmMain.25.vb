@@ -107,7 +107,7 @@ Partial Friend Class frmMain
     Private Sub enterQuestion2(ByVal wantno As Integer)
 
         ' Index 0 is never used. The loops run from 1 to 100, so at most the first 100 questions
-        ' are shown.
+        ' are shown; each stops early at the end of its rows.
         Dim n(100) As Integer
         Dim t(100) As String
 
@@ -127,6 +127,7 @@ Partial Friend Class frmMain
         ' query below. A heading that cannot be converted to String is caught and leaves that
         ' entry Nothing, which renders as empty.
         For a = 1 To 100
+            If rs6.EOF Then Exit For
             n(a) = rs6.Fields(5).Value
             Try
                 t(a) = rs6.Fields(1).Value
@@ -153,6 +154,7 @@ Partial Friend Class frmMain
         End If
 
         For a = 1 To 100
+            If rs6.EOF Then Exit For
             ' Unlike enterQuestion, inputs are named by position a rather than by quests field 0.
             an = an & "<TR STYLE='background-color:lightyellow;font-weight:bold'><TD COLSPAN=2>" & t(a) & "</TD></TR>"
             an = an & "<TR WIDTH=70% STYLE='background-color:lightgreen;text-align:right'><TD>"

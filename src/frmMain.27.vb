@@ -15,7 +15,7 @@ Partial Friend Class frmMain
             ' "C:\q\diet.txt" becomes "C:\q\diet.htm", while "C:\my.dir\diet" gets ".htm"
             ' appended.
             k = InStrRev(SaveFileDialog1.FileName, ".")
-            If k = 0 Or k < InStrRev(SaveFileDialog1.FileName, "\") Then
+            If k = 0 Or k < InStrRev(Replace(SaveFileDialog1.FileName, "/", "\"), "\") Then
                 SaveFileDialog1.FileName = SaveFileDialog1.FileName + ".htm"
             Else
                 SaveFileDialog1.FileName = Mid(SaveFileDialog1.FileName, 1, k - 1) + ".htm"
@@ -47,9 +47,9 @@ Partial Friend Class frmMain
                 tt = tt & "por=new Array()" & vbCrLf
                 tt = tt & "wt=new Array()" & vbCrLf
                 tt = tt & "tot=new Array()" & vbCrLf
-                ' Defaults cover indices 0 to 99 only: medium size factor 1, frequency 0 and
+                ' Defaults cover one index per quests row: medium size factor 1, frequency 0 and
                 ' weight 0, matching the radio buttons that start checked.
-                tt = tt & "for(a=0;a<100;a++){siz[a]=1;fr[a]=0;wt[a]=0}" & vbCrLf
+                tt = tt & "for(a=0;a<" & rs6.RecordCount & ";a++){siz[a]=1;fr[a]=0;wt[a]=0}" & vbCrLf
                 tt = tt & "nut=new Array()" & vbCrLf
                 tt = tt & "nn=new Array()" & vbCrLf
                 tt = tt & "uni=new Array()" & vbCrLf
@@ -102,8 +102,8 @@ Partial Friend Class frmMain
                 While rs6.EOF = False
                     For b = 1 To r - 5
                         ' nut[b][n] holds nutrient b for food n, written as a bare JavaScript
-                        ' literal from column 5 + b.
-                        tt = tt & "nut[" & Mid(Str(b), 2, Len(Str(b)) - 1) & "][" & Mid(Str(n), 2, Len(Str(n)) - 1) & "]=" & rs6(5 + b).Value & vbCr & vbLf
+                        ' literal from column 5 + b; a Null amount is written as 0.
+                        tt = tt & "nut[" & Mid(Str(b), 2, Len(Str(b)) - 1) & "][" & Mid(Str(n), 2, Len(Str(n)) - 1) & "]=" & If(IsDBNull(rs6(5 + b).Value), 0, rs6(5 + b).Value) & vbCr & vbLf
                     Next
                     ' Appending an empty string turns a Null name into text, and escaping single
                     ' quotes keeps the name inside its quoted JavaScript literal.

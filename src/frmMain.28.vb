@@ -29,7 +29,7 @@ Partial Friend Class frmMain
 				' six-digit colour.
 				If Len(col) = 1 Then col = "0" & col
 				col = "#" & col & col & "FF"
-				an = an & "metname[" & n & "]='" & rs.Fields("activity").Value & "';" & "met[" & n & "]=" & rs.Fields("met").Value & ";" & "col[" & n & "]='" & col & "';" & vbCrLf
+				an = an & "metname[" & n & "]='" & Replace(rs.Fields("activity").Value & "", "'", "\'") & "';" & "met[" & n & "]=" & rs.Fields("met").Value & ";" & "col[" & n & "]='" & col & "';" & vbCrLf
 				n = n + 1
 				rs.MoveNext()
 			Loop
@@ -244,7 +244,8 @@ Partial Friend Class frmMain
 			End If
 			dowhat = "analysis"
 			WebBrowser2.Navigate(VB6.Support.GetPath() & "\blank.htm")
-		Catch
+		Catch ex As Exception
+			MsgBox(ex.Message)
 		End Try
 	End Sub
 	Private Sub mnuFinord_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFinord.Click

@@ -35,8 +35,9 @@ Partial Friend Class frmMain
             n = 0
             Do While rs5.EOF = False
                 ' Each product's name and company code share index n, which pairs every product
-                ' with its company in the script.
-                an = an & "product[" & n & "]='" & rs5.Fields("name").Value & "';co2[" & n & "]=" & rs5.Fields("co").Value & ";" & Chr(13) & Chr(10)
+                ' with its company in the script. Escaping single quotes keeps the name inside
+                ' its quoted JavaScript literal.
+                an = an & "product[" & n & "]='" & Replace(rs5.Fields("name").Value & "", "'", "\'") & "';co2[" & n & "]=" & rs5.Fields("co").Value & ";" & Chr(13) & Chr(10)
                 rs5.MoveNext()
                 n = n + 1
             Loop
@@ -47,7 +48,8 @@ Partial Friend Class frmMain
             Do While rs5.EOF = False
                 ' co1, address and datup are filled in the same alphabetical order as the company
                 ' list built later, so index i in these arrays matches option i in that list.
-                an = an & "co1[" & n & "]=" & rs5.Fields("co").Value & ";address[" & n & "]='" & rs5.Fields("address").Value & "';datup[" & n & "]='" & rs5.Fields("datup").Value & "';" & Chr(13) & Chr(10)
+                ' Quotes and line breaks in the address are escaped as in the product names.
+                an = an & "co1[" & n & "]=" & rs5.Fields("co").Value & ";address[" & n & "]='" & Replace(Replace(Replace(rs5.Fields("address").Value & "", "'", "\'"), vbCr, "\r"), vbLf, "\n") & "';datup[" & n & "]='" & rs5.Fields("datup").Value & "';" & Chr(13) & Chr(10)
                 rs5.MoveNext()
                 n = n + 1
             Loop

@@ -28,7 +28,8 @@ Partial Friend Class frmMain
             TextBox2.Text = ""
             TextBox1.Focus()
             ListBox1.SelectedIndex = -1
-        Catch
+        Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
     Private Sub mnuManual_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuManual.Click
@@ -169,8 +170,8 @@ Partial Friend Class frmMain
                 chosenfood = chosenfood + 1
             Loop
         Catch
-            an = an & "</table>"
         End Try
+        an = an & "</table>"
         dowhat = "fdtables"
         WebBrowser1.Navigate(VB6.GetPath & "\blank.htm")
         Try
@@ -192,7 +193,7 @@ Partial Friend Class frmMain
     Private Sub FindUSFoods(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles us1.Click, us2.Click, us3.Click, us4.Click, us5.Click, us6.Click, us7.Click, us8.Click, us9.Click, us10.Click, us11.Click, us12.Click, us13.Click, us14.Click, us15.Click, us16.Click, us17.Click, us18.Click, us19.Click, us20.Click, us21.Click, us22.Click, us23.Click, us24.Click
         Timer1.Enabled = False
         ComboBox1.SelectedIndex = 1
-        cmd.CommandText = "Select * from usa,typusfood where usa.group=typusfood.group and gnam='" & Replace(eventSender.text & "", "'", "''") & "'  order by '" & Replace(lan, "'", "''") & "'"
+        cmd.CommandText = "Select * from usa,typusfood where usa.group=typusfood.group and gnam='" & Replace(eventSender.text & "", "'", "''") & "'  order by [" & lan & "]"
         putfindonscreen(1)
     End Sub
     Private Sub mnuDown_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuDown.Click
@@ -274,7 +275,15 @@ Partial Friend Class frmMain
                 Loop
                 diet = 1
                 doinfo()
-            Catch
+            Catch ex As Exception
+                ' The tables may be left partly deleted and renumbered: the user is told, and
+                ' rs2 goes back to eaten.
+                Try
+                    rs2.Close()
+                Catch
+                End Try
+                rs2.Open("Select * from eaten", cn2, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
+                MsgBox("The person could not be removed completely: " & ex.Message)
             End Try
         End If
     End Sub

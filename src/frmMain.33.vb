@@ -73,6 +73,7 @@ Partial Friend Class frmMain
                     ' refused; a Null imported maximum throws and the check is skipped.
                     If j + rs6.Fields(0).Value > 4999 Then
                         MsgBox("There are too many local foods to combine these workspaces.")
+                        cn6.Close()
                         Exit Sub
                     End If
                 Catch : End Try
@@ -86,15 +87,19 @@ Partial Friend Class frmMain
                 ' Only the first settings row of each workspace is compared.
                 If rs6.Fields("custom").Value <> rs3.Fields("custom").Value Then
                     MsgBox("The workspaces are not compatible; one is custom and the other is not.")
+                    cn6.Close()
                     Exit Sub
                 End If
+            Else
+                Exit Sub
             End If
         Catch excp
             MsgBox(excp.Message)
             Exit Sub
         End Try
         ' Tables are copied in the order person, acts, nut, eaten, each by reopening rs6 and rs2;
-        ' any error ends the merge silently, and rows already added stay in place.
+        ' any error ends the merge with a message, rows already added stay in place and rs2 goes
+        ' back to eaten.
         Try
             rs6.Close()
             rs6.Open("Select * From person", cn6, adOpenDynamic, adLockOptimistic)
@@ -175,7 +180,17 @@ Partial Friend Class frmMain
             ' After the copy, diet is set to 1 before doinfo runs.
             diet = 1
             doinfo()
-        Catch
+        Catch excp
+            Try
+                cn6.Close()
+            Catch
+            End Try
+            Try
+                rs2.Close()
+            Catch
+            End Try
+            rs2.Open("Select * from eaten", cn2, adOpenDynamic, adLockOptimistic)
+            MsgBox("The workspaces were only partly combined: " & excp.Message)
         End Try
     End Sub
     ''' <summary>

@@ -360,8 +360,8 @@ Partial Friend Class frmMain
                         chosenfood2 = WebBrowser2.Document.DomDocument.getElementById("fried").selectedIndex
                         s = "<TABLE CELLSPACING=0 WIDTH=100% ALIGN=CENTER STYLE='border:2 solid GreenYellow;padding:2'><TR ALIGN=center style='background-color:GreenYellow;font-size:16'>"
                         s = s & "<td colspan=2><b>Fatty Acid Analysis</b></td></tr><tr><td colspan=2><input type=text id='name' value='"
-                        s = s & WebBrowser2.Document.DomDocument.getElementById("fried").item(WebBrowser2.Document.DomDocument.getElementById("fried").selectedIndex).text
-                        s = s & " with " & WebBrowser2.Document.DomDocument.getElementById("oil").item(WebBrowser2.Document.DomDocument.getElementById("oil").selectedIndex).text
+                        s = s & Replace(WebBrowser2.Document.DomDocument.getElementById("fried").item(WebBrowser2.Document.DomDocument.getElementById("fried").selectedIndex).text, "'", "&#39;")
+                        s = s & " with " & Replace(WebBrowser2.Document.DomDocument.getElementById("oil").item(WebBrowser2.Document.DomDocument.getElementById("oil").selectedIndex).text, "'", "&#39;")
                         s = s & "' style='width:460;font-family:" & Chr(34) & "courier new" & Chr(34) & ";font-size:12'></td></tr>"
 
                         cmd.CommandText = "select * from oils where id=" & WebBrowser2.Document.DomDocument.getElementById("oil").selectedIndex + 1
@@ -549,7 +549,7 @@ Partial Friend Class frmMain
                     If WebBrowser2.Document.DomDocument.getElementById("foodch").selectedIndex <> chosenfood Then
                         chosenfood = WebBrowser2.Document.DomDocument.getElementById("foodch").selectedIndex
                         Dim name As String = WebBrowser2.Document.DomDocument.getElementById("foodch").options(WebBrowser2.Document.DomDocument.getElementById("foodch").selectedIndex).text
-                        an = "<INPUT TYPE='TEXT' SIZE=54 MAXLENGTH=255 ID='fdname' value='" & name & "'>"
+                        an = "<INPUT TYPE='TEXT' SIZE=54 MAXLENGTH=255 ID='fdname' value='" & Replace(name, "'", "&#39;") & "'>"
                         cmd3.CommandText = "select * from nut where code=" & findcode(chosenfood)
                         Try
                             rs3.Close()

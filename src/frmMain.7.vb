@@ -226,7 +226,7 @@ nextone:        rs.MoveNext()
             code1 = Mid(Str(findcode(ord(a))), 2, Len(Str(findcode(ord(a)))) - 1)
             ' Rows follow ord. The value cell shows the warn flag followed by the value rounded to
             ' 2 places, and the button writes the food code into the hidden chg span.
-            an = an & "<TR ALIGN=LEFT><TD align=center valign=top>" & nut(ord(a)).warn & CType(System.Math.Round(CDbl(nut(ord(a)).nutr), 2), String) & "</TD><TD align=center><input type=button value='" & descrip(ord(a)) & "' onclick='document.getElementById(""chg"").innerHTML=""" & findcode(ord(a)) & """' style='border:0;width:480;background-color:aliceblue;text-align:left'>" & "<span id='" & code1 & "'></span></TD></TR>"
+            an = an & "<TR ALIGN=LEFT><TD align=center valign=top>" & nut(ord(a)).warn & CType(System.Math.Round(CDbl(nut(ord(a)).nutr), 2), String) & "</TD><TD align=center><input type=button value='" & Replace(descrip(ord(a)), "'", "&#39;") & "' onclick='document.getElementById(""chg"").innerHTML=""" & findcode(ord(a)) & """' style='border:0;width:480;background-color:aliceblue;text-align:left'>" & "<span id='" & code1 & "'></span></TD></TR>"
         Next
         an = an & "</table>" & "<span id='chg' style='visibility:hidden'></span>"
         an = an & "<p align=center style='font-size:12'>WinDiets, Example Nutrition Institute, Sampletown<BR>The Nutrient Databank is Crown copyright and has been reproduced<BR>under licence from the Controller of Her Majesty's Stationery Office.<br>USDA Nutrient Database for Standard Reference, Release No. 20.</p>"
@@ -326,9 +326,10 @@ nextone:        rs.MoveNext()
 		If SaveFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
 			Dim II As Integer
 			diet = 1
-			' Everything from the first dot in the name onward is replaced by .wd8, so mydiet.txt
-			' becomes mydiet.wd8. A name without a dot just gets the extension added.
-			II = InStr(SaveFileDialog1.FileName, ".", CompareMethod.Text)
+			' Everything from the first dot in the file name (after the last folder separator)
+			' onward is replaced by .wd8, so mydiet.txt becomes mydiet.wd8. A name without a dot
+			' just gets the extension added.
+			II = InStr(InStrRev(Replace(SaveFileDialog1.FileName, "/", "\"), "\") + 1, SaveFileDialog1.FileName, ".", CompareMethod.Text)
 			If II = 0 Then
 				SaveFileDialog1.FileName = SaveFileDialog1.FileName & ".wd8"
 			Else

@@ -73,6 +73,12 @@ Public Class ActivityTests
         Assert.Contains("Number of days activity diary entered = 1", Ui.Said)
         Assert.Equal(288L, CLng(Db(ws & ".wd8", "select count(*) from acts a, acts b where a.diet=1 and b.diet=2 and b.day=1 and a.mins=b.mins and a.level=b.level")))
         Assert.Equal(88L * 5 + 200, CLng(Db(ws & ".wd8", "select sum(level) from acts where diet=2")))
+        ' A file that can't be opened (another program holds it) leaves the diary as it was.
+        Using held As New IO.FileStream(file & ".act", IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.None)
+            Ui.Click("mnuActopen", file & ".act")
+        End Using
+        Assert.Contains("Sharing violation", Ui.Said.Last())
+        Assert.Equal(288L, CLng(Db(ws & ".wd8", "select count(*) from acts where diet=2")))
     End Sub
 
     <Fact>

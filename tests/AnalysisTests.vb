@@ -127,10 +127,11 @@ Public Class AnalysisTests
     Public Sub ColourGraphsAndComprehensive()
         Foods()
         FindPerson()
-        ' Bread's 922 kJ is 10 / 124 of 10600: 255 - 10 = F5; milk's 240 mg calcium 42 / 124 of 700.
+        ' On the key's scale, pure blue at 100 % of the DRV: bread's 922 kJ is 22 / 255 of 10600,
+        ' 255 - 22 = E9; milk's 240 mg calcium 87 / 255 of 700, 255 - 87 = A8.
         Assert.Contains("Day 1 - Breakfast", Show("mnuColour"))
-        Assert.Contains("background-color:#F5F5FF", Html())
-        Assert.Contains("background-color:#D5D5FF", Html())
+        Assert.Contains("background-color:#E9E9FF", Html())
+        Assert.Contains("background-color:#A8A8FF", Html())
         ' Bars are 400 px to 100 % DRV: vitamin C 2 mg of 40 is 20 px; the 2-day mean 9.25 mg 92.5.
         Assert.Contains("Day 1 - Breakfast", Show("mnuGrm"))
         Assert.Contains("blue;width:20;", Html())
@@ -197,6 +198,9 @@ Public Class AnalysisTests
         Ui.Click("mnuFsens", "100")
         Show("mnuReport")
         Assert.Equal(0, Face())
+        ' Text that is no number reads as 0 %, as for energy, and the worksheet stays open.
+        Ui.Click("mnuFsatsens", "none")
+        Assert.Equal(4.0, CDbl(Ui.Run(Function() Ui.Field("cn3").Execute("select satsens from settings").Fields(0).Value)), 3)
         Ui.Click("mnuFdefaults")
         Assert.Contains("The provision of protein is 263.6% of the  reference nutrient intake. Your protein intake is enough.", Show("mnuReport"))
         Assert.Equal(4, Face())
@@ -256,7 +260,9 @@ Public Class AnalysisTests
         Ui.Click("mnuPrint")
         Assert.Equal(n + 1, Ui.Said.Count)
         Assert.DoesNotContain("No printers are installed.", Ui.Said)
-        Dim file As String = Ui.TempDir() & "/analysis"
+        ' A dot in a folder's name is no extension.
+        Dim file As String = Ui.TempDir() & "/my.diets/analysis"
+        IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(file))
         Ui.Click("mnuSave", file)
         Assert.Contains("16.6 % energy", IO.File.ReadAllText(file & ".htm"))
         Workspace("1 1 12201 500")

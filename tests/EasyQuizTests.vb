@@ -45,9 +45,11 @@ Public Class EasyQuizTests
         Assert.Contains("d[3]=""Cheese, Cheddar"";en[3]=1708;", Script())
         Assert.Contains("sens=10;satsens=1;", Script())
 
-        ' Day 1: bread and milk at breakfast, cheese at lunch; a banana on day 2.
+        ' Day 1: bread and milk at breakfast, cheese at lunch, a named bread at dinner; a banana on
+        ' day 2.
         Dim dir = Workspace("1,1,1,11101,1,44,'Bread, wholemeal'", "1,1,3,12201,4,40,'Cheese, Cheddar'",
-                            "1,1,1,12101,3,200,'Milk, semi-skimmed, pasteurised'", "1,2,1,14102,10,100,'Bananas'")
+                            "1,1,1,12101,3,200,'Milk, semi-skimmed, pasteurised'", "1,2,1,14102,10,100,'Bananas'",
+                            "1,1,5,11102,2,30,'Nan''s bread'")
         Ui.Click("mnuFsatsens", "50")
         Show("mnuEasy", dir & "/easy")
         Assert.Contains("Easy screen", Ui.Text("W2"))
@@ -55,6 +57,7 @@ Public Class EasyQuizTests
         Assert.Contains("d[0]='Bread, wholemeal';", page)
         Assert.Contains("d[1]='Milk, semi-skimmed, pasteurised';", page)
         Assert.Contains("d[2]='Cheese, Cheddar';", page)
+        Assert.Contains("d[3]='Nan\'s bread';", page)
         Assert.DoesNotContain("Bananas", page)
         Assert.Equal(922, Num(page, "en[0]"), 3)
         Assert.Equal(2.8, Num(page, "sg[0]"), 3)
@@ -82,7 +85,7 @@ Public Class EasyQuizTests
 
         Dim foods As New List(Of String)
         For i = 1 To 10
-            foods.Add("1,1,1,0," & i & ",100,'" & {"Bread, wholemeal", "Bread, white", "Milk", "Cheese", "Eggs", "Potatoes", "Chips", "Carrots", "Apples", "Bananas"}(i - 1) & "'")
+            foods.Add("1,1,1,0," & i & ",100,'" & {"Bread, wholemeal", "Bread, white", "Milk", "Shepherd''s pie", "Eggs", "Potatoes", "Chips", "Carrots", "Apples", "Bananas"}(i - 1) & "'")
         Next
         foods.Add("1,1,2,0,12,11,'Olive oil'")
         Dim dir = Workspace(foods.ToArray())
@@ -92,6 +95,7 @@ Public Class EasyQuizTests
         Dim page = IO.File.ReadAllText(dir & "/quiz.htm")
         Assert.Contains("food[0]='Bread, wholemeal';", page)
         Assert.Contains("food[9]='Bananas';", page)
+        Assert.Contains("food[3]='Shepherd\'s pie';", page)
         Assert.DoesNotContain("Olive oil", page)
         Assert.Equal(922 * 100 / 10600, Num(page, "nut[0][0]"), 3)
         Assert.Equal(11 * 100 / 40, Num(page, "nut[10][9]"), 3)

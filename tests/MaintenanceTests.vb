@@ -192,6 +192,19 @@ Public Class MaintenanceTests
     <Fact>
     Public Sub EditProductFileAddsEditsAndDeletesCompanyAndProduct()
         NewWorkspace()
+        Try
+            ' Stored names with apostrophes, and an address on two lines, stay inside the page
+            ' script's strings.
+            Db(Dp, "insert into comps values (3, 'Quote Co', 'O''Neill''s Yard' || char(13) || char(10) || 'Town', '2011-02-03')")
+            Db(Dp, "insert into prods values (5, 'Baker''s bar', '', 3)")
+            ClickAndLoad("mnuEdprods", False)
+            Dim script = Ui.Run(Function() CStr(Ui.Page("W2").getElementsByTagName("SCRIPT")(0).innerHTML))
+            Assert.Contains("product[4]='Baker\'s bar';", script)
+            Assert.Contains("]='O\'Neill\'s Yard\r\nTown';", script)
+        Finally
+            Db(Dp, "delete from comps where co>2")
+            Db(Dp, "delete from prods where prod>4")
+        End Try
         Dim said = Ui.Said.Count
         Try
             ClickAndLoad("mnuEdprods", False)
@@ -298,6 +311,10 @@ Public Class MaintenanceTests
     Public Sub RedefineNutrientRenamesTheAdvancedFindSlotAndTakesEachFoodsValue()
         If Environment.GetEnvironmentVariable("WD_CHILD") = "RedefineNutrientRenamesTheAdvancedFindSlotAndTakesEachFoodsValue" Then
             NewWorkspace()
+            ' A research database is left open, as Open database leaves it.
+            Dim research = Ui.TempDir() & "/research.mdb"
+            IO.File.Copy(Dp, research)
+            Ui.Click("mnuOpendb", research)
             FindTests.SetAdvancedFind(55, 0, "", "")
             ClickAndLoad("mnuRefine", False)
             Assert.NotNull(Ui.Run(Function() Ui.Page("W2").getElementById("10942")))
@@ -376,6 +393,22 @@ Public Class MaintenanceTests
         NewWorkspace()
         AddLocalFood("Trial soup", "150")
         Try
+            ' A country whose global.mdb can't be opened at Confirm adds nothing, says why, and
+            ' leaves the dietetic products working.
+            Dim n = Db(Wd, "select count(*) from glob")
+            ClickAndLoad("mnufdtables", True)
+            Ui.WaitFor(Function() Ui.Text("W1").Contains("India"))
+            IO.File.Move(P & "/global.mdb", P & "/global.away")
+            Ui.Run(Sub()
+                       Ui.Page("W1").getElementsByName("sel")(0).checked = False
+                       Ui.Page("W1").getElementsByName("sel")(1).checked = True
+                   End Sub)
+            Ui.Click("Button2")
+            IO.File.Move(P & "/global.away", P & "/global.mdb")
+            Assert.Contains("global.mdb", Ui.Said.Last())
+            Assert.Equal(n, Db(Wd, "select count(*) from glob"))
+            ClickAndLoad("mnuKind", False)
+            Assert.True(Ui.Run(Function() Ui.Page("W2").getElementById("kind1").options.length > 0))
             ClickAndLoad("mnufdtables", True)
             Ui.WaitFor(Function() Ui.Text("W1").Contains("India"))
             Ui.Run(Sub()
@@ -395,6 +428,7 @@ Public Class MaintenanceTests
             Dim soup = CInt(Db(Wd, "select anum from glob where fname='+ Trial soup'"))
             Assert.Equal(" 150", Wdn(soup, 1))
         Finally
+            If IO.File.Exists(P & "/global.away") Then IO.File.Move(P & "/global.away", P & "/global.mdb")
             Db(Wd, "delete from glob where fname like 'IN %' or fname like '+ %'")
         End Try
     End Sub

@@ -89,6 +89,13 @@ Public Class RecipeTests
         Ui.Click("mnuSelrcpfi", d & "/r1.wr8")
         Ui.Click("mnuFindrec")
         Ui.WaitFor(Function() Ui.Text("W2").Contains("Leek soup"))
+        ' New recipe file on an existing file keeps its recipes; a dot in a folder's name is no
+        ' extension.
+        Ui.Click("mnuNewrcpfi", d & "/r1.wr8", "Yes")
+        Assert.Equal("Leek soup", Db(d & "/r1.wr8", "select recname from recipes where r=2"))
+        IO.Directory.CreateDirectory(d & "/my.recipes")
+        Ui.Click("mnuNewrcpfi", d & "/my.recipes/r3")
+        Assert.Equal("Cheese on toast", Db(d & "/my.recipes/r3.wr8", "select recname from recipes"))
     End Sub
 
     <Fact>
@@ -107,18 +114,25 @@ Public Class RecipeTests
     <Fact>
     Public Sub FindRecipeLoadsItForEditing()
         Dim d = Workspace()
+        ' A recipe file's name with an apostrophe (the program's own entry turns it into `).
+        Db(d & "/r.wr8", "update recipes set recname='Nan''s cheese on toast'")
         Clear()
         ' From a find list, whose Timer1 runs: Timer1 waits for the recipe list.
         Ui.Click("Fi4")
         Ui.WaitFor(Function() F.Timer1.Enabled AndAlso Ui.Text("W2").Contains("DRV"))
         Assert.False(Ui.ClickAndRead("mnuFindrec", Function() F.Timer1.Enabled))
-        Ui.WaitFor(Function() Ui.Text("W2").Contains("Cheese on toast"))
+        Ui.WaitFor(Function() Ui.Text("W2").Contains("cheese on toast"))
         Ui.Run(Sub() Ui.Page("W2").getElementById("foodch").selectedIndex = 0)
-        Ui.WaitFor(Function() Ui.Text("W1").StartsWith("Recipe: Cheese on toast"))
+        Ui.WaitFor(Function() Ui.Text("W1").StartsWith("Recipe: Nan's cheese on toast"))
         Assert.Contains("Bread, white72 g", Ui.Text("W1"))
         Assert.Contains("Cheese, Cheddar40 g", Ui.Text("W1"))
         Assert.Equal(2L, Db(d & "/w.wd8", "select count(*) from eaten where diet=-1"))
         Assert.False(Ui.Run(Function() F.ComboBox3.Enabled OrElse F.mnuDay.Enabled))
+        ' Save recipe shows the whole name.
+        Clear()
+        Ui.Click("mnuCook")
+        Ui.WaitFor(Function() Ui.Text("W2").Contains("Recipe Name"))
+        Assert.Equal("Nan's cheese on toast", Ui.Run(Function() CStr(Ui.Page("W2").getElementById("recipename").value)))
     End Sub
 
     <Fact>
@@ -227,11 +241,17 @@ Public Class RecipeTests
     Public Sub EditLocalFoodInPlace()
         Dim w = Workspace() & "/w.wd8"
         AddLocal("Pea soup", "n", "0", "100", "n", "1", "10")
+        ' A name with an apostrophe, as a workspace made elsewhere may hold (the program's own
+        ' entry turns it into `), comes back whole; New recipe and Exit recipe reload the rows.
+        Db(w, "update eaten set fname='Nan''s pea soup' where diet=-2")
+        Ui.Click("mnuNewrec")
+        Ui.Click("mnuExrecip")
         Clear()
         Ui.Click("mnuEditlocal")
-        Ui.WaitFor(Function() Ui.Text("W2").Contains("Pea soup"))
+        Ui.WaitFor(Function() Ui.Text("W2").Contains("pea soup"))
         Ui.Run(Sub() Ui.Page("W2").getElementById("foodch").selectedIndex = 0)
         Ui.WaitFor(Function() Ui.Run(Function() Ui.Page("W2").getElementById("fdname") IsNot Nothing))
+        Assert.Equal("Nan's pea soup", Ui.Run(Function() CStr(Ui.Page("W2").getElementById("fdname").value)))
         Assert.Equal("100", Ui.Run(Function() CStr(Ui.Page("W2").getElementsByName("n")(0).value)))
         Ui.Run(Sub() Ui.Page("W2").getElementsByName("n")(0).value = "120")
         Ui.Click("Button2")

@@ -143,6 +143,11 @@ Public Class ResearchTests
         Assert.Equal({"You can now enter data from questionnaires."}, Ui.Said.Where(Function(m) Not m.Contains("File name:")))
         Assert.Equal("Bread|1;Milk|2;", Rows(db, "select food, q from foods order by numb"))
         Assert.Equal("1|Bread|0|150|75|1|922|0;2|Milk|1|300|150|1|195|4.7;3||0|0|0|1|0|0;", Rows(db, "select numbq, quest, calc, totwt, porwt, fact, En, Lact from quests where numbq<4"))
+        ' A question's text with an apostrophe, as a database made elsewhere may hold (the
+        ' program's own entry turns it into `), comes back whole.
+        Ui.Db(db, "update quests set quest='Nan''s bread' where numbq=1")
+        Ui.Show("mnuQopen")
+        Assert.Equal("Nan's bread", Ui.Run(Function() CStr(Ui.Page("W2").getElementsByTagName("input")(4).value)))
     End Sub
 
     ' Checks radio i of the group named name on the questionnaire page, as a click does.
@@ -196,6 +201,17 @@ Public Class ResearchTests
         Assert.True(Ui.Run(Function() Ui.Page("W2").getElementsByName("1")(5).checked And Ui.Page("W2").getElementsByName("S1")(2).checked And Ui.Page("W2").getElementsByName("2")(2).checked))
         Ui.Click("Button2", "No")
         Assert.Equal("1|1|3|2;1|2|2|0;1|3|N|1;", Rows(db, "select person, qn, freq, bors from people where qn<4 and person=1"))
+        ' A database with 50 questions and 40 answers of person 1 is reviewed and saved.
+        Ui.Db(db, "delete from quests where numbq>50")
+        Ui.Db(db, "delete from people where person=1 and qn>40")
+        Ui.Click("mnuEntquest")
+        WaitForQuestionnaire("3")
+        Ui.Run(Sub() Ui.Page("W2").getElementById("person").value = "1")
+        Ui.Click("Button2")
+        WaitForQuestionnaire("1")
+        Assert.True(Ui.Run(Function() Ui.Page("W2").getElementsByName("1")(5).checked And Ui.Page("W2").getElementsByName("2")(2).checked))
+        Ui.Click("Button2", "No")
+        Assert.Equal("1|1|3|2;1|2|2|0;", Rows(db, "select person, qn, freq, bors from people where qn<3 and person=1"))
     End Sub
 
     <Fact>
@@ -236,10 +252,13 @@ Public Class ResearchTests
         Ui.Said.Clear()
         Ui.Click("mnuSavesql", db & ".sql")
         Assert.Contains("You must open a database first.", Ui.Said)
+        ' A 101st question whose nutrients are missing (Null).
+        Ui.Db(db, "insert into quests (numbq, quest, totwt, porwt, fact, calc) values (101, 'Extra', 0, 0, 1, 0)")
         Ui.Click("mnuWebquest", IO.Path.GetDirectoryName(db) & "/web")
         Ui.WaitFor(Function() Ui.Text("W2").Contains("FOOD FREQUENCY QUESTIONNAIRE"))
         Dim page As String = IO.File.ReadAllText(IO.Path.GetDirectoryName(db) & "/web.htm")
-        For Each s In {"q[0]='Bread'", "typ[0]='0'", "por[0]='75'", "nut[1][0]=922", "q[1]='Milk'", "typ[1]='1'", "por[1]='150'", "nut[1][1]=195", "nn[1]='En';", "uni[1]='kJ';", "n=100"}
+        For Each s In {"q[0]='Bread'", "typ[0]='0'", "por[0]='75'", "nut[1][0]=922", "q[1]='Milk'", "typ[1]='1'", "por[1]='150'", "nut[1][1]=195", "nn[1]='En';", "uni[1]='kJ';", "n=101",
+                       "for(a=0;a<101;a++){siz[a]=1;fr[a]=0;wt[a]=0}", "nut[1][100]=0" & vbCrLf}
             Assert.Contains(s, page)
         Next
     End Sub

@@ -145,8 +145,10 @@ Friend Module Ui
         Return d
     End Function
 
+    ' The box opened last is answered first.
     Private Sub Answer(ByVal sender As Object, ByVal e As EventArgs)
-        For Each form As Form In Application.OpenForms
+        For i = Application.OpenForms.Count - 1 To 0 Step -1
+            Dim form As Form = Application.OpenForms(i)
             If form Is F OrElse Not form.Visible OrElse Not form.Modal Then Continue For
             Dim reply As String = If(Replies.Count > 0, Replies.Dequeue(), Nothing)
             Dim boxes As New List(Of Control)
@@ -163,8 +165,10 @@ Friend Module Ui
             GC.SuppressFinalize(form)
             If named IsNot Nothing Then
                 named.Text = reply
+                ' Clicked after this tick, so that the timer can answer the box the dialog may
+                ' ask (a file to replace).
                 For Each c In boxes
-                    If TypeOf c Is Button AndAlso (c.Text = "Save" OrElse c.Text = "Open" OrElse c.Text = "OK") Then CType(c, Button).PerformClick() : Exit For
+                    If TypeOf c Is Button AndAlso (c.Text = "Save" OrElse c.Text = "Open" OrElse c.Text = "OK") Then form.BeginInvoke(New Action(AddressOf CType(c, Button).PerformClick)) : Exit For
                 Next
             ElseIf typed IsNot Nothing AndAlso form.GetType().Name <> "MessageBoxForm" Then
                 If reply Is Nothing Then

@@ -54,6 +54,12 @@ Public Class WorkspaceTests
         Assert.Equal(True, Db(c, "select custom from settings"))
         Assert.StartsWith("Day 1 - Meal 1", Ui.Text("W1"))
         Assert.True(Ui.Run(Function() F.Button1.Visible AndAlso F.TextBox4.Visible AndAlso Not F.ComboBox3.Visible AndAlso Not F.mnuStandard.Visible))
+        ' A dot in a folder's name is no extension.
+        Dim dotted = Ui.TempDir() & "/my.diets"
+        IO.Directory.CreateDirectory(dotted)
+        Ui.Click("mnuNewwsp", dotted & "/w")
+        Ui.WaitFor(Function() F.Text.EndsWith(dotted & "/w.wd8"))
+        Assert.True(IO.File.Exists(dotted & "/w.wd8"))
     End Sub
 
     <Fact>
@@ -206,6 +212,11 @@ Public Class WorkspaceTests
         Assert.Contains("Are you sure you want to remove Person 1?", Ui.Said)
         Ui.WaitFor(Function() Db(w, "select count(*) from person").ToString() = "1")
         Assert.Equal("Ann O'Hara", Db(w, "select name from person where diet=1"))
+        ' A row that fails part way through (an activity with no person) is reported.
+        Ui.Click("mnuAddpers")
+        Db(w, "insert into acts (diet, day, mins, level) values (null, 1, 0, 1)")
+        Ui.Click("mnuDel", "Yes")
+        Assert.StartsWith("The person could not be removed completely", Ui.Said.Last())
     End Sub
 
     <Fact>
@@ -251,6 +262,12 @@ Public Class WorkspaceTests
         Assert.Equal("Bee", Db(a, "select name from person where diet=2"))
         Assert.Equal("Cake", Db(a, "select fname from eaten where diet=2 and code=1 and amt=70"))
         Assert.Equal("1", CStr(Db(a, "select count(*) from eaten where diet=-2")))
+        ' A local food's nutrient with no code stops the copy, which says so; the worksheet goes on.
+        Db(b, "insert into nut (code, nn, nutr, warn) values (null, 'En', 100, '')")
+        Ui.Click("mnuCombine", b)
+        Assert.StartsWith("The workspaces were only partly combined", Ui.Said.Last())
+        Eat("11102", "20")
+        Ui.WaitFor(Function() Rows() = 2)
     End Sub
 
     <Fact>
@@ -286,6 +303,17 @@ Public Class WorkspaceTests
         Assert.Equal(500.0, CDbl(Db(v, "select nutr from nut where nn='En' and code=" & code)))
         Assert.Equal("12|41|F|62.5|1.6|Dot|2 Low Rd, Town|none", CStr(Db(v, "select agesex||'|'||age||'|'||sex||'|'||wt||'|'||ht||'|'||name||'|'||address||'|'||comments from person where diet=1")))
         Assert.Equal(8100.0F, Ui.Field("drv")(1))
+        ' 21 foods in a meal can't be written; the file is let go, so the next save works.
+        For i = 1 To 21
+            Db(v, "insert into eaten (diet,day,meal,code,anum,amt,fname) values (1,3,1,11102,2,10,'Bread, white')")
+        Next
+        Ui.Click("mnuOpwsp", v)
+        Ui.Click("mnuSavediet", file & "2")
+        Assert.StartsWith("One or more meals has exceeded the limit", Ui.Said.Last())
+        Db(v, "delete from eaten where day=3")
+        Ui.Click("mnuOpwsp", v)
+        Ui.Click("mnuSavediet", file & "3")
+        Ui.WaitFor(Function() IO.File.Exists(file & "3.di8") AndAlso New IO.FileInfo(file & "3.di8").Length > 0)
     End Sub
 
     <Fact>
