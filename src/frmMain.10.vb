@@ -1294,12 +1294,12 @@ Partial Friend Class frmMain
                 End Try
                 rs6.Open("select * from quests", cn6, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
                 For a = 1 To 100
-                    If rs6.EOF Then Exit For
                     ' Str puts a leading space before a positive number, which Mid removes: 7
                     ' gives " 7" and then "7", the name of question 7's radio group.
                     st = Str(a)
                     st = Mid(st, 2, Len(st) - 1)
-                    ' A reviewed questionnaire with fewer answer rows shows fewer questions.
+                    ' The page holds one question per quests row, or fewer when a reviewed
+                    ' questionnaire has fewer answer rows, so the loop ends with the page.
                     If WebBrowser2.Document.DomDocument.getElementsByName(st).length = 0 Then Exit For
                     ' The sixth column of the quests row sets how the answer is read. Type 0 reads
                     ' ten radios mapped to N, M, F and 1 to 7. Type 1 reads seven radios mapped to
