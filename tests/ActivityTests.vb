@@ -1,4 +1,4 @@
-' Issue 9: the activity diary, its custom-workspace bars, activity files and the analysis.
+' The activity diary, its custom-workspace bars, activity files and the analysis.
 Public Class ActivityTests
     Public Sub New()
         Ui.Start()

@@ -1,4 +1,4 @@
-' Issue 8: analyses, reference values and output, run from their menus on foods entered in a new
+' Analyses, reference values and output, run from their menus on foods entered in a new
 ' workspace. Figures are worked by hand from data/composition.txt (per 100 g) and table drvs.
 Public Class AnalysisTests
     Public Sub New()

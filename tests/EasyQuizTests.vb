@@ -1,4 +1,4 @@
-' Issue 11: the easy screen and the quiz, shown from their templates and saved with the foods
+' The easy screen and the quiz, shown from their templates and saved with the foods
 ' entered. Figures are per 100 g from data/composition.txt; DRVs of men 19-50 (person 1's group 8):
 ' energy 10600 kJ, vitamin C 40 mg, iron 8.7 mg.
 Imports System.Linq

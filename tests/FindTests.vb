@@ -1,4 +1,4 @@
-' Issue 7: finding foods (food groups, advanced find, by composition, fried foods, dietetic
+' Finding foods (food groups, advanced find, by composition, fried foods, dietetic
 ' products) and the reference screens of the Help menu.
 Public Class FindTests
     Public Sub New()

@@ -1,4 +1,4 @@
-' Issue 13: the Password menu: password, change password, downloads, dietetic product file,
+' The Password menu: password, change password, downloads, dietetic product file,
 ' redefine nutrient, local to global and food tables. Each test undoes its changes to bin/p.
 Imports System.Net
 Imports System.Reflection

@@ -1,4 +1,4 @@
-' Issue 10: recipes, food labels and local foods. The figures are worked by hand from
+' Recipes, food labels and local foods. The figures are worked by hand from
 ' data/composition.txt: per 100 g, white bread (anum 2) En 931 kJ, Fat 1.6, SFA 0.4, NSP 1.5,
 ' Prot 7.9, Thia 0.20, Na 460, Water 37.3, CHO 46.1, Sugrs 2.6; Cheddar (anum 4) En 1708,
 ' Fat 34.4, SFA 21.7, NSP 0, Prot 25.5, Thia 0.03, Na 670, Water 36.0, CHO 0.1, Sugrs 0.1.

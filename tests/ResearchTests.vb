@@ -1,4 +1,4 @@
-' Issue 12: research databases, SQL queries and food frequency questionnaires.
+' Research databases, SQL queries and food frequency questionnaires.
 Public Class ResearchTests
     Public Sub New()
         Ui.Start()

@@ -1,4 +1,4 @@
-' Issue 5 and 2: the program starts through its own Main to the welcome page; language menus; Exit.
+' The program starts through its own Main to the welcome page; language menus; Exit.
 Public Class StartTests
     Public Sub New()
         Ui.Start()

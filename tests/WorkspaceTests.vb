@@ -1,4 +1,4 @@
-' Issue 6: workspaces, entering foods, day and meal, persons, the food box, combining and diet
+' Workspaces, entering foods, day and meal, persons, the food box, combining and diet
 ' files. Foods (windiets.sql): 11101 Bread, wholemeal (anum 1); 11102 Bread, white (anum 2);
 ' 12201 Cheese, Cheddar (anum 4). DRV energy (drvs.d1): group 8 Males 19-50 10600 kJ, group 12
 ' Females 19-50 8100 kJ. 2 oz = 2 x 28.35 = 56.7 g.
