@@ -1042,14 +1042,14 @@ Partial Friend Class frmMain
                             cn6.Close()
                         Catch
                         End Try
-                        ' When usethisfile equals the program path, the database is opened from
-                        ' its p subfolder; otherwise it is opened from usethisfile. The
+                        ' When datafolder equals the program path, the database is opened from
+                        ' its p subfolder; otherwise it is opened from datafolder. The
                         ' localglobal branch makes the same choice.
-                        If Support.GetPath = usethisfile Then
+                        If Support.GetPath = datafolder Then
                             cn6.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + Support.GetPath() + "\p\windiets.mdb"
 
                         Else
-                            cn6.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + usethisfile + "\windiets.mdb"
+                            cn6.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + datafolder + "\windiets.mdb"
                         End If
                         cn6.Open()
 
@@ -1078,7 +1078,7 @@ Partial Friend Class frmMain
                         ' windiets.wdn is opened for random access with a record length of 5. Each
                         ' food a owns 63 consecutive records, and slot b of food a is record
                         ' (a-1)*63+b, so food 2, slot 35 is record 98.
-                        FileOpen(1, usethisfile + "\windiets.wdn", OpenMode.Random, OpenAccess.Write, OpenShare.Shared, 5)
+                        FileOpen(1, datafolder + "\windiets.wdn", OpenMode.Random, OpenAccess.Write, OpenShare.Shared, 5)
                         ' bit was set False above and is not changed on this path, so this pass
                         ' always runs. It sets the whole column to 0 flagged N before values are
                         ' copied in.
@@ -1148,11 +1148,11 @@ Partial Friend Class frmMain
                         cn6.Close()
                     Catch
                     End Try
-                    If Support.GetPath = usethisfile Then
+                    If Support.GetPath = datafolder Then
                         cn6.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + Support.GetPath() + "\p\windiets.mdb"
 
                     Else
-                        cn6.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + usethisfile + "\windiets.mdb"
+                        cn6.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + datafolder + "\windiets.mdb"
                     End If
                     cn6.Open()
 
@@ -1173,7 +1173,7 @@ Partial Friend Class frmMain
                     ' The file is opened read-write here because existing flags are read back.
                     ' Food a's box has the id a, and record (a-1)*63+n1 holds its value for this
                     ' slot.
-                    FileOpen(1, usethisfile + "\windiets.wdn", OpenMode.Random, OpenAccess.ReadWrite, OpenShare.Shared, 5)
+                    FileOpen(1, datafolder + "\windiets.wdn", OpenMode.Random, OpenAccess.ReadWrite, OpenShare.Shared, 5)
                     For a = 1 To 10942
                         d = ((a - 1) * 63) + n1
                         If WebBrowser2.Document.DomDocument.getElementById(a).value = "" Then
@@ -1217,11 +1217,11 @@ Partial Friend Class frmMain
                         cn6.Close()
                     Catch
                     End Try
-                    If Support.GetPath = usethisfile Then
+                    If Support.GetPath = datafolder Then
                         cn6.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + Support.GetPath() + "\p\windiets.mdb"
 
                     Else
-                        cn6.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + usethisfile + "\windiets.mdb"
+                        cn6.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + datafolder + "\windiets.mdb"
                     End If
                     cn6.Open()
 
@@ -1247,7 +1247,7 @@ Partial Friend Class frmMain
                     rs6.Update()
                     cn6.Close()
                     FileClose(1)
-                    FileOpen(1, usethisfile + "\windiets.wdn", OpenMode.Random, OpenAccess.Write, OpenShare.Shared, 5)
+                    FileOpen(1, datafolder + "\windiets.wdn", OpenMode.Random, OpenAccess.Write, OpenShare.Shared, 5)
                     For b = 1 To 63
                         ' Each slot is fetched by the food's code together with nn(b). A missing
                         ' row throws on the field read and stores 0 flagged N.
@@ -1272,7 +1272,7 @@ Partial Friend Class frmMain
                     ' After writing, file number 1 is reopened read-only, so it is left open for
                     ' reading when the branch ends.
                     FileClose(1)
-                    FileOpen(1, usethisfile + "\windiets.wdn", OpenMode.Random, OpenAccess.Read, OpenShare.Shared, 5)
+                    FileOpen(1, datafolder + "\windiets.wdn", OpenMode.Random, OpenAccess.Read, OpenShare.Shared, 5)
                     MsgBox("Saved as code " + CStr(20000 + n) + ".")
 
                 Catch ex As Exception
@@ -1437,7 +1437,7 @@ Partial Friend Class frmMain
                             Catch
                             End Try
                             Try
-                                cn6.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + usethisfile + "\windiets.mdb"
+                                cn6.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + datafolder + "\windiets.mdb"
                                 cn6.Open()
                                 rs6.Open("select * from glob", cn6, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
                                 n = 1
@@ -1454,7 +1454,7 @@ Partial Friend Class frmMain
 
                                 rs2.MoveFirst()
                                 FileClose(1)
-                                FileOpen(1, usethisfile + "\windiets.wdn", OpenMode.Random, OpenAccess.Write, OpenShare.Shared, 5)
+                                FileOpen(1, datafolder + "\windiets.wdn", OpenMode.Random, OpenAccess.Write, OpenShare.Shared, 5)
                                 Do While Not rs2.EOF
                                     ' Each local food (diet -2) becomes a global entry whose name
                                     ' gets a "+ " prefix. It takes the next anum, code and record
@@ -1490,7 +1490,7 @@ Partial Friend Class frmMain
                                     rs2.MoveNext()
                                 Loop
                                 FileClose(1)
-                                FileOpen(1, usethisfile + "\windiets.wdn", OpenMode.Random, OpenAccess.Read, OpenShare.Shared, 5)
+                                FileOpen(1, datafolder + "\windiets.wdn", OpenMode.Random, OpenAccess.Read, OpenShare.Shared, 5)
                                 cn6.Close()
 
 
@@ -1510,7 +1510,7 @@ Partial Friend Class frmMain
                                 cn5.Close()
                                 ' cn5 points at global.mdb only for this search and is switched
                                 ' back to dietprod.mdb further down.
-                                cn5.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + usethisfile + "\global.mdb;Persist Security Info=False"
+                                cn5.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + datafolder + "\global.mdb;Persist Security Info=False"
                                 cn5.Open()
                                 cmd5.ActiveConnection = cn5
 
@@ -1541,7 +1541,7 @@ Partial Friend Class frmMain
                             Catch
                             End Try
                             Try
-                                cn6.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + usethisfile + "\windiets.mdb"
+                                cn6.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + datafolder + "\windiets.mdb"
                                 cn6.Open()
                                 rs6.Open("select * from glob", cn6, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
                                 n = 1
@@ -1567,7 +1567,7 @@ Partial Friend Class frmMain
                             End Try
 
                             FileClose(1)
-                            FileOpen(1, usethisfile + "\windiets.wdn", OpenMode.Random, OpenAccess.Write, OpenShare.Shared, 5)
+                            FileOpen(1, datafolder + "\windiets.wdn", OpenMode.Random, OpenAccess.Write, OpenShare.Shared, 5)
                             n = firstNum
                             For b = 0 To a - 1
                                 rs5.Close()
@@ -1602,7 +1602,7 @@ Partial Friend Class frmMain
                             Next
 
                             FileClose(1)
-                            FileOpen(1, usethisfile + "\windiets.wdn", OpenMode.Random, OpenAccess.Read, OpenShare.Shared, 5)
+                            FileOpen(1, datafolder + "\windiets.wdn", OpenMode.Random, OpenAccess.Read, OpenShare.Shared, 5)
 
                             ' Reconnects cn5 and cmd5 to dietprod.mdb, even when global.mdb
                             ' could not be opened. An error here is ignored.
@@ -1611,7 +1611,7 @@ Partial Friend Class frmMain
                             Catch
                             End Try
                             Try
-                                cn5.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + usethisfile + "\dietprod.mdb;Persist Security Info=False"
+                                cn5.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + datafolder + "\dietprod.mdb;Persist Security Info=False"
                                 cn5.Open()
                                 cmd5.ActiveConnection = cn5
                             Catch

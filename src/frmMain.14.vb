@@ -180,18 +180,18 @@ Partial Friend Class frmMain
 			Message = "http://" & InputBox("Update from:", , "www2.downloads.example/windiets/dietprod.mdb")
 			Try
 				cn5.Close()
-				FileCopy(usethisfile & "\dietprod.mdb", usethisfile & "\dietprodt.mdb")
-				Dim filename As String = usethisfile & "\dietprod.mdb"
+				FileCopy(datafolder & "\dietprod.mdb", datafolder & "\dietprodt.mdb")
+				Dim filename As String = datafolder & "\dietprod.mdb"
 				Me.WebClient1.DownloadFile(Message, filename)
-				cn5.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & usethisfile & "\dietprod.mdb;Persist Security Info=False"
+				cn5.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & datafolder & "\dietprod.mdb;Persist Security Info=False"
 				cn5.Open()
 				cmd5.ActiveConnection = cn5
 				MsgBox("You now have the latest version of the file downloaded but remember that the data are not guaranteed.")
-				Kill(usethisfile & "\dietprodt.mdb")
+				Kill(datafolder & "\dietprodt.mdb")
 			Catch ex As Exception
-				FileCopy(usethisfile & "\dietprodt.mdb", usethisfile & "\dietprod.mdb")
-				Kill(usethisfile & "\dietprodt.mdb")
-				cn5.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & usethisfile & "\dietprod.mdb;Persist Security Info=False"
+				FileCopy(datafolder & "\dietprodt.mdb", datafolder & "\dietprod.mdb")
+				Kill(datafolder & "\dietprodt.mdb")
+				cn5.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & datafolder & "\dietprod.mdb;Persist Security Info=False"
 				cn5.Open()
 				cmd5.ActiveConnection = cn5
 				MsgBox(ex.Message)

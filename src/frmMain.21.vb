@@ -195,7 +195,7 @@ Partial Friend Class frmMain
                 cn6.Close()
             Catch
             End Try
-            cn6.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & usethisfile & "\windiets.mdb"
+            cn6.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & datafolder & "\windiets.mdb"
             cn6.Open()
             rs6.Open("select * from pwd", cn6, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
             rs6.Fields("pass").Value = n

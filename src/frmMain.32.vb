@@ -154,7 +154,7 @@ Partial Friend Class frmMain
         chosenfood = 1
         Try
             cn5.Close()
-            cn5.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & usethisfile & "\global.mdb;Persist Security Info=False"
+            cn5.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & datafolder & "\global.mdb;Persist Security Info=False"
             cn5.Open()
             cmd5.ActiveConnection = cn5
             cmd5.CommandText = "select * from countries order by place"
@@ -179,7 +179,7 @@ Partial Friend Class frmMain
         Catch
         End Try
         Try
-            cn5.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & usethisfile & "\dietprod.mdb;Persist Security Info=False"
+            cn5.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & datafolder & "\dietprod.mdb;Persist Security Info=False"
             cn5.Open()
             cmd5.ActiveConnection = cn5
         Catch
@@ -201,7 +201,7 @@ Partial Friend Class frmMain
             Dim strInputUrl As String
             strInputUrl = "http://" & InputBox("Update from:", , "files.dietanalysis.example/windiets/global.mdb")
             Try
-                Dim strSaveToKey As String = usethisfile & "\global.mdb"
+                Dim strSaveToKey As String = datafolder & "\global.mdb"
                 WebClient1.DownloadFile(strInputUrl, strSaveToKey)
                 MsgBox("You now have the latest version of the file downloaded but remember that the data are not guaranteed.")
             Catch ex As Exception

@@ -10,12 +10,12 @@ Partial Friend Class frmMain
     ''' names, fills the combo boxes and shows the welcome page.
     ''' </summary>
     Private Sub frmMain_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Me.Load
-        usethisfile = GetPath() & "\p"
-        FileOpen(1, usethisfile & "\windiets.wdn", OpenMode.Random, OpenAccess.Read, OpenShare.Shared, 5)
-        cn.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & usethisfile & "\windiets.mdb"
+        datafolder = GetPath() & "\p"
+        FileOpen(1, datafolder & "\windiets.wdn", OpenMode.Random, OpenAccess.Read, OpenShare.Shared, 5)
+        cn.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & datafolder & "\windiets.mdb"
         cn.Open()
         cmd.ActiveConnection = cn
-        cn5.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & usethisfile & "\dietprod.mdb;Persist Security Info=False"
+        cn5.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & datafolder & "\dietprod.mdb;Persist Security Info=False"
         cn5.Open()
         cmd5.ActiveConnection = cn5
         cmd.CommandText = "select * from nuts"

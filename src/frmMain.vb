@@ -144,7 +144,7 @@ Partial Friend Class frmMain
 	''' String that is Nothing until a method assigns a file name, so code reading it first must
 	''' allow for Nothing.
 	''' </summary>
-	Private usethisfile As String
+	Private datafolder As String
 
 #Region " Windows Form Designer generated code "
 	Private components As System.ComponentModel.IContainer
