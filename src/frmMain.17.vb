@@ -150,7 +150,7 @@ Partial Friend Class frmMain
             Try
                 ' The grouped query sums amt per food across the whole diet. Its fields are
                 ' then read by position: 2 is fname and 3 is the summed amount.
-                rs2.Open("Select code,anum,fname,sum(amt) From eaten where diet=" & diet & " group by code,anum,fname order by code", cn2, 2, 3)
+                rs2.Open("Select code,anum,fname,sum(amt) From eaten where diet=" & diet & " group by code,anum,fname order by code", cn2, ADODB.CursorTypeEnum.adOpenDynamic, ADODB.LockTypeEnum.adLockOptimistic)
                 an = an & "<H5>Nutrients for each food in order of nutrients in table above:</H5><TABLE WIDTH=70% CELLSPACING=0 ALIGN=CENTER STYLE='border:2 solid GreenYellow;font-size:14;background-color:CornSilk;padding:2'>"
                 While rs2.EOF = False
                     an = an & "<TR STYLE='background-color:GreenYellow'><TD>" & rs2.Fields(3).Value & " g</td><td colspan=6>" & rs2.Fields(2).Value & "</TD></tr>"
@@ -182,7 +182,7 @@ Partial Friend Class frmMain
             End Try
             ' rs2 is reopened on the full eaten table, the state the other handlers expect
             ' when they call MoveFirst.
-            rs2.Open("Select * From eaten", cn2, 2, 3)
+            rs2.Open("Select * From eaten", cn2, ADODB.CursorTypeEnum.adOpenDynamic, ADODB.LockTypeEnum.adLockOptimistic)
         Catch
         Finally
             ' The cursor is restored even when the empty Catch above has swallowed an error.
@@ -357,7 +357,7 @@ Partial Friend Class frmMain
                 ' All existing acts rows for this diet are deleted first, so importing again
                 ' replaces the data rather than appending to it.
                 cn2.Execute("delete * From acts where diet=" & diet)
-                rs2.Open("Select * From acts", cn2, 2, 3)
+                rs2.Open("Select * From acts", cn2, ADODB.CursorTypeEnum.adOpenDynamic, ADODB.LockTypeEnum.adLockOptimistic)
                 a = 1
                 b = 0
                 While EOF(2) = False
@@ -384,7 +384,7 @@ Partial Friend Class frmMain
                 End While
                 FileClose(2)
                 rs2.Close()
-                rs2.Open("Select * from eaten", cn2, 2, 3)
+                rs2.Open("Select * from eaten", cn2, ADODB.CursorTypeEnum.adOpenDynamic, ADODB.LockTypeEnum.adLockOptimistic)
             Else
                 Exit Sub
             End If
@@ -400,7 +400,7 @@ Partial Friend Class frmMain
             Catch
             End Try
             Try
-                rs2.Open("Select * from eaten", cn2, 2, 3)
+                rs2.Open("Select * from eaten", cn2, ADODB.CursorTypeEnum.adOpenDynamic, ADODB.LockTypeEnum.adLockOptimistic)
             Catch
             End Try
             MsgBox(ex.Message)

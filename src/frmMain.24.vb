@@ -110,8 +110,7 @@ Partial Friend Class frmMain
         Catch
         End Try
         Try
-            ' ADO cursor type 2 is a dynamic cursor and lock type 3 is optimistic locking.
-            rs6.Open("Select * From foods order by code", cn6, 2, 3)
+            rs6.Open("Select * From foods order by code", cn6, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
             an = "<select name='foodch' size=30 style='height:470;width:340;font-size:12;background-color:CornSilk'>"
             While Not rs6.EOF
                 If rs6.Fields("q").Value = 0 Then
@@ -144,7 +143,7 @@ Partial Friend Class frmMain
                 an = an & "</select>"
             Next
             rs6.Close()
-            rs6.Open("Select * From quests", cn6, 2, 3)
+            rs6.Open("Select * From quests", cn6, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
             ' Question texts are taken in stored row order, so row a of quests is assumed to be
             ' question a. Fewer than 100 rows throws into the catch.
             For a = 1 To 100
@@ -262,7 +261,7 @@ Partial Friend Class frmMain
         Catch
         End Try
         Try
-            rs6.Open("Select * From quests", cn6, 2, 3)
+            rs6.Open("Select * From quests", cn6, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
             an = "<TABLE CELLSPACING=0 WIDTH=100% ALIGN=center STYLE='border:2 solid GreenYellow;font-size:14;background-color:CornSilk;padding:0'>" & _
                 "<TR ALIGN=CENTER STYLE='background-color:GreenYellow;font-size:20'><TD colspan=4><U>Type of Question</u></td></tr>"
             ' Each question gets three radio buttons sharing the name a, so only one type per
@@ -306,7 +305,7 @@ Partial Friend Class frmMain
                 rs6.Close()
             Catch
             End Try
-            rs6.Open(an, cn6, 2, 3)
+            rs6.Open(an, cn6, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
             While Not rs6.EOF
                 Try
                     ' Fields(1) is wt and Fields(3) is pwt. A numbq outside 0..100 makes the index
@@ -318,7 +317,7 @@ Partial Friend Class frmMain
                 rs6.MoveNext()
             End While
             rs6.Close()
-            rs6.Open("select * from quests", cn6, 2, 3)
+            rs6.Open("select * from quests", cn6, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
             ' Every quests column from index 6 onward is treated as a nutrient column. ts holds at
             ' most 64 fields.
             n = rs6.Fields.Count - 1
@@ -347,7 +346,7 @@ Partial Friend Class frmMain
                 ' The column name comes from quests but is read from foods, so both tables must
                 ' share the same nutrient column names.
                 an = "select quests.numbq,sum(diets.weight*foods." & ts(a) & ") as en from diets,foods,quests where diets.numb=foods.numb and foods.q=quests.numbq group by quests.numbq"
-                rs6.Open(an, cn6, 2, 3)
+                rs6.Open(an, cn6, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
                 While Not rs6.EOF
                     Try
                         at(2, rs6.Fields("numbq").Value) = rs6.Fields(1).Value / at(0, rs6.Fields("numbq").Value)
@@ -356,7 +355,7 @@ Partial Friend Class frmMain
                     rs6.MoveNext()
                 End While
                 rs6.Close()
-                rs6.Open("select * from quests", cn6, 2, 3)
+                rs6.Open("select * from quests", cn6, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
                 For b = 1 To 100
                     ' Like the weights, the results are written by row position, with row b taken
                     ' as question b.

@@ -20,9 +20,7 @@ Partial Friend Class frmMain
             Catch
             End Try
 
-            ' ADO cursor type 2 is dynamic and lock type 3 is optimistic. Every Open in this file
-            ' uses the same pair.
-            rs6.Open("select max(person) from people", cn6, 2, 3)
+            rs6.Open("select max(person) from people", cn6, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
             Try
                 ' When people is empty, MAX returns Null, so the addition throws and the catch
                 ' starts numbering at 1. For example, a max of 41 gives a proposed number of 42.
@@ -33,7 +31,7 @@ Partial Friend Class frmMain
             rs6.Close()
             ' For each quests row, field 0 names the inputs, field 1 is the heading text and field
             ' 5 picks the answer style.
-            rs6.Open("select * from quests", cn6, 2, 3)
+            rs6.Open("select * from quests", cn6, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
 
             an = "<TABLE CELLSPACING=0 WIDTH=100% ALIGN=left STYLE='border:2 solid GreenYellow;font-size:14;background-color:CornSilk;padding:0'><TR ALIGN=CENTER STYLE='background-color:GreenYellow;font-size:20'><TD colspan=2><U>Enter Questionnaire Data</u></td></tr>"
             an = an & "<tr><td colspan=3>For each food select the frequency per week or day as indicated, or the amount if requested, then click the 'Confirm' button. If you want to edit or review data for a previous questionnaire, enter the number and click the confirm button; the screen will then refresh with the data for you to alter.</td>"
@@ -121,7 +119,7 @@ Partial Friend Class frmMain
         End Try
 
 
-        rs6.Open("select * from quests", cn6, 2, 3)
+        rs6.Open("select * from quests", cn6, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
 
         ' Question styles and headings are copied out first because rs6 is reused for the people
         ' query below. A heading that cannot be converted to String is caught and leaves that
@@ -144,7 +142,7 @@ Partial Friend Class frmMain
         rs6.Close()
         ' Row a of this result is paired with question a by position alone. The answers only line
         ' up if people rows come back in the same order as the quests rows.
-        rs6.Open("select * from people where person=" & wantno, cn6, 2, 3)
+        rs6.Open("select * from people where person=" & wantno, cn6, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
 
         ' No row for this number means nothing is rebuilt. The message is shown, and an and dowhat
         ' keep their previous values.
