@@ -7,14 +7,8 @@ Imports System.Collections.Generic
 Partial Friend Class frmMain
     Inherits System.Windows.Forms.Form
 
-    ''' <summary>
-    ''' Windows Forms and the ActiveX-based WebBrowser controls need a single-threaded apartment, so
-    ''' the entry point must carry this attribute or the browsers can fail to start.
-    ''' </summary>
     <STAThread()>
     Public Shared Sub Main()
-        ' The form's default instance is created through My.Forms on first access. Application.Run
-        ' then pumps messages until that form closes, and closing it ends the program.
         Application.Run(My.Forms.frmMain)
     End Sub
 
@@ -24,27 +18,17 @@ Partial Friend Class frmMain
     ''' </summary>
     Public Sub New()
         MyBase.New()
-        ' nut, ord and findcode all have upper bound 3423, giving 3424 slots (0 to 3423) each. Any
-        ' index that is valid in one of them is valid in the other two.
         nut = New nuttype(3423) {}
         ord = New Integer(3423) {}
-        ' nun, tot, nn, uni and dec all have upper bound 63, giving 64 slots each. Loops over 0 to
-        ' 63 fit all five arrays.
         nun = New Integer(63) {}
-        ' rda starts at -1 instead of the default 0, a value that no zero-based array index can
-        ' take.
         rda = -1
         findcode = New Integer(3423) {}
         tot = New Single(63) {}
         nn = New String(63) {}
         uni = New String(63) {}
         dec = New Integer(63) {}
-        ' drv has 22 slots (0 to 21) and nmeal has 7 slots (0 to 6).
         drv = New Single(21) {}
         nmeal = New String(6) {}
-        ' Six independent Connection, Recordset and Command triples are created here, but none is
-        ' opened. Each connection must be opened with a connection string before its recordset or
-        ' command can run against it.
         cn = New ADODB.Connection
         rs = New ADODB.Recordset
         cmd = New ADODB.Command
@@ -63,20 +47,11 @@ Partial Friend Class frmMain
         cn6 = New ADODB.Connection
         rs6 = New ADODB.Recordset
         cmd6 = New ADODB.Command
-        ' Only the first instance can become the VB6-style default instance. Later instances leave
-        ' m_vb6FormDefInstance unchanged.
         If m_vb6FormDefInstance Is Nothing Then
-            ' When m_InitializingDefInstance is set, this instance is being built as the default
-            ' one and is recorded as such without any further check.
             If m_InitializingDefInstance Then
                 m_vb6FormDefInstance = Me
             Else
-                ' GetExecutingAssembly().EntryPoint returns Nothing for an assembly without an
-                ' entry point. Reading DeclaringType would then throw, and the empty Catch
-                ' swallows that so construction continues.
                 Try
-                    ' Main is declared in this class, so when this assembly is the executable, the
-                    ' first frmMain constructed becomes the default instance.
                     If System.Reflection.Assembly.GetExecutingAssembly.EntryPoint.DeclaringType Is Me.GetType Then
                         m_vb6FormDefInstance = Me
                     End If
@@ -89,25 +64,14 @@ Partial Friend Class frmMain
 
     'Form overrides dispose to clean up the component list.
     Protected Overloads Overrides Sub Dispose(ByVal Disposing As Boolean)
-        ' Disposing is True only for an explicit Dispose call and False when called from a
-        ' finalizer. Managed components are therefore released only in the explicit case.
         If Disposing Then
-            ' components stays Nothing when the designer has no container-owned components, so it
-            ' is checked before use.
             If Not components Is Nothing Then
                 components.Dispose()
             End If
         End If
-        ' The base call always runs, whether or not Disposing is set, so the form's own resources
-        ' are released in both paths.
         MyBase.Dispose(Disposing)
     End Sub
 
-    ''' <summary>
-    ''' A MenuItemArray groups several MenuItems under one name with an index per item, as VB6 menu
-    ''' control arrays did. One handler serves every item and reads the index to tell which item was
-    ''' clicked.
-    ''' </summary>
     Public WithEvents mnuAn As Microsoft.VisualBasic.Compatibility.VB6.MenuItemArray
     Public WithEvents mnuBoys As Microsoft.VisualBasic.Compatibility.VB6.MenuItemArray
     Public WithEvents mnuCh2 As Microsoft.VisualBasic.Compatibility.VB6.MenuItemArray
@@ -152,9 +116,6 @@ Partial Friend Class frmMain
     Public WithEvents mnuWomen As Microsoft.VisualBasic.Compatibility.VB6.MenuItemArray
     Public WithEvents mnugirls As Microsoft.VisualBasic.Compatibility.VB6.MenuItemArray
     Public WithEvents mnuq As Microsoft.VisualBasic.Compatibility.VB6.MenuItemArray
-    ''' <summary>
-    ''' These are single menu items rather than arrays, so each one needs its own handler.
-    ''' </summary>
     Public WithEvents mnuFile As System.Windows.Forms.MenuItem
     Public WithEvents mnuNotes As System.Windows.Forms.MenuItem
     Public WithEvents mnuRecipe As System.Windows.Forms.MenuItem

@@ -5,11 +5,6 @@ Imports VB = Microsoft.VisualBasic
 Partial Friend Class frmMain
     Inherits System.Windows.Forms.Form
 #Region "Windows Form Designer generated code "
-	''' <summary>
-	''' WithEvents ties any handler declared with a Handles clause on one of these fields to
-	''' whatever MenuItem the field holds at the moment, so assigning a new MenuItem moves the
-	''' handler to the new object and setting the field to Nothing detaches it.
-	''' </summary>
 	Public WithEvents Fi49 As System.Windows.Forms.MenuItem
 	Public WithEvents Fi50 As System.Windows.Forms.MenuItem
 	Public WithEvents Fi51 As System.Windows.Forms.MenuItem
@@ -30,10 +25,6 @@ Partial Friend Class frmMain
 	Public WithEvents Fi66 As System.Windows.Forms.MenuItem
 	Public WithEvents Fi67 As System.Windows.Forms.MenuItem
 	Public WithEvents Fi68 As System.Windows.Forms.MenuItem
-	''' <summary>
-	''' Each field starts as Nothing, so until a MenuItem is assigned, reading its properties raises
-	''' a NullReferenceException and no Handles-bound handler runs for it.
-	''' </summary>
 	Public WithEvents Fi70 As System.Windows.Forms.MenuItem
 	Public WithEvents Fi71 As System.Windows.Forms.MenuItem
 	Public WithEvents Fi72 As System.Windows.Forms.MenuItem
@@ -51,10 +42,6 @@ Partial Friend Class frmMain
 	Public WithEvents Fi84 As System.Windows.Forms.MenuItem
 	Public WithEvents Fi85 As System.Windows.Forms.MenuItem
 	Public WithEvents Fi86 As System.Windows.Forms.MenuItem
-	''' <summary>
-	''' Because these fields are Public, code outside the form can replace or clear an entry, and
-	''' that silently changes which object raises Click for the handlers bound to that field.
-	''' </summary>
 	Public WithEvents Fi87 As System.Windows.Forms.MenuItem
 	Public WithEvents Fi88 As System.Windows.Forms.MenuItem
 	Public WithEvents Fi89 As System.Windows.Forms.MenuItem
@@ -75,11 +62,6 @@ Partial Friend Class frmMain
 	Public WithEvents Fi104 As System.Windows.Forms.MenuItem
 	Public WithEvents Fi105 As System.Windows.Forms.MenuItem
 	Public WithEvents Fi106 As System.Windows.Forms.MenuItem
-	''' <summary>
-	''' The Windows Forms designer owns this region and rewrites it when the form is edited in the
-	''' designer, so hand-made changes here can be lost. Add or rename entries through the designer
-	''' or outside the region.
-	''' </summary>
 	Public WithEvents Fi107 As System.Windows.Forms.MenuItem
 #End Region 
 End Class
