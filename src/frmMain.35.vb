@@ -45,7 +45,7 @@ Partial Friend Class frmMain
         Dim code As Integer
         Dim amt As Single
         Dim found As ADODB.Recordset
-        If e.KeyChar <> Chr(13) Then Exit Sub
+        If e.KeyChar <> ControlChars.Cr Then Exit Sub
         e.Handled = True
         If Not IsNumeric(TextBox1.Text) Then
             Select Case ComboBox1.SelectedIndex
@@ -202,7 +202,7 @@ Partial Friend Class frmMain
         Dim values(,) As Single
         Dim warns(,) As String
         Dim person(8) As String
-        Dim i, j, m, x, y, k, count, nlocal, newcode As Integer
+        Dim i, j, m, fileday, filemeal, k, count, nlocal, newcode As Integer
         Dim fcode, fanum As Integer, fname As String = "", famt As Single
         Dim lname As String
         If diet = -1 Then MsgBox("You can not open a diet file while constructing a recipe.") : Exit Sub
@@ -213,8 +213,8 @@ Partial Friend Class frmMain
         Try
             FileOpen(2, OpenFileDialog1.FileName, OpenMode.Input, OpenAccess.Read, OpenShare.Default)
             LineInput(2)
-            x = Val(LineInput(2))
-            y = Val(LineInput(2))
+            fileday = Val(LineInput(2))
+            filemeal = Val(LineInput(2))
             For i = 0 To 7
                 For j = 0 To 6
                     count = Val(LineInput(2))
@@ -285,8 +285,8 @@ Partial Friend Class frmMain
             cmd3.CommandText = "update person set agesex=?, age=?, sex=?, wt=?, ht=?, name=?, address=?, comments=? where diet=?"
             cmd3.Execute(, New Object() {Val(person(1)), Val(person(2)), Trim(person(3)), Val(person(4)), Val(person(5)), Trim(person(6)), Trim(person(7)), Trim(person(8)), diet})
             getdrvs(Val(person(1)))
-            day = x
-            meal = y
+            day = fileday
+            meal = filemeal
             If custom = False Then
                 ComboBox3.SelectedIndex = day - 1
                 ComboBox4.SelectedIndex = meal - 1

@@ -374,47 +374,47 @@ Partial Friend Class frmMain
                         Dim food0 As Integer = rs.Fields("anum0").Value
                         Dim food1 As Integer = rs.Fields("anum1").Value
 
-                        Dim w0satFA As Single = nutan(food0, 2).nutr
-                        Dim w0OA As Single = nutan(food0, 6).nutr
-                        Dim w0alpha As Single = nutan(food0, 3).nutr
-                        Dim w0additional As Single = nutan(food0, 25).nutr
-                        Dim w0other As Single = nutan(food0, 20).nutr
+                        Dim w0Fat As Single = nutan(food0, 2).nutr
+                        Dim w0Prot As Single = nutan(food0, 6).nutr
+                        Dim w0SFA As Single = nutan(food0, 3).nutr
+                        Dim w0Monos As Single = nutan(food0, 25).nutr
+                        Dim w0PUFA As Single = nutan(food0, 20).nutr
 
-                        Dim w1satFA As Single = nutan(food1, 2).nutr
-                        Dim w1OA As Single = nutan(food1, 6).nutr
-                        Dim w1alpha As Single = nutan(food1, 3).nutr
-                        Dim w1additional As Single = nutan(food1, 25).nutr
-                        Dim w1other As Single = nutan(food1, 20).nutr
+                        Dim w1Fat As Single = nutan(food1, 2).nutr
+                        Dim w1Prot As Single = nutan(food1, 6).nutr
+                        Dim w1SFA As Single = nutan(food1, 3).nutr
+                        Dim w1Monos As Single = nutan(food1, 25).nutr
+                        Dim w1PUFA As Single = nutan(food1, 20).nutr
 
-                        Dim fatfound0saturate As Single = w1satFA * (w0OA / w1OA)
-                        Dim alphafound0 As Single = w1alpha * (w0OA / w1OA)
-                        Dim fatfound0monounsat As Single = w1additional * (w0OA / w1OA)
-                        Dim otherfound0 As Single = w1other * (w0OA / w1OA)
-                        Dim fatfound0 As Single = w0satFA - fatfound0saturate
+                        Dim ownFat As Single = w1Fat * (w0Prot / w1Prot)
+                        Dim ownSFA As Single = w1SFA * (w0Prot / w1Prot)
+                        Dim ownMonos As Single = w1Monos * (w0Prot / w1Prot)
+                        Dim ownPUFA As Single = w1PUFA * (w0Prot / w1Prot)
+                        Dim takenFat As Single = w0Fat - ownFat
 
-                        Dim oilputatiev As Single = nutan(oil, 3).nutr
-                        Dim oiladditional As Single = nutan(oil, 25).nutr
-                        Dim oilother As Single = nutan(oil, 20).nutr
-                        Dim totaloil As Single = oilputatiev + oiladditional + oilother
+                        Dim oilSFA As Single = nutan(oil, 3).nutr
+                        Dim oilMonos As Single = nutan(oil, 25).nutr
+                        Dim oilPUFA As Single = nutan(oil, 20).nutr
+                        Dim totaloil As Single = oilSFA + oilMonos + oilPUFA
 
-                        Dim fatfound0putatiev As Single
-                        Dim fatfound0additional As Single
-                        Dim fatfound0other As Single
+                        Dim takenSFA As Single
+                        Dim takenMonos As Single
+                        Dim takenPUFA As Single
 
                         Dim finalsaturate As Single
                         Dim finalmonounsaturate As Single
                         Dim finalpolyunsaturated As Single
-                        If fatfound0 > 0 Then
-                            fatfound0putatiev = (fatfound0 * oilputatiev) / totaloil
-                            fatfound0additional = (fatfound0 * oiladditional) / totaloil
-                            fatfound0other = (fatfound0 * oilother) / totaloil
-                            finalsaturate = alphafound0 + fatfound0putatiev
-                            finalmonounsaturate = fatfound0monounsat + fatfound0additional
-                            finalpolyunsaturated = otherfound0 + fatfound0other
+                        If takenFat > 0 Then
+                            takenSFA = (takenFat * oilSFA) / totaloil
+                            takenMonos = (takenFat * oilMonos) / totaloil
+                            takenPUFA = (takenFat * oilPUFA) / totaloil
+                            finalsaturate = ownSFA + takenSFA
+                            finalmonounsaturate = ownMonos + takenMonos
+                            finalpolyunsaturated = ownPUFA + takenPUFA
                         Else
-                            finalsaturate = w0alpha / 0.95
-                            finalmonounsaturate = w0additional / 0.95
-                            finalpolyunsaturated = w0other / 0.95
+                            finalsaturate = w0SFA / 0.95
+                            finalmonounsaturate = w0Monos / 0.95
+                            finalpolyunsaturated = w0PUFA / 0.95
                         End If
                         finalsaturate = finalsaturate * 0.95
                         finalmonounsaturate = finalmonounsaturate * 0.95
@@ -437,8 +437,7 @@ Partial Friend Class frmMain
                         partword = WebBrowser2.Document.DomDocument.getElementById("word").value
                         WebBrowser2.Document.DomDocument.getElementById("sp").InnerHtml = ""
                         If Len(partword) < 1 Then Exit Sub
-                        s = "select name from prods order by name"
-                        cmd5.CommandText = s
+                        cmd5.CommandText = "select name from prods order by name"
                         Try
                             rs5.Close()
                         Catch
@@ -465,8 +464,7 @@ Partial Friend Class frmMain
                 Try
                     If WebBrowser2.Document.DomDocument.getElementById("hid").value = "findbykinds" Then
                         chosenfood2 = -1
-                        s = "select name from prods,kinds,kinds as kind2 where kinds.kind='" & Replace(WebBrowser2.Document.DomDocument.getElementById("kind1").options(WebBrowser2.Document.DomDocument.getElementById("kind1").selectedIndex).text, "'", "''") & "' and kind2.kind='" & Replace(WebBrowser2.Document.DomDocument.getElementById("kind2").options(WebBrowser2.Document.DomDocument.getElementById("kind2").selectedIndex).text, "'", "''") & "' and prods.prod=kinds.prod and prods.prod=kind2.prod order by name"
-                        cmd5.CommandText = s
+                        cmd5.CommandText = "select name from prods,kinds,kinds as kind2 where kinds.kind='" & Replace(WebBrowser2.Document.DomDocument.getElementById("kind1").options(WebBrowser2.Document.DomDocument.getElementById("kind1").selectedIndex).text, "'", "''") & "' and kind2.kind='" & Replace(WebBrowser2.Document.DomDocument.getElementById("kind2").options(WebBrowser2.Document.DomDocument.getElementById("kind2").selectedIndex).text, "'", "''") & "' and prods.prod=kinds.prod and prods.prod=kind2.prod order by name"
                         Try
                             rs5.Close()
                         Catch
@@ -654,8 +652,7 @@ Partial Friend Class frmMain
             Case "videos"
                 Try
                     If WebBrowser2.Document.DomDocument.getElementById("hid").innerHTML <> partword Then
-                        Dim Path As String = GetPath() & "\"
-                        Shell(Chr(34) & Path & IO.Path.GetFileName(CStr(WebBrowser2.Document.DomDocument.getElementById("hid").innerHTML)) & ".exe" & Chr(34), vbNormalFocus, True)
+                        Shell(Chr(34) & GetPath() & "\" & IO.Path.GetFileName(CStr(WebBrowser2.Document.DomDocument.getElementById("hid").innerHTML)) & ".exe" & Chr(34), vbNormalFocus, True)
                         WebBrowser2.Document.DomDocument.getElementById("hid").innerHTML = ""
                     End If
                 Catch ex As Exception

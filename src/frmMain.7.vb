@@ -15,7 +15,7 @@ Partial Friend Class frmMain
         Else 'standard find
 
             Dim b1 As Single, b2 As Integer
-            Dim hexString1, hexString2 As String
+            Dim hexString1, star As String
             Dim factor As nuttype
             Dim connam As String
             ' Index 1 searches the column named by lan instead of fname.
@@ -31,7 +31,7 @@ Partial Friend Class frmMain
             'open the combo box
             an = "<form name='f'><select name='foodch' size=30 style='height:470;width:380;font-size:12;background-color:CornSilk'>"
             n = 0
-            hexString2 = ""
+            star = ""
             Do While Not rs.EOF
                 ' Listing stops once 3424 matches (indices 0 to 3423) have been taken, which is
                 ' the same bound as the local arrays in adfindonscreen and putinorder.
@@ -53,7 +53,7 @@ Partial Friend Class frmMain
                 ' Otherwise the text match ignores case.
                 If InStr(CType(rs.Fields(connam).Value, String), TextBox1.Text, CompareMethod.Text) > 0 Or ftex = 1 Then
                     If fibycomp = True Then
-                        hexString2 = ""
+                        star = ""
                         a = 0
                         c = 0
                         ' The ficomp criteria are re-read for each food, and row b is paired with
@@ -75,11 +75,11 @@ Partial Friend Class frmMain
                         Next b
                         ' A star marks foods that meet every selected criterion. If no row is
                         ' selected, a and c are both 0, so every food gets the star.
-                        If a = c Then hexString2 = "* "
+                        If a = c Then star = "* "
                     End If
 
                     If drv(ComboBox2.SelectedIndex + 1) = 0 Then 'no drv - display without factor extraction
-                        an = an & "<option>" & hexString2 & rs.Fields(connam).Value & "</option>"
+                        an = an & "<option>" & star & rs.Fields(connam).Value & "</option>"
                     Else 'work out drv
                         ' The shade scales the chosen nutrient against its reference value: b2 =
                         ' 255 - Int(nutr * 255 / drv), floored at 0, is used for both red and
@@ -98,9 +98,9 @@ Partial Friend Class frmMain
                               ' Foods flagged N for this nutrient are shown in red instead of
                               ' shaded.
                               If factor.warn = "N" Then
-                                 an = an & "<option style=""background-color:red"">" & hexString2 & rs.Fields(connam).Value & "</option>"
+                                 an = an & "<option style=""background-color:red"">" & star & rs.Fields(connam).Value & "</option>"
                               Else
-                                 an = an & "<option style=""background-color:#" & hexString1 & hexString1 & "FF"">" & hexString2 & rs.Fields(connam).Value & "</option>"
+                                 an = an & "<option style=""background-color:#" & hexString1 & hexString1 & "FF"">" & star & rs.Fields(connam).Value & "</option>"
                               End If
                         End Select
                     End If
@@ -118,7 +118,7 @@ nextone:        rs.MoveNext()
                 b2 = Int(255 * a / 46)
                 hexString1 = Hex(b2)
                 If Len(hexString1) = 1 Then hexString1 = "0" & hexString1
-                an = an & "<span style='position:absolute;left:400;top:" & CType(10 + (a * 10), String) & ";width:20;font-size:10;height:10;background-color:#" & hexString1 & hexString1
+                an = an & "<span style='position:absolute;left:400;top:" & (10 + a * 10) & ";width:20;font-size:10;height:10;background-color:#" & hexString1 & hexString1
                 an = an & "FF'></span>"
             Next a
             an = an & "<span style='position:absolute;left:420;top:0;font-size:10'>DRV</SPAN>"
@@ -218,7 +218,7 @@ nextone:        rs.MoveNext()
             an = an & "<tr style='background-color:GreenYellow'><td align=center>g " & nn(n1) & "</td><td></td></tr>"
         End If
         If n2 > 0 Then
-            an = an & "<tr style='background-color:GreenYellow'><td align=center>" & nn(n1) & "*" & CType(fac, String) & "/" & nn(n2) & "</td><td></td></tr>"
+            an = an & "<tr style='background-color:GreenYellow'><td align=center>" & nn(n1) & "*" & fac & "/" & nn(n2) & "</td><td></td></tr>"
         End If
         For a = 0 To n
             ' Str puts a leading space before a non-negative number, and Mid from position 2 drops
@@ -226,7 +226,7 @@ nextone:        rs.MoveNext()
             code1 = Mid(Str(findcode(ord(a))), 2, Len(Str(findcode(ord(a)))) - 1)
             ' Rows follow ord. The value cell shows the warn flag followed by the value rounded to
             ' 2 places, and the button writes the food code into the hidden chg span.
-            an = an & "<TR ALIGN=LEFT><TD align=center valign=top>" & nut(ord(a)).warn & CType(System.Math.Round(CDbl(nut(ord(a)).nutr), 2), String) & "</TD><TD align=center><input type=button value='" & Replace(descrip(ord(a)), "'", "&#39;") & "' onclick='document.getElementById(""chg"").innerHTML=""" & findcode(ord(a)) & """' style='border:0;width:480;background-color:aliceblue;text-align:left'>" & "<span id='" & code1 & "'></span></TD></TR>"
+            an = an & "<TR ALIGN=LEFT><TD align=center valign=top>" & nut(ord(a)).warn & Math.Round(nut(ord(a)).nutr, 2) & "</TD><TD align=center><input type=button value='" & Replace(descrip(ord(a)), "'", "&#39;") & "' onclick='document.getElementById(""chg"").innerHTML=""" & findcode(ord(a)) & """' style='border:0;width:480;background-color:aliceblue;text-align:left'>" & "<span id='" & code1 & "'></span></TD></TR>"
         Next
         an = an & "</table>" & "<span id='chg' style='visibility:hidden'></span>"
         an = an & "<p align=center style='font-size:12'>WinDiets, Example Nutrition Institute, Sampletown<BR>The Nutrient Databank is Crown copyright and has been reproduced<BR>under licence from the Controller of Her Majesty's Stationery Office.<br>USDA Nutrient Database for Standard Reference, Release No. 20.</p>"
@@ -244,14 +244,12 @@ nextone:        rs.MoveNext()
 	''' 1, 0, 2.
 	''' </summary>
 	Private Sub putinorder()
-		Dim smallest As Single
-		smallest = Single.MaxValue 'VB maximum value of a Single
 		Dim norder(3423) As Integer
 		Dim current_small As Single
 
 		b = 0
 		Do While b <= n
-			current_small = smallest
+			current_small = Single.MaxValue
 			For a = 0 To n
 				If norder(a) = 0 And nut(a).nutr < current_small Then
 					current_small = nut(a).nutr

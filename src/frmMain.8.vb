@@ -7,9 +7,7 @@ Partial Friend Class frmMain
     Inherits System.Windows.Forms.Form
 
     Private Sub WebBrowser2_DocumentCompleted(ByVal sender As System.Object, ByVal e As System.Windows.Forms.WebBrowserDocumentCompletedEventArgs) Handles WebBrowser2.DocumentCompleted
-        Dim st As DateTime
-        ' The value of dowhat picks how the loaded page is filled; under Option Compare Text these
-        ' matches ignore case, so "Notes" also takes the first branch.
+        ' The value of dowhat picks how the loaded page is filled.
         Select Case dowhat
             ' These pages are left exactly as loaded, and Button2 keeps whatever visibility it
             ' already had.
@@ -20,14 +18,10 @@ Partial Friend Class frmMain
                  "editrda2", "redefine", "localglobal", "sql2", "createdb", "putquest", _
                  "typequest", "questdata"
                 Button2.Visible = True
-                ' The body's contents are replaced with an, while the head of the loaded page
-                ' stays as it was.
                 WebBrowser2.Document.DomDocument.body.innerHTML = an
             Case "adfindset"
                 Button2.Visible = True
                 WebBrowser2.Document.DomDocument.body.innerHTML = an
-                ' The text of an must contain elements with ids n1 and n2, or these lookups have
-                ' nothing to set.
                 WebBrowser2.Document.DomDocument.getElementById("n1").selectedIndex = n1
                 WebBrowser2.Document.DomDocument.getElementById("n2").selectedIndex = n2
                 ' Only positive values are written, so zero or a negative value leaves the field
@@ -40,8 +34,6 @@ Partial Friend Class frmMain
                 End If
             Case "activity"
                 Button2.Visible = True
-                ' open, write and close replace the whole document rather than only the body;
-                ' close ends the write stream before the spans are looked up below.
                 WebBrowser2.Document.DomDocument.open()
                 WebBrowser2.Document.DomDocument.write(an)
                 WebBrowser2.Document.DomDocument.close()
@@ -83,7 +75,6 @@ Partial Friend Class frmMain
             Case "fried"
                 Button2.Visible = True
                 WebBrowser2.Document.DomDocument.body.innerHTML = an
-                ' An index of -1 leaves the list with no selected option.
                 WebBrowser2.Document.DomDocument.getElementById("fried").selectedIndex = -1
             Case "kinds"
                 Button2.Visible = True
@@ -130,8 +121,6 @@ Partial Friend Class frmMain
             mnuCopy.Enabled = True
             mnuPrint.Enabled = True
             mnuSave.Enabled = True
-            ' The header is added only when mnuPersonadd is checked and an contains "CornSilk", a
-            ' check Option Compare Text makes case-insensitive.
             If mnuPersonadd.Checked And InStr(an, "CornSilk") > 0 Then
                 cmd3.CommandText = "select * from person where diet=" & diet
                 Try
@@ -139,12 +128,10 @@ Partial Friend Class frmMain
                 Catch
                 End Try
                 rs3 = cmd3.Execute
-                ' The time is read once and shown as the first row of the header table.
-                st = Now()
                 ' With no person row for this diet, an and the page stay unchanged. Otherwise an
                 ' is overwritten with the header table.
                 If Not rs3.EOF Then
-                    an = "<table><tr><td colspan=2>" & st & "</td></tr>" & _
+                    an = "<table><tr><td colspan=2>" & Now() & "</td></tr>" & _
                     "<tr><td>Name:</td><td>" & rs3.Fields("name").Value & "</td></tr>"
                     an = an & "<tr><td>Address:</td><td>" & _
                          rs3.Fields("address").Value & "</td></tr>"
@@ -184,8 +171,6 @@ Partial Friend Class frmMain
             Case "find", "findrecipe", "cook", "findperson", "fried", "kinds", "enterpass", _
                  "editlocal", "chooserda", "editrda", "redefine", "customday", "custommeal", _
                  "editprods", "videos"
-                ' Timer1 is only turned on here. Pages not in this list leave it in whatever state
-                ' it was already in.
                 Timer1.Enabled = True
         End Select
     End Sub
