@@ -493,7 +493,6 @@ Partial Friend Class frmMain
                 Dim foodName As String
                 Dim friedNum As Integer
                 Dim newCode As Integer
-                Dim nutRec As nuttype
                 ' Any failure reading these four elements is reported as no fried food having been
                 ' created, and the branch stops.
                 Try
@@ -558,8 +557,7 @@ Partial Friend Class frmMain
 
                 For a = 1 To 63
 
-                    nutRec = nutan(friedNum, a)
-                    tot(a) = tot(a) + nutRec.nutr
+                    tot(a) = tot(a) + nutan(friedNum, a).nutr
                 Next
                 tot(3) = satFat
                 tot(25) = monoFat
@@ -1121,8 +1119,6 @@ Partial Friend Class frmMain
 
                         FileClose(1)
                         Me.Cursor = Cursors.Default
-                        ' The End that follows terminates the whole application, so no later code
-                        ' in this branch runs.
                         MsgBox("This has been done but you must restart the program to see the effect.")
 
                         End

@@ -6,11 +6,6 @@ Imports Microsoft.VisualBasic.Compatibility
 Partial Friend Class frmMain
 	Inherits System.Windows.Forms.Form
 	
-	'stores DRVs for use in analysis
-	'these variables identify diet and meal being analyzed
-	'array to hold the names of the meals
-	'this is true if a foodlist is loaded otherwise it is a true workspace
-
 	''' <summary>
 	''' Builds a fixed page of text and one picture; it reads no workspace data.
 	''' </summary>
@@ -34,13 +29,11 @@ Partial Friend Class frmMain
         Dim per As Single
         Dim rec As Integer
         Dim hexs As String
-        Dim it1 As nuttype
+        Dim nutrient As nuttype
         n = 0
-        With Me
-            ' The heading indexes nmeal with meal, so meal must be a valid index into nmeal.
-            .an = "<TABLE CELLSPACING=1 WIDTH=93% ALIGN=left STYLE='border:2 solid GreenYellow;font-size:14;background-color:CornSilk;padding:2'><TR ALIGN=CENTER STYLE='background-color:GreenYellow;font-size:20'><TD COLSPAN=16><U>Day " & day & " - " & nmeal(meal) & "</U></TD></TR>"
-            an = an & "<TR ALIGN=CENTER STYLE='background-color:GreenYellow;font-size:12'><TD></TD><TD>Wt</TD><TD>En</TD><TD>Fa</TD><TD>SF</TD><TD>Sg</TD><TD>DF</TD><TD>Pr</TD><TD>Th</TD><TD>Ri</TD><TD>Ni</TD><TD>Fo</TD><TD>C</TD><TD>A</TD><TD>Ca</TD><TD>Fe</TD></TR>"
-        End With
+        ' The heading indexes nmeal with meal, so meal must be a valid index into nmeal.
+        an = "<TABLE CELLSPACING=1 WIDTH=93% ALIGN=left STYLE='border:2 solid GreenYellow;font-size:14;background-color:CornSilk;padding:2'><TR ALIGN=CENTER STYLE='background-color:GreenYellow;font-size:20'><TD COLSPAN=16><U>Day " & day & " - " & nmeal(meal) & "</U></TD></TR>"
+        an = an & "<TR ALIGN=CENTER STYLE='background-color:GreenYellow;font-size:12'><TD></TD><TD>Wt</TD><TD>En</TD><TD>Fa</TD><TD>SF</TD><TD>Sg</TD><TD>DF</TD><TD>Pr</TD><TD>Th</TD><TD>Ri</TD><TD>Ni</TD><TD>Fo</TD><TD>C</TD><TD>A</TD><TD>Ca</TD><TD>Fe</TD></TR>"
         Try
             rs2.MoveFirst()
             Do Until rs2.EOF
@@ -52,18 +45,18 @@ Partial Friend Class frmMain
                     For b = 1 To 14
                         ' b runs 1 to 14 in the same order as the En…Fe header columns, and drv is
                         ' indexed by the same b.
-                        it1 = nutan(rs2.Fields("anum").Value, b)
+                        nutrient = nutan(rs2.Fields("anum").Value, b)
                         ' nutr is multiplied by amt / 100; an amount of 150 gives 1.5 times the
                         ' value returned by nutan.
-                        it1.nutr = it1.nutr * (rs2.Fields("amt").Value / 100)
+                        nutrient.nutr = nutrient.nutr * (rs2.Fields("amt").Value / 100)
                         ' A warn value of "N" gives a solid red cell and skips the shading.
-                        If it1.warn = "N" Then
+                        If nutrient.warn = "N" Then
                             an = an & "<td style='width:14;background-color:#FF0000'></td>"
                         ElseIf drv(b) > 0 Then
                             ' per maps the DRV onto a 0–255 scale, as the key does. With 50% of
                             ' the DRV, per = 127.5 and rec = 128, so the cell colour is #8080FF.
                             ' From 100% of the DRV, rec reaches 0 and the cell is pure blue.
-                            per = (it1.nutr * 255) / drv(b)
+                            per = (nutrient.nutr * 255) / drv(b)
                             rec = 255 - Int(per)
                             If rec < 0 Then rec = 0
                             hexs = Hex(rec)
@@ -182,22 +175,18 @@ Partial Friend Class frmMain
         n = 0
         For a = 0 To 23
             For b = 0 To 11
-                With Me
-                    ' The grid spans are the first SPAN elements in the page, so slot n is
-                    ' getElementsByTagName('SPAN')[n], as the script assumes. Each slot starts at
-                    ' level 1.
-                    .an = an & "<SPAN ONCLICK='h(" & n & ")' ONMOUSEOVER='document.getElementsByTagName(" & Chr(34) & "SPAN" & Chr(34) & ")[" & n & "].style.backgroundColor=" & Chr(34) & "lightgreen" & Chr(34) & "' ONMOUSEOUT='cb(" & n & _
-                    ")' STYLE='position:absolute;top:" & a * 15 + 100 & ";left:" & 555 + b * 15 & ";height:15;width:15;background-color:#80FFFF'>1</SPAN>"
-                End With
+                ' The grid spans are the first SPAN elements in the page, so slot n is
+                ' getElementsByTagName('SPAN')[n], as the script assumes. Each slot starts at
+                ' level 1.
+                an = an & "<SPAN ONCLICK='h(" & n & ")' ONMOUSEOVER='document.getElementsByTagName(" & Chr(34) & "SPAN" & Chr(34) & ")[" & n & "].style.backgroundColor=" & Chr(34) & "lightgreen" & Chr(34) & "' ONMOUSEOUT='cb(" & n & _
+                ")' STYLE='position:absolute;top:" & a * 15 + 100 & ";left:" & 555 + b * 15 & ";height:15;width:15;background-color:#80FFFF'>1</SPAN>"
                 n = n + 1
             Next
         Next
         ' The hour labels 1–24 are added after the grid, at left 745 just right of it, so they
         ' take SPAN indexes from 288 and do not shift the slots.
         For a = 0 To 23
-            With Me
-                .an = an & "<SPAN STYLE='position:absolute;top:" & a * 15 + 100 & ";left:745;height:15;width:15'>" & a + 1 & "</SPAN>"
-            End With
+            an = an & "<SPAN STYLE='position:absolute;top:" & a * 15 + 100 & ";left:745;height:15;width:15'>" & a + 1 & "</SPAN>"
         Next
         ' The instruction box is the last SPAN, so it too stays outside indexes 0–287.
         an = an & "<span style='position:absolute;top:20;left:555;font-size:14;width:200;border:2 solid GreenYellow;background-color:CornSilk'>Click start time on right (default=1), then buttons on left or keys (levels 1-8). When complete click 'Confirm' button.</span>"

@@ -200,14 +200,14 @@ Partial Friend Class frmMain
                 rs4.Close()
             Catch
             End Try
-            Dim a As String
+            Dim instructions As String
             ' Loads any saved cooking instructions; a missing row or field leaves the text area
             ' blank.
             Try
                 rs4.Open("Select * From recipes where r=" & recipeno, cn4, ADODB.CursorTypeEnum.adOpenDynamic, ADODB.LockTypeEnum.adLockOptimistic)
-                a = rs4.Fields("cook").Value
+                instructions = rs4.Fields("cook").Value
             Catch
-                a = ""
+                instructions = ""
             Finally
                 ' rs4 is not open when the query failed.
                 Try
@@ -219,7 +219,7 @@ Partial Friend Class frmMain
             ' list of every cooking type in the watloss table.
             an = "<form name='f'><TABLE CELLSPACING=0 WIDTH=87% ALIGN=CENTER STYLE='border:2 solid GreenYellow;font-size:16;background-color:CornSilk;padding:2'><TR ALIGN=CENTER STYLE='background-color:GreenYellow;font-size:20'><TD COLSPAN=2><U>Cooking</U></TD></TR>"
             an = an + "<TR><TD ALIGN=CENTER colspan=2>Recipe Name: <input type=text ID='recipename' maxlength=255 size=54 value='" + Replace(recipename, "'", "&#39;") + "'></TD></TR>"
-            an = an + "<TR><TD ALIGN=CENTER colspan=2><TEXTAREA ID='instr' COLS=80 ROWS=5 WRAP=VIRTUAL>" + a + "</TEXTAREA></TD></TR>"
+            an = an + "<TR><TD ALIGN=CENTER colspan=2><TEXTAREA ID='instr' COLS=80 ROWS=5 WRAP=VIRTUAL>" + instructions + "</TEXTAREA></TD></TR>"
             an = an + "<TR ALIGN=LEFT><TD VALIGN=MIDDLE>Type instructions for cooking above and select the nearest cooking method on the right. Major cooking losses appear; you can alter them if you wish then click the 'Confirm' button.<BR><SPAN ID='cookspan'></SPAN>"
             an = an + "</TD><TD ALIGN=CENTER>"
             cmd.CommandText = "select type from watloss"

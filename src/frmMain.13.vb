@@ -14,7 +14,7 @@ Partial Friend Class frmMain
     Private Sub mnuSavlab_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSavlab.Click
         Dim astring As String
         Dim b As Integer
-        ' dowhat names the page last built: "easy", "quiz" or "standard" from the handlers below.
+        ' dowhat is "label" only after mnuLabel_Click has built the food label page.
         If dowhat <> "label" Then
             MsgBox("You do not have a food label to save.")
             GoTo Escape3
@@ -64,12 +64,12 @@ Escape3:
         ' rs is one shared recordset reused by every menu handler, so each handler closes it
         ' before running a new query.
         rs.Close()
-        rs = CType(cmd.Execute(), ADODB.Recordset)
+        rs = cmd.Execute()
         an = ""
         ' Template rows are consumed strictly by position. The first 40 form the page head that
         ' comes before the generated food data.
         For a = 1 To 40 ' Get first 40 non-brand lines
-            an = an & rs.Fields("line").Value & Chr(13) & Chr(10)
+            an = an & rs.Fields("line").Value & vbCrLf
             rs.MoveNext()
         Next
         Try
@@ -80,7 +80,7 @@ Escape3:
                 rs3.Close()
             Catch
             End Try
-            rs3 = CType(cmd3.Execute(), ADODB.Recordset)
+            rs3 = cmd3.Execute()
             n = 0
             ' j(0..6) holds one running counter per meal value. A meal outside 0 to 6 raises an
             ' index error, which the outer Catch reports as the worksheet message.
@@ -89,18 +89,18 @@ Escape3:
                 ' Rows with anum of 0 or less are skipped. n counts only the kept foods, so the
                 ' script arrays stay dense from 0.
                 If rs3.Fields("anum").Value > 0 Then
-                    an = an & "d[" & n & "]='" & Replace(rs3.Fields("fname").Value & "", "'", "\'") & "';" & Chr(13) & Chr(10)
+                    an = an & "d[" & n & "]='" & Replace(rs3.Fields("fname").Value & "", "'", "\'") & "';" & vbCrLf
                     ' Columns 1 to 5 of nutan for the food fill five parallel arrays, all indexed
                     ' by n.
-                    an = an & "en[" & n & "]=" & nutan(rs3.Fields("anum").Value, 1).nutr & ";" & Chr(13) & Chr(10)
-                    an = an & "fa[" & n & "]=" & nutan(rs3.Fields("anum").Value, 2).nutr & ";" & Chr(13) & Chr(10)
-                    an = an & "sf[" & n & "]=" & nutan(rs3.Fields("anum").Value, 3).nutr & ";" & Chr(13) & Chr(10)
-                    an = an & "sg[" & n & "]=" & nutan(rs3.Fields("anum").Value, 4).nutr & ";" & Chr(13) & Chr(10)
-                    an = an & "df[" & n & "]=" & nutan(rs3.Fields("anum").Value, 5).nutr & ";" & Chr(13) & Chr(10)
-                    an = an & "por[" & n & "]=" & rs3.Fields("amt").Value & ";" & Chr(13) & Chr(10)
+                    an = an & "en[" & n & "]=" & nutan(rs3.Fields("anum").Value, 1).nutr & ";" & vbCrLf
+                    an = an & "fa[" & n & "]=" & nutan(rs3.Fields("anum").Value, 2).nutr & ";" & vbCrLf
+                    an = an & "sf[" & n & "]=" & nutan(rs3.Fields("anum").Value, 3).nutr & ";" & vbCrLf
+                    an = an & "sg[" & n & "]=" & nutan(rs3.Fields("anum").Value, 4).nutr & ";" & vbCrLf
+                    an = an & "df[" & n & "]=" & nutan(rs3.Fields("anum").Value, 5).nutr & ";" & vbCrLf
+                    an = an & "por[" & n & "]=" & rs3.Fields("amt").Value & ";" & vbCrLf
                     ' meal[m][k]=n points to the flat index of the k-th food in meal m. For foods
                     ' in meals 0, 0 and 2 this gives meal[0][0]=0, meal[0][1]=1 and meal[2][0]=2.
-                    an = an & "meal[" & rs3.Fields("meal").Value & "][" & j(rs3.Fields("meal").Value) & "]=" & n & ";" & Chr(13) & Chr(10)
+                    an = an & "meal[" & rs3.Fields("meal").Value & "][" & j(rs3.Fields("meal").Value) & "]=" & n & ";" & vbCrLf
                     j(rs3.Fields("meal").Value) += 1
                     n = n + 1
                 End If
@@ -112,7 +112,7 @@ Escape3:
                 rs.MoveNext()
             Next
             For a = 1889 To 1931 'group,act,parts
-                an = an & rs.Fields("line").Value & Chr(13) & Chr(10)
+                an = an & rs.Fields("line").Value & vbCrLf
                 rs.MoveNext()
             Next
             ' No line break is added, so the next template row continues on the same line as these
@@ -121,7 +121,7 @@ Escape3:
             ' One template row is skipped; the generated sensitivity line takes its place.
             rs.MoveNext()
             Do While Not rs.EOF
-                an = an & rs.Fields("line").Value & Chr(13) & Chr(10)
+                an = an & rs.Fields("line").Value & vbCrLf
                 rs.MoveNext()
             Loop
             SaveFileDialog1.FileName = ""
@@ -175,10 +175,10 @@ Escape3:
         Dim astring As String, temp As String, pat As String
         cmd.CommandText = "select * from webdiets"
         rs.Close()
-        rs = CType(cmd.Execute(), ADODB.Recordset)
+        rs = cmd.Execute()
         an = ""
         For a = 1 To 12 ' Get first 12 non-brand lines
-            an = an & rs.Fields("line").Value & Chr(13) & Chr(10)
+            an = an & rs.Fields("line").Value & vbCrLf
             rs.MoveNext()
         Next
         ' Add path for pictures
@@ -212,7 +212,7 @@ Escape3:
             rs.MoveNext()
         Next
         Do While Not rs.EOF
-            an = an & rs.Fields("line").Value & Chr(13) & Chr(10)
+            an = an & rs.Fields("line").Value & vbCrLf
             rs.MoveNext()
         Loop
         dowhat = "standard"
@@ -220,8 +220,7 @@ Escape3:
     End Sub
 
     ''' <summary>
-    ''' sender is late-bound, so one handler colours whichever of the two text boxes raised the
-    ''' event.
+    ''' One handler colours whichever of the two text boxes raised the event.
     ''' </summary>
     Private Sub TextBox_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox1.GotFocus, TextBox2.GotFocus
         sender.BackColor = Color.GreenYellow
@@ -244,11 +243,11 @@ Escape3:
         End If
         cmd.CommandText = "select * from quiz"
         rs.Close()
-        rs = CType(cmd.Execute(), ADODB.Recordset)
+        rs = cmd.Execute()
         an = ""
         ' The first 27 quiz rows form the page head.
         For a = 1 To 27
-            an = an & rs.Fields("line").Value & Chr(13) & Chr(10)
+            an = an & rs.Fields("line").Value & vbCrLf
             rs.MoveNext()
         Next
         Try
@@ -259,15 +258,15 @@ Escape3:
                 rs3.Close()
             Catch
             End Try
-            rs3 = CType(cmd3.Execute(), ADODB.Recordset)
+            rs3 = cmd3.Execute()
             n = 0
             Do While Not rs3.EOF
                 If rs3.Fields("anum").Value > 0 Then
-                    an = an & "food[" & n & "]='" & Replace(RTrim(rs3.Fields("fname").Value), "'", "\'") & "';" & Chr(13) & Chr(10)
+                    an = an & "food[" & n & "]='" & Replace(RTrim(rs3.Fields("fname").Value), "'", "\'") & "';" & vbCrLf
                     For a = 1 To 14
                         ' Each value is nutr*100/drv(a). For example, nutr 15 against a drv of 50
                         ' gives 30 in nut[a-1][n].
-                        an = an & "nut[" & (a - 1) & "][" & n & "]=" & nutan(rs3.Fields("anum").Value, a).nutr * 100 / drv(a) & ";" & Chr(13) & Chr(10)
+                        an = an & "nut[" & (a - 1) & "][" & n & "]=" & nutan(rs3.Fields("anum").Value, a).nutr * 100 / drv(a) & ";" & vbCrLf
                     Next
                     n = n + 1
                 End If
@@ -290,7 +289,7 @@ Escape3:
             an = an & "function quiz(){document.getElementById('nbut').style.visibility='hidden';"
             an = an & "for(nf=0;nf<10;nf++){num=Math.random();num=num*" & n & ";num=parseInt(num);"
             For a = 1238 To 1346 	' sub 1-15
-                an = an & rs.Fields("line").Value & Chr(13) & Chr(10)
+                an = an & rs.Fields("line").Value & vbCrLf
                 rs.MoveNext()
             Next
             SaveFileDialog1.FileName = ""
@@ -325,10 +324,10 @@ Escape3:
     Private Sub mnuQuiz_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuQuiz.Click
         cmd.CommandText = "select * from quiz"
         rs.Close()
-        rs = CType(cmd.Execute(), ADODB.Recordset)
+        rs = cmd.Execute()
         an = ""
         Do While Not rs.EOF
-            an = an & rs.Fields("line").Value & Chr(13) & Chr(10)
+            an = an & rs.Fields("line").Value & vbCrLf
             rs.MoveNext()
         Loop
         dowhat = "standard"

@@ -16,7 +16,7 @@ Partial Friend Class frmMain
 			For a = 1 To 9
 				an = an & "<TR><td><input name='r' type=radio></td>"
 				For b = 1 To 7
-					an = an & "<td><select id='" & CStr((a - 1) * 7 + b) & "'>"
+					an = an & "<td><select id='" & (a - 1) * 7 + b & "'>"
 					For c = 1 To 63
 						an = an & "<option>" & nn(c) & "</option>"
 					Next c
@@ -176,13 +176,12 @@ Partial Friend Class frmMain
 	End Sub
 	Private Sub mnuUpdiet_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuUpdiet.Click
 		If MsgBox("Are you sure you want to replace the Dietetic Product Database with the latest version on the Internet?", MsgBoxStyle.YesNo, "Update") = MsgBoxResult.Yes Then
-			Dim Message As String
-			Message = "http://" & InputBox("Update from:", , "www2.downloads.example/windiets/dietprod.mdb")
+			Dim url As String
+			url = "http://" & InputBox("Update from:", , "www2.downloads.example/windiets/dietprod.mdb")
 			Try
 				cn5.Close()
 				FileCopy(datafolder & "\dietprod.mdb", datafolder & "\dietprodt.mdb")
-				Dim filename As String = datafolder & "\dietprod.mdb"
-				Me.WebClient1.DownloadFile(Message, filename)
+				Me.WebClient1.DownloadFile(url, datafolder & "\dietprod.mdb")
 				cn5.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & datafolder & "\dietprod.mdb;Persist Security Info=False"
 				cn5.Open()
 				cmd5.ActiveConnection = cn5

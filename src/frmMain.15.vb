@@ -8,10 +8,6 @@ Imports Microsoft.VisualBasic.Compatibility
 Partial Class frmMain
     Inherits System.Windows.Forms.Form
 
-#Region " Windows Form Designer generated code "
-
-#End Region
-
     ''' <summary>
     ''' Polls the hidden element "chg" in WebBrowser1 on each tick. The page writes a command into
     ''' it, and a change from the last seen text, kept in partword, is handled once. dowhat picks
@@ -23,7 +19,7 @@ Partial Class frmMain
         Dim tnum As Integer
         Dim testword As String = ""
         Dim dietletter As String
-        Dim chgkey As nuttype
+        Dim nutrient As nuttype
         Select Case dowhat
             Case "list"
 
@@ -83,7 +79,7 @@ Partial Class frmMain
                                         testword = "Enter new weight in grams."
                                         ' The copy-to-food-box option is offered only when
                                         ' trueversion is above zero. Answering "#" is still
-                                        ' handled on the next line regardless.
+                                        ' handled below regardless.
                                         If trueversion > 0 Then testword = testword & " You may also enter # if you want to copy this food and weight to the food box."
                                         testword = InputBox(testword)
                                         If testword = "#" Then
@@ -128,7 +124,7 @@ Partial Class frmMain
                         ' Switching to "notesplus" stops the "abbs" handling, because the Select
                         ' has no case for that value.
                         dowhat = "notesplus"
-                        WebBrowser2.Navigate((testword))
+                        WebBrowser2.Navigate(testword)
                     End If
                 Catch
                 End Try
@@ -154,12 +150,12 @@ Partial Class frmMain
                         For a = 1 To 63
                             ' For each of the 63 nutrients, nutan is given the food's anum and the
                             ' nutrient index. It returns a warning prefix and a value.
-                            chgkey = nutan(rs.Fields("anum").Value, a)
+                            nutrient = nutan(rs.Fields("anum").Value, a)
                             If nn(a) <> "Empty" Then
                                 ' Nutrients named "Empty" are skipped. Each value is rounded to
                                 ' the places held in dec. For example, a value of 3.456 with dec 1
                                 ' shows as 3.5.
-                                an = an & nn(a) & ": " & chgkey.warn & Math.Round(chgkey.nutr, dec(a)) & "; "
+                                an = an & nn(a) & ": " & nutrient.warn & Math.Round(nutrient.nutr, dec(a)) & "; "
                             End If
                         Next
                         ' Only the foods table has the "more" text and the extra-nutrient lookup.
