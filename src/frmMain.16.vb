@@ -18,7 +18,7 @@ Partial Friend Class frmMain
         'day    1 total for a day
         'week   2 average for days of week
         Try
-            ' On an empty recordset, ADO raises an error here, and the Catch shows its message.
+            ' On an empty recordset, ADO raises an error here, and the Catch shows "There are no foods."
             rs2.MoveFirst()
 
             Select Case typfun
@@ -107,7 +107,7 @@ Partial Friend Class frmMain
                                 an &= (Int((d * 100) / 24.3 + 0.5) / 100) & " mmol"
                             Case "Na"
                                 an &= (Int((d * 100) / 23 + 0.5) / 100) & " mmol" _
-                                     & Chr(9) & (Int(d * 0.254 + 0.5) / 100) & " g as salt"
+                                     & vbTab & (Int(d * 0.254 + 0.5) / 100) & " g as salt"
                             Case "K"
                                 an &= (Int((d * 100) / 39.1 + 0.5) / 100) & " mmol"
                             Case "Zn"

@@ -13,9 +13,7 @@ Partial Friend Class frmMain
     ''' </summary>
     Private Sub mnuWeekcomp_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuWeekcomp.Click
         Dim dayc() As Integer
-        ' day is a local Single holding one food's contribution to one nutrient. It hides the
-        ' form field day.
-        Dim day, sum, micro(), micrw(,) As Single
+        Dim contrib, average, micro(), micrw(,) As Single
         Try
             ' MoveFirst raises an error on an empty recordset, and that error is what detects
             ' "no foods". It also rewinds a cursor left at EOF by an earlier scan.
@@ -54,10 +52,10 @@ Partial Friend Class frmMain
                             While c <= 63
                                 ' nutr is taken per 100 of amt, so a food with nutr 20 eaten
                                 ' at amt 150 adds 20 * 150 / 100 = 30.
-                                day = (nutan(rs2.Fields("anum").Value, c).nutr * rs2.Fields("amt").Value) / 100
-                                tot(c) = tot(c) + day
-                                micro(c) = micro(c) + day
-                                micrw(b, c) = micrw(b, c) + day
+                                contrib = (nutan(rs2.Fields("anum").Value, c).nutr * rs2.Fields("amt").Value) / 100
+                                tot(c) = tot(c) + contrib
+                                micro(c) = micro(c) + contrib
+                                micrw(b, c) = micrw(b, c) + contrib
                                 c = c + 1
                             End While
                             dayc(rs2.Fields("day").Value) += 1
@@ -105,12 +103,12 @@ Partial Friend Class frmMain
             an = an & "<TR STYLE='background-color:GreenYellow'><TD>Nutrient</td><td>Unit</td><td>Amt</td><td>DRV</td><td>%DRV</td><td></TD></TR>"
             For b = 1 To numtab * 7
                 a = nun(b)
-                sum = Math.Round(micro(a), dec(a))
-                ' A %DRV is shown only for nutrient indexes below 22 that have a nonzero drv.
+                average = Math.Round(micro(a), dec(a))
+                ' A %DRV is shown only for nutrient indexes below 22 that have a positive drv.
                 ' Int truncates, so an average of 45 against a drv of 60 shows 75.
                 If a < 22 Then
                     If drv(a) > 0 Then
-                        an = an & "<TR ALIGN=CENTER><TD ALIGN=LEFT>" & nn(a) & "</td><td>" & uni(a) & "</td><td>" & sum & "</td><td>" & drv(a) & "</td><td>" & Int((sum * 100) / drv(a))
+                        an = an & "<TR ALIGN=CENTER><TD ALIGN=LEFT>" & nn(a) & "</td><td>" & uni(a) & "</td><td>" & average & "</td><td>" & drv(a) & "</td><td>" & Int((average * 100) / drv(a))
                         ' Index 1, the nutrient the chart labels En, is described as an
                         ' Estimated Average Requirement. Indexes 2 to 5 and 20 get no
                         ' description, and the rest are called Reference Nutrient Intake.
@@ -123,10 +121,10 @@ Partial Friend Class frmMain
                                 an = an & "</TD><TD ALIGN=LEFT>Reference Nutrient Intake</TD></TR>"
                         End Select
                     Else
-                        an = an & "<TR ALIGN=CENTER><TD ALIGN=LEFT>" & nn(a) & "</td><td>" & uni(a) & "</td><td>" & sum & "</td><td></td><td></td><td></TD></TR>"
+                        an = an & "<TR ALIGN=CENTER><TD ALIGN=LEFT>" & nn(a) & "</td><td>" & uni(a) & "</td><td>" & average & "</td><td></td><td></td><td></TD></TR>"
                     End If
                 Else
-                    an = an & "<TR ALIGN=CENTER><TD ALIGN=LEFT>" & nn(a) & "</td><td>" & uni(a) & "</td><td>" & sum & "</td><td></td><td></td><td></TD></TR>"
+                    an = an & "<TR ALIGN=CENTER><TD ALIGN=LEFT>" & nn(a) & "</td><td>" & uni(a) & "</td><td>" & average & "</td><td></td><td></td><td></TD></TR>"
                 End If
             Next
             an = an & "</TABLE>"
@@ -199,7 +197,7 @@ Partial Friend Class frmMain
     ''' current meal, 1 the current day, and 2 the whole diet.
     ''' </summary>
     Private Sub dographs(ByVal typfun As Integer)
-        Dim e As Single
+        Dim barwidth As Single
         Try
             rs2.MoveFirst()
         Catch
@@ -292,15 +290,15 @@ Partial Friend Class frmMain
                 If drv(b) <> 0 Then
                     ' The scale is 400 pixels per 100% of drv. A total of 30 against a drv of
                     ' 60 gives a 200-pixel bar, which lines up with the 50 label.
-                    e = tot(b) * 400 / drv(b)
+                    barwidth = tot(b) * 400 / drv(b)
                 Else
-                    e = 0
+                    barwidth = 0
                 End If
                 an &= "<table><tr style='height:20'><td style='background-color:greenyellow;width:25;font-size:14'>" & grn(b) & "</td>"
                 ' Bars of 750 pixels or more, i.e. 187.5% of drv and above, are drawn at the
                 ' fixed width 750 with a "+" marker instead.
-                If e < 750 Then
-                    an &= "<td style='background-color:blue;width:" & e & ";font-size:1;border-style:none;padding:0'></td>"
+                If barwidth < 750 Then
+                    an &= "<td style='background-color:blue;width:" & barwidth & ";font-size:1;border-style:none;padding:0'></td>"
                 Else
                     an &= "<td style='background-color:blue;width:750;font-size:20;text-align:right;color:white'>+</td>"
                 End If
@@ -361,7 +359,6 @@ Partial Friend Class frmMain
                 a = 1
                 b = 0
                 While EOF(2) = False
-                    ' Input reads the next delimited item from the file into an.
                     Input(2, an)
                     For c = 0 To 11
                         rs2.AddNew()

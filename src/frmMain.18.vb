@@ -31,7 +31,7 @@ Partial Friend Class frmMain
 				FileOpen(2, SaveFileDialog1.FileName, OpenMode.Output, OpenAccess.Write)
 				' Ordering by day and then mins lets rows be consumed in sequence, twelve rows to
 				' each hour line.
-				cmd3.CommandText = "select * from acts where diet=" & CStr(diet) & " order by day,mins"
+				cmd3.CommandText = "select * from acts where diet=" & diet & " order by day,mins"
 				Try
 					rs3.Close()
 				Catch
@@ -92,7 +92,7 @@ dun:
 			rs2.MoveFirst()
 			Do While Not rs2.EOF
 				If rs2.Fields("diet").Value = diet Then
-					cmd.CommandText = "select piefoods.n from foods,typfoods,groups,piefoods where foods.anum=" & CStr(CInt(rs2.Fields("anum").Value)) & " and foods.group=typfoods.group and typfoods.gnam=groups.group and groups.n=piefoods.n"
+					cmd.CommandText = "select piefoods.n from foods,typfoods,groups,piefoods where foods.anum=" & CInt(rs2.Fields("anum").Value) & " and foods.group=typfoods.group and typfoods.gnam=groups.group and groups.n=piefoods.n"
 					rs.Close()
 					rs = cmd.Execute()
 					If rs.EOF Then
@@ -123,8 +123,8 @@ dun:
 			an = an & "<table style='height:20'><tr><td style='background-color:greenyellow;width:95;font-size:12;text-align:left;font-family:ariel'>" & rs.Fields("words").Value & "</td>"
 			' Each bar shares 600 pixels with its spacer. For example, tot=30 and total=120 gives
 			' a bar of 150, a spacer of 450 and a label of 25%.
-			an = an & "<td style='background-color:blue;width:" & CStr(600 * tot(b) / total) & ";font-size:1;border-style:none;padding:0'></td>"
-			an = an & "<td style='width:" & CStr(600 - (600 * tot(b) / total)) & ";font-size:1;border-style:none;padding:0'></td>"
+			an = an & "<td style='background-color:blue;width:" & 600 * tot(b) / total & ";font-size:1;border-style:none;padding:0'></td>"
+			an = an & "<td style='width:" & 600 - (600 * tot(b) / total) & ";font-size:1;border-style:none;padding:0'></td>"
 			an = an & "<td style='font-size:14;border-style:none;padding:0'>" & Math.Round(tot(b) * 100 / total, 1) & "%</td></tr></table>"
 			rs.MoveNext()
 		Next b
@@ -185,7 +185,7 @@ dun:
 			For a = 1 To n
 				' Values are rounded to the nutrient's dec places and prefixed with that food's
 				' warn text.
-				an = an & "<TR ALIGN=LEFT><TD align=center>" & nut(ord(a)).warn & CStr(Math.Round(nut(ord(a)).nutr, dec(n1))) & "</TD><TD>" & fname(ord(a)) & "</TD></TR>"
+				an = an & "<TR ALIGN=LEFT><TD align=center>" & nut(ord(a)).warn & Math.Round(nut(ord(a)).nutr, dec(n1)) & "</TD><TD>" & fname(ord(a)) & "</TD></TR>"
 			Next a
 			an = an & "</table>"
 			dowhat = "analysis"

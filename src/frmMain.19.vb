@@ -11,13 +11,13 @@ Partial Friend Class frmMain
 	
 	Private Sub mnuReport_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuReport.Click
 		
-		Dim thisf As Integer
+		Dim ageband As Integer
 		Dim bmr, eit As Single
 		Dim nutr As nuttype
 		Dim tottime As Single
 		Dim butt, epc As Single
 		
-		Dim act(8), nut(1, 4, 1) As Single
+		Dim act(8), bmrcoef(1, 4, 1) As Single
 		Dim minutes(8), sex As Integer
 		Dim totact(8) As Integer
 		Dim level(287) As Integer
@@ -50,7 +50,7 @@ Partial Friend Class frmMain
 			For a = 0 To 1
 				For b = 0 To 4
 					For c = 0 To 1
-						nut(a, b, c) = rs.Fields.Item("actno").Value
+						bmrcoef(a, b, c) = rs.Fields.Item("actno").Value
 						rs.MoveNext()
 					Next 
 				Next 
@@ -68,11 +68,11 @@ Partial Friend Class frmMain
 				sex = 1
 			End If
 			
-			' Ages 10 to 17 leave thisf at 0, the first age band.
-			If rs3.Fields.Item("age").Value > 17 Then thisf = 1
-			If rs3.Fields.Item("age").Value > 29 Then thisf = 2
-			If rs3.Fields.Item("age").Value > 59 Then thisf = 3
-			If rs3.Fields.Item("age").Value > 74 Then thisf = 4
+			' Ages 10 to 17 leave ageband at 0, the first age band.
+			If rs3.Fields.Item("age").Value > 17 Then ageband = 1
+			If rs3.Fields.Item("age").Value > 29 Then ageband = 2
+			If rs3.Fields.Item("age").Value > 59 Then ageband = 3
+			If rs3.Fields.Item("age").Value > 74 Then ageband = 4
 			If rs3.Fields.Item("age").Value < 10 Then
 				MsgBox("BMR can not be calculated for ages below 10 and hence the analysis of the activity diary is impossible.")
 				GoTo noact
@@ -80,7 +80,7 @@ Partial Friend Class frmMain
 			
 			' BMR is linear in weight; a slope of 0.06 and an intercept of 2.9 give 0.06*70+2.9 =
 			' 7.1 for 70 kg.
-			bmr = nut(sex, thisf, 0) * rs3.Fields.Item("wt").Value + nut(sex, thisf, 1)
+			bmr = bmrcoef(sex, ageband, 0) * rs3.Fields.Item("wt").Value + bmrcoef(sex, ageband, 1)
 			
 			cmd3.CommandText = "select * from acts where diet=" & diet & " order by day,mins"
 			Try
@@ -105,7 +105,7 @@ Partial Friend Class frmMain
 					Next 
 					For a = 0 To 287
 						level(a) = rs3.Fields.Item("level").Value
-						' A level outside 1 to 8 throws here and also ends reading.
+						' A level above 8 or below 0 throws here and also ends reading.
 						minutes(level(a)) = minutes(level(a)) + 1
 						totact(level(a)) = totact(level(a)) + 1
 						

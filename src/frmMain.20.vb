@@ -10,8 +10,8 @@ Partial Friend Class frmMain
     ''' </summary>
     Function place(ByVal tempb As Integer, ByVal poin As Single) As Integer
         Dim lim1, lim2, rep As Integer
-        lim1 = CType(rs3.Fields(2).Value, Integer)
-        lim2 = CType(rs3.Fields(4).Value, Integer)
+        lim1 = rs3.Fields(2).Value
+        lim2 = rs3.Fields(4).Value
         If poin < lim1 Then
             rep = 1
         End If
@@ -127,7 +127,7 @@ Partial Friend Class frmMain
             Do While rs2.EOF = False
                 If rs2.Fields("diet").Value = -2 Then
                     an &= "<option>" & rs2.Fields("fname").Value & "</option>"
-                    findcode(n) = CType(rs2.Fields("code").Value, Integer)
+                    findcode(n) = rs2.Fields("code").Value
                     n = n + 1
                 End If
                 rs2.moveNext()
@@ -187,7 +187,7 @@ Partial Friend Class frmMain
     ''' reopened on eaten before doinfo runs.
     ''' </summary>
     Private Sub mnuFsens_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuFsens.Click, mnuFsatsens.Click, mnuFnmessens.Click, mnuffibsens.Click, mnuFdefaults.Click
-        Dim temp2 As String
+        Dim answer As String
         Try
             rs2.Close()
             Select Case sender.text
@@ -195,27 +195,27 @@ Partial Friend Class frmMain
                     ' The prompt shows the stored value converted back to a percentage. Val reads
                     ' non-numeric text as 0, which makes sens 100; the other prompts read theirs
                     ' the same way.
-                    temp2 = InputBox("Please enter the sensitivity on a scale 0 to 100% for energy.", "Energy Sensitivity", 100 - sens)
+                    answer = InputBox("Please enter the sensitivity on a scale 0 to 100% for energy.", "Energy Sensitivity", 100 - sens)
                     ' Cancel returns an empty string, so the value is kept. All four values are
                     ' still written back below.
-                    If temp2 <> "" Then
-                        sens = 100 - Val(temp2)
+                    If answer <> "" Then
+                        sens = 100 - Val(answer)
                     End If
                 Case "saturates"
-                    temp2 = InputBox("Please enter the sensitivity on a scale 0 to 100% for saturated fatty acids.", "Saturates Sensitivity", (4 - satsens) * 25)
-                    If temp2 <> "" Then
+                    answer = InputBox("Please enter the sensitivity on a scale 0 to 100% for saturated fatty acids.", "Saturates Sensitivity", (4 - satsens) * 25)
+                    If answer <> "" Then
                         ' 100 gives 0, 75 gives 1 and 0 gives 4.
-                        satsens = 4 - Val(temp2) / 25
+                        satsens = 4 - Val(answer) / 25
                     End If
                 Case "sugars"
-                    temp2 = InputBox("Please enter the sensitivity on a scale 0 to 100% for non-milk extrinsic sugars.", "Non-Milk Extrinsic Sugars Sensitivity", (4 - nmessens) * 25)
-                    If temp2 <> "" Then
-                        nmessens = 4 - Val(temp2) / 25
+                    answer = InputBox("Please enter the sensitivity on a scale 0 to 100% for non-milk extrinsic sugars.", "Non-Milk Extrinsic Sugars Sensitivity", (4 - nmessens) * 25)
+                    If answer <> "" Then
+                        nmessens = 4 - Val(answer) / 25
                     End If
                 Case "fibre"
-                    temp2 = InputBox("Please enter the sensitivity on a scale 0 to 100% for dietary fibre.", "Fibre Sensitivity", (4 - fibsens) * 25)
-                    If temp2 <> "" Then
-                        fibsens = 4 - Val(temp2) / 25
+                    answer = InputBox("Please enter the sensitivity on a scale 0 to 100% for dietary fibre.", "Fibre Sensitivity", (4 - fibsens) * 25)
+                    If answer <> "" Then
+                        fibsens = 4 - Val(answer) / 25
                     End If
                 Case "defaults"
                     sens = 10
@@ -305,7 +305,7 @@ Partial Friend Class frmMain
             Do While rs2.EOF = False
                 If rs2.Fields("diet").value = diet And rs2.Fields("day").Value = day Then
                     For a = 1 To 63
-                        Dim nutrx As nuttype = nutan(CType(rs2.Fields("anum").Value, Integer), a)
+                        Dim nutrx As nuttype = nutan(rs2.Fields("anum").Value, a)
                         ' The nutrient value is scaled by amt/100. For example, 2 with an amt of
                         ' 150 adds 3.
                         nutrx.nutr *= rs2.Fields("amt").Value / 100

@@ -94,9 +94,9 @@ Partial Friend Class frmMain
     End Sub
 
     Private Sub mnuRefine_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuRefine.Click
-        Dim complete As nuttype
-        complete.nutr = 0
-        complete.warn = "N"
+        Dim nutrient As nuttype
+        nutrient.nutr = 0
+        nutrient.warn = "N"
         If n1 = 0 Or trueversion = 4 Then
             an = "<form name='f'><select name='foodch' size=30 style='height:470;width:100;font-size:16;background-color:CornSilk'>"
             cmd.CommandText = "select distinct nn from nutsextra order by nn"
@@ -126,26 +126,26 @@ Partial Friend Class frmMain
             an = an & "<table>"
             For a = 1 To 3423
                 d = (a - 1) * 63 + n1
-                FileGet(1, complete, d)
+                FileGet(1, nutrient, d)
                 cmd.CommandText = "select fname from foods where anum=" & a
                 rs.Close()
                 rs = cmd.Execute()
-                If complete.warn = "N" Then
+                If nutrient.warn = "N" Then
                     an = an & "<tr><td><input type=text id='" & a & "' value=''></td><td>" & rs.Fields("fname").Value & "</td></tr>"
                 Else
-                    an = an & "<tr><td><input type=text id='" & a & "' value='" & complete.nutr & "'></td><td>" & rs.Fields("fname").Value & "</td></tr>"
+                    an = an & "<tr><td><input type=text id='" & a & "' value='" & nutrient.nutr & "'></td><td>" & rs.Fields("fname").Value & "</td></tr>"
                 End If
             Next a
             For a = 3424 To 10942
                 d = (a - 1) * 63 + n1
-                FileGet(1, complete, d)
+                FileGet(1, nutrient, d)
                 cmd.CommandText = "select english from usa where anum=" & a
                 rs.Close()
                 rs = cmd.Execute()
-                If complete.warn = "N" Then
+                If nutrient.warn = "N" Then
                     an = an & "<tr><td><input type=text id='" & a & "' value=''></td><td>" & rs.Fields("english").Value & "</td></tr>"
                 Else
-                    an = an & "<tr><td><input type=text id='" & a & "' value='" & complete.nutr & "'></td><td>" & rs.Fields("english").Value & "</td></tr>"
+                    an = an & "<tr><td><input type=text id='" & a & "' value='" & nutrient.nutr & "'></td><td>" & rs.Fields("english").Value & "</td></tr>"
                 End If
             Next a
             an = an & "</table>"
@@ -232,7 +232,7 @@ Partial Friend Class frmMain
             an = an & "<TD>" & nn(nun(b)) & "</TD>"
         Next b
         an = an & "</TR>"
-        Dim diety As String
+        Dim personname As String
         Dim don As Integer
         Dim ze As Integer
         n = 1
@@ -243,7 +243,7 @@ Partial Friend Class frmMain
                 Catch
                 End Try
                 rs2.Open("select name from person where diet=" & n, cn2, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
-                diety = rs2.Fields("name").Value
+                personname = rs2.Fields("name").Value
                 For don = 1 To 7
                     For ze = 1 To 6
                         For a = 1 To 63
@@ -254,16 +254,16 @@ Partial Friend Class frmMain
                         Catch
                         End Try
                         rs2.Open("select * from eaten where diet=" & n & " and day=" & don & " and meal=" & ze, cn2, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
-                        Dim foo As nuttype
+                        Dim nutrient As nuttype
                         Do Until rs2.EOF
                             For b = 1 To numtab * 7
-                                foo = nutan(rs2.Fields("anum").Value, nun(b))
-                                foo.nutr = foo.nutr * (rs2.Fields("amt").Value / 100)
-                                tot(nun(b)) += foo.nutr
+                                nutrient = nutan(rs2.Fields("anum").Value, nun(b))
+                                nutrient.nutr = nutrient.nutr * (rs2.Fields("amt").Value / 100)
+                                tot(nun(b)) += nutrient.nutr
                             Next b
                             rs2.MoveNext()
                         Loop
-                        an = an & "<TR><TD>" & diety & "</TD><TD>" & don & "</TD><td>" & ze & "</td>"
+                        an = an & "<TR><TD>" & personname & "</TD><TD>" & don & "</TD><td>" & ze & "</td>"
                         For b = 1 To numtab * 7
                             an = an & "<TD>" & Math.Round(tot(nun(b)), dec(nun(b))) & "</TD>"
                         Next b
