@@ -11,7 +11,7 @@ Partial Friend Class frmMain
 	
 	Private Sub mnuSpday_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuSpday.Click
 		Dim dd As Integer
-		Dim blah As String
+		Dim personname As String
 		Dim d As nuttype
 		
 		Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
@@ -36,7 +36,7 @@ Partial Friend Class frmMain
                 End Try
 			rs2.Open("select name from person where diet=" & n, cn2, adOpenDynamic, adLockOptimistic)
 			
-			blah = rs2.Fields("name").Value
+			personname = rs2.Fields("name").Value
 			
 			' Each person gets seven rows, one per day, and tot is cleared per day so each row
 			' holds that day's sum only.
@@ -62,7 +62,7 @@ Partial Friend Class frmMain
 					rs2.MoveNext()
 				End While
 				
-				an = an & "<TR><TD>" & blah & "</TD><TD>" & dd & "</TD>"
+				an = an & "<TR><TD>" & personname & "</TD><TD>" & dd & "</TD>"
                 For b = 1 To numtab * 7
                     ' dec gives the decimal places per nutrient, so a nutrient with dec 1 and
                     ' total 12.345 shows 12.3.
@@ -100,7 +100,7 @@ Partial Friend Class frmMain
 	Private Sub mnuSpdiet_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuSpdiet.Click
 		Dim divider As Integer
 		Dim d As nuttype
-		Dim blah As String
+		Dim personname As String
 		Dim dd As Integer
 		
 		Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
@@ -122,7 +122,7 @@ Partial Friend Class frmMain
 
                 End Try
                 rs2.Open("select name from person where diet=" & n, cn2, adOpenDynamic, adLockOptimistic)
-                blah = rs2.Fields("name").Value
+                personname = rs2.Fields("name").Value
                 ' tot is cleared once per person, outside the day loop, so it collects the whole
                 ' week before being divided.
                 For a = 1 To 63
@@ -151,7 +151,7 @@ Partial Friend Class frmMain
                 ' Only one row per person is written here, unlike the per-day report. A person
                 ' with no eaten rows gets totals of 0.
                 If divider = 0 Then divider = 1
-                an = an & "<TR><TD>" & blah & "</TD>"
+                an = an & "<TR><TD>" & personname & "</TD>"
                 For b = 1 To numtab * 7
                     an = an & "<TD>" & Math.Round((tot(nun(b)) / divider), dec(nun(b))) & "</TD>"
                 Next b
@@ -234,7 +234,6 @@ Partial Friend Class frmMain
 
             End Try
 			
-			' rs3 is replaced by the command's result set.
 			rs3 = cmd3.Execute
 			n = 0
 			Do Until rs3.EOF
@@ -267,8 +266,8 @@ Partial Friend Class frmMain
 		Try
 			an = "<form name='f'><select name='foodch' size=30 style='height:470;width:100;font-size:16;background-color:CornSilk'>"
 			
-            ' The day used here is the one last stored by Button1, so meals are listed for that
-            ' day only.
+            ' Meals are listed only for the current day, e.g. the one last set by Button1 or
+            ' picked on the List days page.
             cmd3.CommandText = "select distinct meal from eaten where diet=" & diet & " and day=" & day & " order by meal"
             Try
                 rs3.Close()

@@ -378,7 +378,7 @@ Partial Friend Class frmMain
 			
 			
 			' Closing cn6 releases the new file, and rs2 is reopened on all of eaten because the
-			' loops above left it filtered to one code.
+			' loops above left it on a filtered query.
 			cn6.Close()
 			rs2.Open("Select * From eaten", cn2, ADODB.CursorTypeEnum.adOpenDynamic, ADODB.LockTypeEnum.adLockOptimistic)
 			Me.Cursor = System.Windows.Forms.Cursors.Default

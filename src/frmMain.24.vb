@@ -3,9 +3,6 @@ Imports ADODB
 Imports Microsoft.VisualBasic.Compatibility
 Partial Friend Class frmMain
     Inherits System.Windows.Forms.Form
-#Region " Windows Form Designer generated code "
-
-#End Region
 
     ''' <summary>
     ''' Builds the query page: 20 buttons, each calling sql(index 0–19), followed by 20 hidden spans
@@ -255,7 +252,6 @@ Partial Friend Class frmMain
     End Sub
 
     Private Sub mnuQtype_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuQtype.Click
-        Dim Ar() As String = {"N M F 1 2 3 4 5 6 7", "per day: N 1 2 3 4 5 6", "amount/week ______"}
         Try
             rs6.Close()
         Catch

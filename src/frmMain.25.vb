@@ -35,7 +35,7 @@ Partial Friend Class frmMain
 
             an = "<TABLE CELLSPACING=0 WIDTH=100% ALIGN=left STYLE='border:2 solid GreenYellow;font-size:14;background-color:CornSilk;padding:0'><TR ALIGN=CENTER STYLE='background-color:GreenYellow;font-size:20'><TD colspan=2><U>Enter Questionnaire Data</u></td></tr>"
             an = an & "<tr><td colspan=3>For each food select the frequency per week or day as indicated, or the amount if requested, then click the 'Confirm' button. If you want to edit or review data for a previous questionnaire, enter the number and click the confirm button; the screen will then refresh with the data for you to alter.</td>"
-            an = an & "<tr><td colspan=3>Questionnaire number = <input type=text id='person' value='" & CStr(chosenfood) & "' MAXLENGTH=4 STYLE='width:60;background-color:lightgreen;text-align:center'></td></tr>"
+            an = an & "<tr><td colspan=3>Questionnaire number = <input type=text id='person' value='" & chosenfood & "' MAXLENGTH=4 STYLE='width:60;background-color:lightgreen;text-align:center'></td></tr>"
             Do While Not rs6.EOF
                 an = an & "<TR STYLE='background-color:lightyellow;font-weight:bold'><TD COLSPAN=2>" & rs6.Fields(1).Value & "</TD></TR>"
                 an = an & "<TR WIDTH=70% STYLE='background-color:lightgreen;text-align:right'><TD>"
@@ -137,15 +137,15 @@ Partial Friend Class frmMain
 
         an = "<TABLE CELLSPACING=0 WIDTH=100% ALIGN=left STYLE='border:2 solid GreenYellow;font-size:14;background-color:CornSilk;padding:0'><TR ALIGN=CENTER STYLE='background-color:GreenYellow;font-size:20'><TD><U>Enter Questionnaire Data</u></td></tr>"
         an = an & "<tr><td colspan=3>For each food select the frequency per week or day as indicated, or the amount if requested, then click the 'Confirm' button. If you want to edit or review data for a previous questionnaire, enter the number and click the confirm button; the screen will then refresh with the data for you to alter.</td>"
-        an = an & "<tr><td colspan=3>Questionnaire number = <input type=text id='person' value='" & CStr(chosenfood) & "' MAXLENGTH=4 STYLE='width:60;background-color:lightgreen;text-align:center'></td></tr>"
+        an = an & "<tr><td colspan=3>Questionnaire number = <input type=text id='person' value='" & chosenfood & "' MAXLENGTH=4 STYLE='width:60;background-color:lightgreen;text-align:center'></td></tr>"
 
         rs6.Close()
         ' Row a of this result is paired with question a by position alone. The answers only line
         ' up if people rows come back in the same order as the quests rows.
         rs6.Open("select * from people where person=" & wantno, cn6, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
 
-        ' No row for this number means nothing is rebuilt. The message is shown, and an and dowhat
-        ' keep their previous values.
+        ' No row for this number means no page is loaded. The message is shown, and dowhat keeps
+        ' its previous value (an already holds the new heading rows).
         If rs6.EOF Then
             MsgBox("There is no such questionnaire.")
             Exit Sub
@@ -164,105 +164,105 @@ Partial Friend Class frmMain
                     If rs6.Fields("freq").Value = "N" Then
                         an = an & "CHECKED"
                     End If
-                    an = an & " NAME='" & CStr(a) & "'>|"
+                    an = an & " NAME='" & a & "'>|"
                     an = an & "M:<INPUT TYPE=RADIO "
                     If rs6.Fields("freq").Value = "M" Then
                         an = an & "CHECKED"
                     End If
-                    an = an & " NAME='" & CStr(a) & "'>|"
+                    an = an & " NAME='" & a & "'>|"
                     an = an & "F:<INPUT TYPE=RADIO "
                     If rs6.Fields("freq").Value = "F" Then
                         an = an & "CHECKED"
                     End If
-                    an = an & " NAME='" & CStr(a) & "'>|"
+                    an = an & " NAME='" & a & "'>|"
                     an = an & "1:<INPUT TYPE=RADIO "
                     If rs6.Fields("freq").Value = "1" Then
                         an = an & "CHECKED"
                     End If
-                    an = an & " NAME='" & CStr(a) & "'>|"
+                    an = an & " NAME='" & a & "'>|"
                     an = an & "2:<INPUT TYPE=RADIO "
                     If rs6.Fields("freq").Value = "2" Then
                         an = an & "CHECKED"
                     End If
-                    an = an & " NAME='" & CStr(a) & "'>|"
+                    an = an & " NAME='" & a & "'>|"
                     an = an & "3:<INPUT TYPE=RADIO "
                     If rs6.Fields("freq").Value = "3" Then
                         an = an & "CHECKED"
                     End If
-                    an = an & " NAME='" & CStr(a) & "'>|"
+                    an = an & " NAME='" & a & "'>|"
                     an = an & "4:<INPUT TYPE=RADIO "
                     If rs6.Fields("freq").Value = "4" Then
                         an = an & "CHECKED"
                     End If
-                    an = an & " NAME='" & CStr(a) & "'>|"
+                    an = an & " NAME='" & a & "'>|"
                     an = an & "5:<INPUT TYPE=RADIO "
                     If rs6.Fields("freq").Value = "5" Then
                         an = an & "CHECKED"
                     End If
-                    an = an & " NAME='" & CStr(a) & "'>|"
+                    an = an & " NAME='" & a & "'>|"
                     an = an & "6:<INPUT TYPE=RADIO "
                     If rs6.Fields("freq").Value = "6" Then
                         an = an & "CHECKED"
                     End If
-                    an = an & " NAME='" & CStr(a) & "'>|"
+                    an = an & " NAME='" & a & "'>|"
                     an = an & "7:<INPUT TYPE=RADIO "
                     If rs6.Fields("freq").Value = "7" Then
                         an = an & "CHECKED"
                     End If
-                    an = an & " NAME='" & CStr(a) & "'>|"
+                    an = an & " NAME='" & a & "'>|"
                 Case 1
                     an = an & "Per day: N <INPUT TYPE=RADIO "
                     If rs6.Fields("freq").Value = "N" Then
                         an = an & "CHECKED"
                     End If
-                    an = an & " NAME='" & CStr(a) & "'>|"
+                    an = an & " NAME='" & a & "'>|"
                     an = an & " 1 <INPUT TYPE=RADIO "
                     If rs6.Fields("freq").Value = "1" Then
                         an = an & "CHECKED"
                     End If
-                    an = an & " NAME='" & CStr(a) & "'>|"
+                    an = an & " NAME='" & a & "'>|"
                     an = an & " 2 <INPUT TYPE=RADIO "
                     If rs6.Fields("freq").Value = "2" Then
                         an = an & "CHECKED"
                     End If
-                    an = an & " NAME='" & CStr(a) & "'>|"
+                    an = an & " NAME='" & a & "'>|"
                     an = an & " 3 <INPUT TYPE=RADIO "
                     If rs6.Fields("freq").Value = "3" Then
                         an = an & "CHECKED"
                     End If
-                    an = an & " NAME='" & CStr(a) & "'>|"
+                    an = an & " NAME='" & a & "'>|"
                     an = an & " 4 <INPUT TYPE=RADIO "
                     If rs6.Fields("freq").Value = "4" Then
                         an = an & "CHECKED"
                     End If
-                    an = an & " NAME='" & CStr(a) & "'>|"
+                    an = an & " NAME='" & a & "'>|"
                     an = an & " 5 <INPUT TYPE=RADIO "
                     If rs6.Fields("freq").Value = "5" Then
                         an = an & "CHECKED"
                     End If
-                    an = an & " NAME='" & CStr(a) & "'>|"
+                    an = an & " NAME='" & a & "'>|"
                     an = an & " 6 <INPUT TYPE=RADIO "
                     If rs6.Fields("freq").Value = "6" Then
                         an = an & "CHECKED"
                     End If
-                    an = an & " NAME='" & CStr(a) & "'>|"
+                    an = an & " NAME='" & a & "'>|"
                 Case 2
                     ' The stored freq goes back into the box as its value. For example, 250 gives
                     ' value='250'.
-                    an = an & "Amount/week: <INPUT TYPE=TEXT NAME='" & CStr(a) & "' value='" & rs6.Fields("freq").Value
+                    an = an & "Amount/week: <INPUT TYPE=TEXT NAME='" & a & "' value='" & rs6.Fields("freq").Value
                     an = an & "' MAXLENGTH=4 STYLE='width:60;background-color:lightgreen;text-align:center'> grams"
             End Select
             an = an & "</TD><TD STYLE='text-align:right'>"
             If Not n(a) = 2 Then
-                an = an & " S <INPUT TYPE=RADIO NAME='S" & CStr(a) & "' "
+                an = an & " S <INPUT TYPE=RADIO NAME='S" & a & "' "
                 ' Stored bors values 0, 1 and 2 check S, M and L respectively. Any other value
                 ' leaves the size group unchecked.
                 If rs6.Fields("bors").Value = 0 Then an = an & "checked"
                 an = an & ">"
-                an = an & " M <INPUT TYPE=RADIO NAME='S" & CStr(a) & "' "
+                an = an & " M <INPUT TYPE=RADIO NAME='S" & a & "' "
                 If rs6.Fields("bors").Value = 1 Then an = an & "checked"
                 an = an & ">"
-                an = an & " L <INPUT TYPE=RADIO NAME='S" & CStr(a) & "' "
+                an = an & " L <INPUT TYPE=RADIO NAME='S" & a & "' "
                 If rs6.Fields("bors").Value = 2 Then an = an & "checked"
                 an = an & ">"
             End If

@@ -113,12 +113,10 @@ Partial Friend Class frmMain
                     an = an & "<TR STYLE='background-color:lightyellow;font-weight:bold'><TD COLSPAN=2>" & rs6(1).Value & "</TD></TR>"
 
                     an = an & "<TR WIDTH=70% STYLE='background-color:lightgreen;text-align:right'><TD>"
-                    Dim x As Object
-                    x = rs6(5).Value
                     ' Type 0 offers weekly frequencies (N 0, M 0.25, F 0.5, then 1 to 7 per week);
                     ' type 1 offers counts per day stored as per week, so 2 a day becomes 14; type
                     ' 2 asks for grams per week.
-                    Select Case x
+                    Select Case rs6(5).Value
                         Case 0
                             ' Each food's frequency radios share a group named by its row index,
                             ' so choices for different foods never clear each other.

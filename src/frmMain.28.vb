@@ -22,7 +22,7 @@ Partial Friend Class frmMain
 				' for the red and green channels. For example, MET 9 gives 127.5, then
 				' 255-127=128, which is "80", giving "#8080FF". MET 0 gives white, and higher METs
 				' give a deeper blue.
-				metcol = CSng(rs.Fields("met").Value * 255 / 18)
+				metcol = rs.Fields("met").Value * 255 / 18
 				metcol = 255 - Int(metcol)
 				col = Hex(metcol)
 				' Hex drops leading zeros, so 10 becomes "A" and is padded to "0A" to keep a
@@ -124,7 +124,7 @@ Partial Friend Class frmMain
 		cmd3.CommandText = "select * from person where diet=" & diet
 		rs3 = cmd3.Execute
 		' Body weight comes from the first person row for the diet.
-		wt = CSng(rs3.Fields("wt").Value)
+		wt = rs3.Fields("wt").Value
 		an = an & "<tr align=center><td>Day</td><td>Time (hr)</td><td>Requirement (kJ)</td>"
 		an = an & "<td>Intake (kJ)</td><td>Balance (kJ)</td><tr>"
 		Try
@@ -160,7 +160,7 @@ Partial Friend Class frmMain
 				Do Until rs2.EOF
 					' Nutrient 1 from nutan is scaled by amt/100. With a value of 500 and amt 150,
 					' this adds 750.
-					eaten = eaten + nutan(CInt(rs2.Fields("anum").Value), 1).nutr * rs2.Fields("amt").Value / 100
+					eaten = eaten + nutan(rs2.Fields("anum").Value, 1).nutr * rs2.Fields("amt").Value / 100
 					rs2.MoveNext()
 				Loop
 				' balance is never reset, so it runs on across all hours and all days.
@@ -204,7 +204,7 @@ Partial Friend Class frmMain
 				If rs2.EOF Then Exit Do
 				Do Until rs2.EOF
 					For a = 1 To 63
-						nu = nutan(CInt(rs2.Fields("anum").Value), a)
+						nu = nutan(rs2.Fields("anum").Value, a)
 						' Scales the per-100 value by the amount eaten. For example, 12 with amt
 						' 250 gives 30.
 						nu.nutr = nu.nutr * (rs2.Fields("amt").Value / 100)
@@ -259,8 +259,8 @@ Partial Friend Class frmMain
 			' Sums weight*nutrient/100 per food across diets, truncates it with int, and sorts
 			' from high to low.
 			an = "select food,code,int(sum(weight*" & nn(n1) & "/100)) as tot from " & "foods,diets where foods.numb=diets.numb group by food,code " & "order by int(sum(weight*" & nn(n1) & "/100)) desc"
-			' Runs on cn6, which cusanalactivity opens. If cn6 is closed or the column is missing,
-			' the catch shows the message.
+			' Runs on cn6, the database opened with Open database (mnuOpendb_Click). If none is open or the
+			' column is missing, the catch shows the message.
 			rs6.Open(an, cn6, ADODB.CursorTypeEnum.adOpenDynamic, ADODB.LockTypeEnum.adLockOptimistic)
 			an = "<TABLE CELLSPACING=0 ALIGN=left STYLE='border:2 solid GreenYellow;font-size:14;background-color:CornSilk;padding:2'>" & "<TR ALIGN=CENTER STYLE='background-color:GreenYellow'>" & "<td>Food</td>" & "<td>" & nn(n1) & " (" & uni(n1) & ")</td></tr>"
 			Do Until rs6.EOF

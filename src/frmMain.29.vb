@@ -37,7 +37,7 @@ Partial Friend Class frmMain
                 ' Each product's name and company code share index n, which pairs every product
                 ' with its company in the script. Escaping single quotes keeps the name inside
                 ' its quoted JavaScript literal.
-                an = an & "product[" & n & "]='" & Replace(rs5.Fields("name").Value & "", "'", "\'") & "';co2[" & n & "]=" & rs5.Fields("co").Value & ";" & Chr(13) & Chr(10)
+                an = an & "product[" & n & "]='" & Replace(rs5.Fields("name").Value & "", "'", "\'") & "';co2[" & n & "]=" & rs5.Fields("co").Value & ";" & vbCrLf
                 rs5.MoveNext()
                 n = n + 1
             Loop
@@ -49,7 +49,7 @@ Partial Friend Class frmMain
                 ' co1, address and datup are filled in the same alphabetical order as the company
                 ' list built later, so index i in these arrays matches option i in that list.
                 ' Quotes and line breaks in the address are escaped as in the product names.
-                an = an & "co1[" & n & "]=" & rs5.Fields("co").Value & ";address[" & n & "]='" & Replace(Replace(Replace(rs5.Fields("address").Value & "", "'", "\'"), vbCr, "\r"), vbLf, "\n") & "';datup[" & n & "]='" & rs5.Fields("datup").Value & "';" & Chr(13) & Chr(10)
+                an = an & "co1[" & n & "]=" & rs5.Fields("co").Value & ";address[" & n & "]='" & Replace(Replace(Replace(rs5.Fields("address").Value & "", "'", "\'"), vbCr, "\r"), vbLf, "\n") & "';datup[" & n & "]='" & rs5.Fields("datup").Value & "';" & vbCrLf
                 rs5.MoveNext()
                 n = n + 1
             Loop
@@ -68,7 +68,7 @@ Partial Friend Class frmMain
             ' script arrays and selectedIndex indexes them correctly.
             rs5.MoveFirst()
             Do While rs5.EOF = False
-                an = an & "<option>" & rs5.Fields("comp").Value & "</option>" & Chr(13) & Chr(10)
+                an = an & "<option>" & rs5.Fields("comp").Value & "</option>" & vbCrLf
                 rs5.MoveNext()
             Loop
             an = an & "</select></td><td><select id='name' SIZE=10 STYLE='height:200;width:260;font-size:12'></select></td>"

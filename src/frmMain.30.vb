@@ -18,7 +18,7 @@ Partial Friend Class frmMain
     ''' </summary>
     Private Sub doeditprods()
         Dim co, prod As Integer
-        Dim g() As Integer
+        Dim prodids() As Integer
         If WebBrowser2.Document.DomDocument.getElementsByName("what")(0).checked = True Then 'add comp
             Try
                 rs5.Close()
@@ -89,11 +89,11 @@ Partial Friend Class frmMain
                     ' The array is filled from index 1, so slot 0 is never used. The UBound test
                     ' keeps the loop from writing past the array if more rows are read than were
                     ' counted.
-                    ReDim g(rs5.RecordCount)
+                    ReDim prodids(rs5.RecordCount)
                     rs5.MoveFirst()
                     n = 1
-                    Do While Not rs5.EOF And n <= UBound(g)
-                        g(n) = rs5.Fields("prod").Value
+                    Do While Not rs5.EOF And n <= UBound(prodids)
+                        prodids(n) = rs5.Fields("prod").Value
                         n += 1
                         rs5.MoveNext()
                     Loop
@@ -102,8 +102,8 @@ Partial Friend Class frmMain
                     ' After the loop, n is one past the last filled slot, so n - 1 is the number
                     ' of product ids stored.
                     For a = 1 To n - 1
-                        cn5.Execute("delete * from nuts where prod=" & g(a))
-                        cn5.Execute("delete * from kinds where prod=" & g(a))
+                        cn5.Execute("delete * from nuts where prod=" & prodids(a))
+                        cn5.Execute("delete * from kinds where prod=" & prodids(a))
                     Next
                 Catch
                 End Try

@@ -130,9 +130,8 @@ Partial Friend Class frmMain
     ''' failed query) falls to the outer Catch and shows the "find a recipe" message.
     ''' </summary>
     Private Sub mnuRecbook_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuRecbook.Click
-        ' ww sums the weight-scaled amt of the 'Lact' extra for every ingredient; it starts at
-        ' zero on each call.
-        Dim ww As Single
+        ' lactose sums the weight-scaled amt of the 'Lact' extra for every ingredient.
+        Dim lactose As Single
 
         Try
             Dim cook As String
@@ -213,17 +212,17 @@ Partial Friend Class frmMain
                 cmd.CommandText = "select amt from extra,nutsextra where extra.n=nutsextra.n and code=" & rs4.Fields("c").Value & " and nn='Lact'"
                 rs = cmd.Execute
                 ' If the food has no 'Lact' row, reading the field at EOF throws, and the
-                ' ingredient adds nothing to ww.
+                ' ingredient adds nothing to lactose.
                 Try
-                    ww = ww + rs.Fields("amt").Value * rs4.Fields("w").Value / 100
+                    lactose = lactose + rs.Fields("amt").Value * rs4.Fields("w").Value / 100
                 Catch
                 End Try
 
                 rs4.MoveNext()
             Loop
-            ' tot(4) is replaced by tot(27) minus ww while both are still raw recipe totals, so
+            ' tot(4) is replaced by tot(27) minus lactose while both are still raw recipe totals, so
             ' the normalising below treats it like the others.
-            tot(4) = tot(27) - ww
+            tot(4) = tot(27) - lactose
             ' Dividing by twt gives the amount per 100 g of raw mix.
             For a = 1 To 63
                 tot(a) = tot(a) / twt * 100

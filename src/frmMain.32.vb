@@ -94,7 +94,7 @@ Partial Friend Class frmMain
     End Sub
     Private Sub mnuFGA_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuFGA.Click
         Dim i As Integer
-        Dim temp(150) As String
+        Dim groupnames(150) As String
         If n1 = 0 Then
             MsgBox("You must set nutrient 1 from Advanced find first.")
             Exit Sub
@@ -109,7 +109,7 @@ Partial Friend Class frmMain
             rs6.Open(an, cn6, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
             n = 0
             Do While Not rs6.EOF
-                temp(n) = rs6.Fields(0).Value
+                groupnames(n) = rs6.Fields(0).Value
                 n = n + 1
                 rs6.MoveNext()
             Loop
@@ -119,14 +119,14 @@ Partial Friend Class frmMain
             i = rs6.Fields(0).Value
             an = "<TABLE><tr>"
             For a = 0 To n - 1
-                an = an & "<td>" & temp(a) & "</td>"
+                an = an & "<td>" & groupnames(a) & "</td>"
             Next
             an = an & "</tr>"
             For a = 1 To i
                 an = an & "<tr>"
                 For b = 0 To n - 1
                     rs6.Close()
-                    rs6.Open("select diets,sum(" & nn(n1) & "*weight/100) from foods,diets where groups='" & Replace(temp(b), "'", "''") & "' and diets=" & a & " and foods.numb=diets.numb group by diets", cn6, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
+                    rs6.Open("select diets,sum(" & nn(n1) & "*weight/100) from foods,diets where groups='" & Replace(groupnames(b), "'", "''") & "' and diets=" & a & " and foods.numb=diets.numb group by diets", cn6, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
                     If Not rs6.EOF Then
                         an = an & "<td>" & Math.Round(rs6.Fields(1).Value, dec(n1)) & "</td>"
                     Else
@@ -201,8 +201,7 @@ Partial Friend Class frmMain
             Dim strInputUrl As String
             strInputUrl = "http://" & InputBox("Update from:", , "files.dietanalysis.example/windiets/global.mdb")
             Try
-                Dim strSaveToKey As String = datafolder & "\global.mdb"
-                WebClient1.DownloadFile(strInputUrl, strSaveToKey)
+                WebClient1.DownloadFile(strInputUrl, datafolder & "\global.mdb")
                 MsgBox("You now have the latest version of the file downloaded but remember that the data are not guaranteed.")
             Catch ex As Exception
                 MsgBox(ex.Message)

@@ -12,8 +12,7 @@ Partial Friend Class frmMain
         Dim nutr As Single
     End Structure
     ''' <summary>
-    ''' diet picks the person whose eaten rows mnuMacro charts; mnuCombine also uses it in a person
-    ''' query and resets it to 1.
+    ''' The person (diet number; -1 while a recipe is being built), day and meal being worked on.
     ''' </summary>
     Dim diet, day, meal As Integer
     ''' <summary>
@@ -204,7 +203,6 @@ Partial Friend Class frmMain
         ' column 0 the week. nc holds each macro's nutrient index.
         Dim nc(3) As Integer, pct1(4, 7) As Single, meanpct(3) As Single, topcorner, pct2 As Single
         n = 0
-        ' Option Compare Text makes these name matches case-insensitive.
         For a = 1 To 63 'look for the 4 macros that we care about
             If nn(a) = "CHO" Then nc(0) = a : n += 1
             If nn(a) = "Fat" Then nc(1) = a : n += 1
