@@ -3,8 +3,8 @@
 ' Usage: mono mkwdn.exe composition.txt windiets.wdn
 '
 ' The program reads windiets.wdn as a random-access file of 5-byte records (the nuttype
-' structure in frmMain.CombineAndMacronutrients.vb): warn, a 1-character fixed string (1 ANSI byte), then nutr, a
-' Single (4 bytes, little-endian). Record (anum - 1) * 63 + nutrient holds nutrient 1 to 63 of
+' structure in frmMain.CombineAndMacronutrients.vb): warn, a 1-character fixed string
+' (1 ANSI byte), then nutr, a Single (4 bytes, little-endian). Record (anum - 1) * 63 + nutrient holds nutrient 1 to 63 of
 ' food anum, and VB record numbers start at 1, so the record sits at byte ((anum - 1) * 63 +
 ' nutrient - 1) * 5. Every food number from 1 to 10942 (the UK and US foods, which Redefine
 ' nutrient reads all of), or up to the highest one in the table if that is more, gets its 63

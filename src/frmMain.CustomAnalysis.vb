@@ -259,8 +259,8 @@ Partial Friend Class frmMain
 			' Sums weight*nutrient/100 per food across diets, truncates it with int, and sorts
 			' from high to low.
 			an = "select food,code,int(sum(weight*" & nn(n1) & "/100)) as tot from " & "foods,diets where foods.numb=diets.numb group by food,code " & "order by int(sum(weight*" & nn(n1) & "/100)) desc"
-			' Runs on cn6, the database opened with Open database (mnuOpendb_Click). If none is open or the
-			' column is missing, the catch shows the message.
+			' Runs on cn6, the database opened with Open database (mnuOpendb_Click). If none is
+			' open or the column is missing, the catch shows the message.
 			rs6.Open(an, cn6, ADODB.CursorTypeEnum.adOpenDynamic, ADODB.LockTypeEnum.adLockOptimistic)
 			an = "<TABLE CELLSPACING=0 ALIGN=left STYLE='border:2 solid GreenYellow;font-size:14;background-color:CornSilk;padding:2'>" & "<TR ALIGN=CENTER STYLE='background-color:GreenYellow'>" & "<td>Food</td>" & "<td>" & nn(n1) & " (" & uni(n1) & ")</td></tr>"
 			Do Until rs6.EOF
