@@ -27,7 +27,11 @@ Partial Friend Class frmMain
             TextBox1.Text = ""
             TextBox2.Text = ""
             TextBox1.Focus()
-            ListBox1.SelectedIndex = -1
+            ' Clearing runs this handler again with nothing selected, which throws: no failure to show.
+            Try
+                ListBox1.SelectedIndex = -1
+            Catch
+            End Try
         Catch ex As Exception
             MsgBox(ex.Message)
         End Try

@@ -241,6 +241,7 @@ Public Class WorkspaceTests
         Ui.Run(Sub() F.ListBox1.SelectedIndex = first)
         Ui.WaitFor(Function() Rows() = 1)
         Assert.Equal("Bread, wholemeal", Db(w, "select fname from eaten where day=1 and meal=3 and amt=44 and anum=1"))
+        Assert.Equal(said, Ui.Said.Count)
         Ui.Click("mnuBox")
     End Sub
 
