@@ -117,6 +117,7 @@ Partial Friend Class frmMain
 		End Try
 	End Sub
 	Private Sub mnuKind_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuKind.Click
+		Timer1.Enabled = False
 		Try
 			Dim f As Boolean
 			f = rs2.EOF

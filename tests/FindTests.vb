@@ -173,6 +173,10 @@ Public Class FindTests
         Ui.WaitFor(Function() CStr(Ui.Field("dowhat")) = "kinds" AndAlso Ui.Text("W2").Contains("This data are not guaranteed"))
         Ui.Run(Sub() Ui.Page("W2").getElementById("word").value = "bread")
         Ui.WaitFor(Function() Products() = "Gluten-free white bread;Low-protein bread;")
+        ' Opened again while Timer1 reads the Name box: it waits for the new page, with kind1 and kind2.
+        Assert.False(Ui.ClickAndRead("mnuKind", Function() F.Timer1.Enabled))
+        Ui.WaitFor(Function() F.Timer1.Enabled)
+        Assert.True(Ui.Run(Function() Ui.Page("W2").getElementById("kind1") IsNot Nothing AndAlso Ui.Page("W2").getElementById("kind2") IsNot Nothing))
         ' Bread and Low protein (kinds 0 and 3 in order), then the Search by type button.
         Ui.Run(Sub()
                    Ui.Page("W2").getElementById("kind1").selectedIndex = 0
